@@ -34,6 +34,13 @@ Namespace CadHost
             End Get
         End Property
 
+        ''' <summary>The main window's caption: the product and the active drawing's name.</summary>
+        Friend ReadOnly Property MainCaption As String
+            Get
+                Return Flavour.ToUpperInvariant() & " - [" & IO.Path.GetFileName(If(Documents.MdiActiveDocument?.Name, UntitledName)) & "]"
+            End Get
+        End Property
+
         Friend Sub Write(text As String)
             Console.Write(text)
         End Sub
@@ -73,6 +80,7 @@ Namespace CadHost
             ' The plug-in was built against this assembly: hand it this one, wherever it is asked for.
             AddHandler AppDomain.CurrentDomain.AssemblyResolve,
                 Function(s, e) If(New AssemblyName(e.Name).Name = GetType(Host).Assembly.GetName().Name, GetType(Host).Assembly, Nothing)
+            OfficeStandIn.OfficeHost.Start(Function() MainCaption)
             Documents.Open(If(args.Length > 1, IO.Path.GetFullPath(args(1)), Nothing))
             LoadPlugin(IO.Path.GetFullPath(args(0)))
             Do
@@ -108,6 +116,7 @@ Namespace CadHost
         Friend Function RunLine(line As String) As Boolean
             Dim word = line.Split({" "c}, 2)
             Dim rest = If(word.Length > 1, word(1).Trim(), "")
+            If OfficeStandIn.OfficeHost.RunLine(line) Then Return True
             Dim cmd As MethodInfo = Nothing
             If Commands.TryGetValue(word(0), cmd) Then
                 RunCommand(cmd)
