@@ -76,12 +76,13 @@ Namespace Teigha.Colors
             End Select
             Return {CInt((r + m) * 255), CInt((g2 + m) * 255), CInt((b + m) * 255)}
         End Function
-        ''' <summary>The ACI colour nearest to an RGB colour.</summary>
+        ''' <summary>The ACI colour nearest to an RGB colour; 7 draws white or black, so it is nearest to both.</summary>
         Public Shared Function LookUpAci(red As Byte, green As Byte, blue As Byte) As Short
             Dim best As Short = 7, bestDist As Double = Double.MaxValue
             For aci As Short = 1 To 255
                 Dim c = AciRgb(aci)
                 Dim d As Double = (c(0) - red) ^ 2 + (c(1) - green) ^ 2 + (c(2) - blue) ^ 2
+                If aci = 7 Then d = Math.Min(d, CDbl(red) ^ 2 + CDbl(green) ^ 2 + CDbl(blue) ^ 2)
                 If d < bestDist Then best = aci : bestDist = d
             Next
             Return best

@@ -346,8 +346,12 @@ Namespace Teigha.DatabaseServices
             LayerName = DirectCast(db.Clayer.GetObjectInternal(), LayerTableRecord).Name
             ColorAci = db.Cecolor.ColorIndex
             Linetype = "ByLayer"
+            DatabaseDefaults(db)
         End Sub
-        Private Shared Function HostDatabase() As Database
+        ''' <summary>The defaults a kind of entity adds (the current text style for texts).</summary>
+        Friend Overridable Sub DatabaseDefaults(db As Database)
+        End Sub
+        Friend Shared Function HostDatabase() As Database
             Return CadHost.Host.ActiveDatabase
         End Function
         Public Overridable ReadOnly Property GeometricExtents As Extents3d
@@ -355,6 +359,11 @@ Namespace Teigha.DatabaseServices
                 Throw New InvalidOperationException("eNullExtents")
             End Get
         End Property
+        ''' <summary>The extents of the box x0..x1, y0..y1 placed at origin and turned by rotation.</summary>
+        Friend Shared Function BoxExtents(origin As Point3d, rotation As Double, x0 As Double, y0 As Double, x1 As Double, y1 As Double) As Extents3d
+            Dim m = Matrix3d.Displacement(New Vector3d(origin.X, origin.Y, origin.Z)).PostMultiplyBy(Matrix3d.Rotation(rotation, Vector3d.ZAxis, Point3d.Origin))
+            Return New Extents3d(New Point3d(x0, y0, 0), New Point3d(x1, y1, 0)).TransformedBy(m)
+        End Function
         Public Overridable Sub TransformBy(transform As Matrix3d)
         End Sub
 
@@ -370,6 +379,31 @@ Namespace Teigha.DatabaseServices
             ColorAci = Short.Parse(r.Get("color", "256"))
             Linetype = r.Get("linetype", "ByLayer")
         End Sub
+    End Class
+
+    ''' <summary>The host's services: the registry key of the running product and the active drawing's database.</summary>
+    Public Class HostApplicationServices
+        Private Shared ReadOnly Instance As New HostApplicationServices()
+        Public Shared ReadOnly Property Current As HostApplicationServices
+            Get
+                Return Instance
+            End Get
+        End Property
+        Public Shared ReadOnly Property WorkingDatabase As Database
+            Get
+                Return CadHost.Host.ActiveDatabase
+            End Get
+        End Property
+        ''' <summary>The product's key under HKEY_CURRENT_USER, one per host.</summary>
+        Public ReadOnly Property UserRegistryProductRootKey As String
+            Get
+                Select Case CadHost.Host.Flavour
+                    Case "acad" : Return "Software\Autodesk\AutoCAD\R24.1\ACAD-5101:409"
+                    Case "icad" : Return "Software\IntelliCAD\IntelliCAD\10.1\en-US"
+                    Case Else : Return "Software\Bricsys\BricsCAD\V23x64\en_US"
+                End Select
+            End Get
+        End Property
     End Class
 
     Public Class Line

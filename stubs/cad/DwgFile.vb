@@ -7,8 +7,28 @@
 ' their BLOCK> (model space when left out), layer=<name> (0 when left out) and color=<ACI, 256 ByLayer>.
 ' Xdata follows as x<code>=<value> pairs in order, e.g. x1001=APP<TAB>x1000=2.0<TAB>x1040=1.5.
 ' Points are x,y,z. In values a tab, a line break and % are written %09, %0A/%0D and %25.
-' TYPEs: BLOCK (name, origin), LAYER (name, color, linetype, off, frozen, locked, ...), LTYPE, STYLE
-' (name, size), APPID, DICTIONARY (name), and the entities LINE, CIRCLE, ... as each class writes them.
+' Objects owned by a dictionary have key=<entry name> (the named objects dictionary when no owner).
+' A missing field takes its default. TYPEs and their fields:
+'   BLOCK       name, origin                      LTYPE  name       APPID  name
+'   LAYER       name, color (ACI), linetype, off, frozen, locked (0/1), lineweight (hundredths of a
+'               mm, -3 default), alpha (0-255, 255 opaque), plotstyle, plot (0/1), vpfrozen (0/1),
+'               description
+'   STYLE       name, size (fixed height, 0 none), font
+'   DICTIONARY  (key) ACAD_TABLESTYLE holds the table styles, ACAD_IMAGE_DICT the image definitions
+'   TABLESTYLE  (key) notitle, noheader (0/1), dataheight, headerheight, titleheight, hmargin, vmargin
+'   IMAGEDEF    (key) file, size (pixels as x,y,0)
+' Entities, after the common fields:
+'   LINE        start, end                        CIRCLE  center, radius
+'   LWPOLYLINE  closed (0/1), vertex=x,y,bulge,startwidth,endwidth once per vertex, in order
+'   TEXT        position, height, rotation (radians), textstyle (name), text
+'   ATTDEF      TEXT's fields, tag, prompt, constant (0/1); in a BLOCK
+'   INSERT      block (name), position, scale (x,y,z), rotation
+'   ATTRIB      TEXT's fields, tag; owner is its INSERT
+'   MTEXT       location (top left), height, width (0 no wrap), rotation, textstyle, contents (MText codes)
+'   ACAD_TABLE  position (top left), tablestyle (handle), widths and heights (comma lists),
+'               merge=top,left,bottom,right per merged range, cell<r>,<c>=text, align<r>,<c>=TopLeft ...,
+'               style<r>,<c>=_DATA ... (column -1: the whole row)
+'   IMAGE       imagedef (handle), origin (lower left), u (width vector), v (height vector)
 #If ACAD Then
 Namespace Autodesk.AutoCAD.DatabaseServices
 #Else
@@ -51,6 +71,9 @@ Namespace Teigha.DatabaseServices
         Friend Function GetBool(key As String, Optional defaultValue As Boolean = False) As Boolean
             Dim v = [Get](key)
             Return If(v Is Nothing, defaultValue, v = "1" OrElse v.Equals("true", StringComparison.OrdinalIgnoreCase))
+        End Function
+        Friend Function GetAll(key As String) As List(Of String)
+            Return Fields.Where(Function(f) String.Equals(f.Key, key, StringComparison.OrdinalIgnoreCase)).Select(Function(f) f.Value).ToList()
         End Function
         Friend Function GetPoint(key As String) As Geometry.Point3d
             Dim v = [Get](key)
@@ -99,9 +122,28 @@ Namespace Teigha.DatabaseServices
             {"STYLE", Function() New TextStyleTableRecord()},
             {"APPID", Function() New RegAppTableRecord()},
             {"DICTIONARY", Function() New DBDictionary()},
+            {"TABLESTYLE", Function() New TableStyle()},
+            {"IMAGEDEF", Function() New RasterImageDef()},
             {"LINE", Function() New Line()},
-            {"CIRCLE", Function() New Circle()}
+            {"CIRCLE", Function() New Circle()},
+            {"LWPOLYLINE", Function() New Polyline()},
+            {"TEXT", Function() New DBText()},
+            {"ATTDEF", Function() New AttributeDefinition()},
+            {"ATTRIB", Function() New AttributeReference()},
+            {"INSERT", Function() New BlockReference()},
+            {"MTEXT", Function() New MText()},
+            {"ACAD_TABLE", Function() New Table()},
+            {"IMAGE", Function() New RasterImage()}
         }
+
+        ''' <summary>True while the object and everything that owns it are in the database and not erased.</summary>
+        Friend Function IsLive(obj As DBObject) As Boolean
+            While obj IsNot Nothing
+                If obj.IsErased OrElse obj.Db Is Nothing Then Return False
+                obj = obj.Owner
+            End While
+            Return True
+        End Function
 
         Friend Sub Read(db As Database, fileName As String)
             Dim lines = IO.File.ReadAllLines(fileName)
@@ -118,9 +160,9 @@ Namespace Teigha.DatabaseServices
                 db.AddObject(obj, Convert.ToInt64(rec.Get("handle", "0"), 16))
                 pending.Add(New KeyValuePair(Of DBObject, DwgRecord)(obj, rec))
             Next
-            ' Fields are read once every handle is known, so that an owner may stand after what it owns.
+            ' Fields and xdata are read once every handle is known, so that an owner may stand after what it owns.
             For Each p In pending
-                p.Key.ReadFields(p.Value)
+                p.Key.Restore(p.Value)
             Next
             For Each p In pending
                 p.Key.Attach(p.Value.Get("owner"), p.Value.Get("key"))
@@ -132,8 +174,7 @@ Namespace Teigha.DatabaseServices
             Using w As New IO.StreamWriter(fileName, False, New Text.UTF8Encoding(False))
                 w.WriteLine(db.VersionTag)
                 For Each obj In db.AllObjects()
-                    If obj.IsErased OrElse TypeOf obj Is SymbolTable OrElse obj Is db.Root Then Continue For
-                    If obj.OwnerId.IsValid AndAlso obj.OwnerId.GetObjectInternal().IsErased Then Continue For
+                    If Not IsLive(obj) OrElse TypeOf obj Is SymbolTable OrElse obj Is db.Root Then Continue For
                     w.WriteLine(obj.ToRecord().ToString())
                 Next
             End Using

@@ -66,6 +66,58 @@ Namespace Bricscad.EditorInput
         End Sub
     End Class
 
+    Public Class PromptEntityOptions
+        Inherits PromptOptions
+        Friend RejectMessage As String
+        Friend ReadOnly Allowed As New List(Of KeyValuePair(Of Type, Boolean))
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+        Public Sub SetRejectMessage(message As String)
+            RejectMessage = message
+        End Sub
+        ''' <summary>Only entities of this class (or, without exactMatch, derived from it) may be picked; needs the reject message first.</summary>
+        Public Sub AddAllowedClass(type As Type, exactMatch As Boolean)
+            If RejectMessage Is Nothing Then Throw New InvalidOperationException("eNotApplicable: SetRejectMessage must come before AddAllowedClass")
+            Allowed.Add(New KeyValuePair(Of Type, Boolean)(type, exactMatch))
+        End Sub
+        Friend Function IsAllowed(ent As Entity) As Boolean
+            Return Allowed.Count = 0 OrElse Allowed.Any(Function(a) If(a.Value, ent.GetType() Is a.Key, a.Key.IsInstanceOfType(ent)))
+        End Function
+    End Class
+
+    Public Class KeywordCollection
+        Friend ReadOnly Names As New List(Of String)
+        Public Property [Default] As String
+        Public Sub Add(globalName As String)
+            Names.Add(globalName)
+        End Sub
+        ''' <summary>The keyword a typed word means: its whole name or a prefix of one name alone, in any case.</summary>
+        Friend Function Match(text As String) As String
+            If String.IsNullOrEmpty(text) Then Return Nothing
+            Dim whole = Names.FirstOrDefault(Function(n) n.Equals(text, StringComparison.OrdinalIgnoreCase))
+            If whole IsNot Nothing Then Return whole
+            Dim starts = Names.Where(Function(n) n.StartsWith(text, StringComparison.OrdinalIgnoreCase)).ToList()
+            Return If(starts.Count = 1, starts(0), Nothing)
+        End Function
+    End Class
+
+    Public Class PromptKeywordOptions
+        Inherits PromptOptions
+        Public ReadOnly Property Keywords As New KeywordCollection()
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
+    Public Class PromptStringOptions
+        Inherits PromptOptions
+        Public Property AllowSpaces As Boolean
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
     Public Class PromptResult
         Public ReadOnly Property Status As PromptStatus
         Public ReadOnly Property StringResult As String
@@ -83,6 +135,16 @@ Namespace Bricscad.EditorInput
         End Sub
     End Class
 
+    Public Class PromptEntityResult
+        Inherits PromptResult
+        Public ReadOnly Property ObjectId As ObjectId
+        Public ReadOnly Property PickedPoint As Point3d
+        Friend Sub New(status As PromptStatus, Optional id As ObjectId = Nothing, Optional picked As Point3d = Nothing)
+            MyBase.New(status)
+            ObjectId = id : PickedPoint = picked
+        End Sub
+    End Class
+
     Public Class PromptDoubleResult
         Inherits PromptResult
         Public ReadOnly Property Value As Double
@@ -92,7 +154,7 @@ Namespace Bricscad.EditorInput
         End Sub
     End Class
 
-    Public Class Editor
+    Partial Public Class Editor
         Private Shared ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
         Friend ReadOnly Doc As Document
 
@@ -114,6 +176,7 @@ Namespace Bricscad.EditorInput
         End Sub
 
         Public Sub Regen()
+            WriteMessage(vbLf & "Regenerating model.")
         End Sub
         Public Sub UpdateScreen()
         End Sub
@@ -171,6 +234,61 @@ Namespace Bricscad.EditorInput
                     Return New PromptDoubleResult(PromptStatus.OK, value)
                 End If
             Loop
+        End Function
+
+        ''' <summary>Picks one entity by its typed handle; a class that is not allowed gets the reject message and the prompt again.</summary>
+        Public Function GetEntity(options As PromptEntityOptions) As PromptEntityResult
+            Do
+                Dim text = CadHost.Host.Prompt(options.Message)
+                If text Is Nothing OrElse IsEscape(text) Then Return New PromptEntityResult(PromptStatus.Cancel)
+                If text = "" Then Return New PromptEntityResult(If(options.AllowNone, PromptStatus.None, PromptStatus.Error))
+                Dim ent = EntityByHandle(text)
+                If ent Is Nothing Then
+                    WriteMessage(vbLf & "No entity with handle " & text & ".")
+                ElseIf Not options.IsAllowed(ent) Then
+                    WriteMessage(options.RejectMessage)
+                Else
+                    Dim picked As Point3d
+                    Try
+                        picked = ent.GeometricExtents.MinPoint
+                    Catch ex As InvalidOperationException
+                    End Try
+                    Return New PromptEntityResult(PromptStatus.OK, ent.ObjectId, picked)
+                End If
+            Loop
+        End Function
+
+        ''' <summary>Asks for one of the keywords: typed in full or by a unique prefix, in any case; with AllowNone an empty answer takes the default.</summary>
+        Public Function GetKeywords(options As PromptKeywordOptions) As PromptResult
+            Dim kws = options.Keywords
+            Dim def = kws.Match(kws.Default)
+            Dim message = options.Message.TrimEnd().TrimEnd(":"c) & " [" & String.Join("/", kws.Names) & "]" & If(def Is Nothing, "", " <" & def & ">") & ":"
+            Do
+                Dim text = CadHost.Host.Prompt(message)
+                If text Is Nothing OrElse IsEscape(text) Then Return New PromptResult(PromptStatus.Cancel)
+                If text = "" AndAlso options.AllowNone Then Return If(def Is Nothing, New PromptResult(PromptStatus.None), New PromptResult(PromptStatus.OK, def))
+                Dim k = kws.Match(text)
+                If k IsNot Nothing Then Return New PromptResult(PromptStatus.OK, k)
+                WriteMessage(vbLf & "Invalid option keyword.")
+            Loop
+        End Function
+
+        Public Function GetString(options As PromptStringOptions) As PromptResult
+            Dim text = CadHost.Host.Prompt(options.Message)
+            If text Is Nothing OrElse IsEscape(text) Then Return New PromptResult(PromptStatus.Cancel)
+            If Not options.AllowSpaces Then text = text.Split(" "c)(0)
+            Return New PromptResult(PromptStatus.OK, text)
+        End Function
+
+        ''' <summary>The entity of the drawing's current space with a typed (hex) handle; Nothing when there is none.</summary>
+        Friend Function EntityByHandle(text As String) As Entity
+            Dim h As Long
+            If Not Long.TryParse(text, Globalization.NumberStyles.HexNumber, Inv, h) Then Return Nothing
+            Dim db = Doc.Database
+            Dim id = db.GetObjectId(False, New Handle(h), 0)
+            Dim ent = If(id.IsNull, Nothing, TryCast(id.GetObjectInternal(), Entity))
+            If ent Is Nothing OrElse ent.IsErased OrElse ent.OwnerId <> db.CurrentSpaceId Then Return Nothing
+            Return ent
         End Function
 
         ''' <summary>Drags a jig: each typed answer is one sample; the drag ends with the first answer that is not refused.</summary>

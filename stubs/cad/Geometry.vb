@@ -36,6 +36,35 @@ Namespace Teigha.Geometry
                 Return New Vector3d(0, 0, 1)
             End Get
         End Property
+        Public ReadOnly Property Length As Double
+            Get
+                Return Math.Sqrt(X * X + Y * Y + Z * Z)
+            End Get
+        End Property
+    End Structure
+
+    Public Structure Point2d
+        Public ReadOnly X As Double, Y As Double
+        Public Sub New(x As Double, y As Double)
+            Me.X = x : Me.Y = y
+        End Sub
+    End Structure
+
+    Public Structure Vector2d
+        Public ReadOnly X As Double, Y As Double
+        Public Sub New(x As Double, y As Double)
+            Me.X = x : Me.Y = y
+        End Sub
+    End Structure
+
+    ''' <summary>An origin and two axis vectors (an image's lower left corner, its width and height vectors).</summary>
+    Public Structure CoordinateSystem3d
+        Public ReadOnly Property Origin As Point3d
+        Public ReadOnly Property Xaxis As Vector3d
+        Public ReadOnly Property Yaxis As Vector3d
+        Public Sub New(origin As Point3d, xAxis As Vector3d, yAxis As Vector3d)
+            Me.Origin = origin : Me.Xaxis = xAxis : Me.Yaxis = yAxis
+        End Sub
     End Structure
 
     Public Structure Scale3d
@@ -49,18 +78,42 @@ Namespace Teigha.Geometry
     End Structure
 
     Public Structure Extents3d
-        Public MinPoint As Point3d, MaxPoint As Point3d
+        Private Lo As Point3d, Hi As Point3d
         Public Sub New(minPoint As Point3d, maxPoint As Point3d)
-            Me.MinPoint = minPoint : Me.MaxPoint = maxPoint
+            Lo = minPoint : Hi = maxPoint
+        End Sub
+        Public ReadOnly Property MinPoint As Point3d
+            Get
+                Return Lo
+            End Get
+        End Property
+        Public ReadOnly Property MaxPoint As Point3d
+            Get
+                Return Hi
+            End Get
+        End Property
+        Public Sub AddPoint(p As Point3d)
+            Lo = New Point3d(Math.Min(Lo.X, p.X), Math.Min(Lo.Y, p.Y), Math.Min(Lo.Z, p.Z))
+            Hi = New Point3d(Math.Max(Hi.X, p.X), Math.Max(Hi.Y, p.Y), Math.Max(Hi.Z, p.Z))
         End Sub
         Public Sub AddExtents(e As Extents3d)
-            Dim lo As New Point3d(Math.Min(MinPoint.X, e.MinPoint.X), Math.Min(MinPoint.Y, e.MinPoint.Y), Math.Min(MinPoint.Z, e.MinPoint.Z))
-            MaxPoint = New Point3d(Math.Max(MaxPoint.X, e.MaxPoint.X), Math.Max(MaxPoint.Y, e.MaxPoint.Y), Math.Max(MaxPoint.Z, e.MaxPoint.Z))
-            MinPoint = lo
+            AddPoint(e.Lo) : AddPoint(e.Hi)
         End Sub
+        ''' <summary>The box around this box's eight corners carried through a transform.</summary>
+        Friend Function TransformedBy(m As Matrix3d) As Extents3d
+            Dim r As New Extents3d(m.Apply(Lo), m.Apply(Lo))
+            For Each x In {Lo.X, Hi.X}
+                For Each y In {Lo.Y, Hi.Y}
+                    For Each z In {Lo.Z, Hi.Z}
+                        r.AddPoint(m.Apply(New Point3d(x, y, z)))
+                    Next
+                Next
+            Next
+            Return r
+        End Function
     End Structure
 
-    ''' <summary>A 4x4 transform; only moves, rotations about Z and uniform scales are ever built.</summary>
+    ''' <summary>A 4x4 transform; only moves, rotations about Z and scales are ever built.</summary>
     Public Structure Matrix3d
         Private M As Double(,)
         Private ReadOnly Property Cells As Double(,)
@@ -77,6 +130,23 @@ Namespace Teigha.Geometry
         Public Shared Function Displacement(v As Vector3d) As Matrix3d
             Dim r As New Matrix3d()
             r.Cells(0, 3) = v.X : r.Cells(1, 3) = v.Y : r.Cells(2, 3) = v.Z
+            Return r
+        End Function
+        Public Shared Function Scaling(scaleAll As Double, center As Point3d) As Matrix3d
+            Return Scaling(New Scale3d(scaleAll), center)
+        End Function
+        Friend Shared Function Scaling(s As Scale3d, center As Point3d) As Matrix3d
+            Dim r As New Matrix3d()
+            r.Cells(0, 0) = s.X : r.Cells(1, 1) = s.Y : r.Cells(2, 2) = s.Z
+            r.Cells(0, 3) = center.X * (1 - s.X) : r.Cells(1, 3) = center.Y * (1 - s.Y) : r.Cells(2, 3) = center.Z * (1 - s.Z)
+            Return r
+        End Function
+        ''' <summary>A rotation about the line through center parallel to Z (the only axis ever used).</summary>
+        Public Shared Function Rotation(angle As Double, axis As Vector3d, center As Point3d) As Matrix3d
+            Dim r As New Matrix3d()
+            Dim c = Math.Cos(angle), s = Math.Sin(angle)
+            r.Cells(0, 0) = c : r.Cells(0, 1) = -s : r.Cells(1, 0) = s : r.Cells(1, 1) = c
+            r.Cells(0, 3) = center.X - c * center.X + s * center.Y : r.Cells(1, 3) = center.Y - s * center.X - c * center.Y
             Return r
         End Function
         Public Function PostMultiplyBy(rightSide As Matrix3d) As Matrix3d
@@ -101,10 +171,21 @@ Namespace Teigha.Geometry
                                c(1, 0) * p.X + c(1, 1) * p.Y + c(1, 2) * p.Z + c(1, 3),
                                c(2, 0) * p.X + c(2, 1) * p.Y + c(2, 2) * p.Z + c(2, 3))
         End Function
+        Friend Function Apply(v As Vector3d) As Vector3d
+            Dim c = Cells
+            Return New Vector3d(c(0, 0) * v.X + c(0, 1) * v.Y + c(0, 2) * v.Z, c(1, 0) * v.X + c(1, 1) * v.Y + c(1, 2) * v.Z,
+                                c(2, 0) * v.X + c(2, 1) * v.Y + c(2, 2) * v.Z)
+        End Function
         ''' <summary>The length that a unit length along X becomes.</summary>
         Friend ReadOnly Property ScaleX As Double
             Get
                 Return Math.Sqrt(Cells(0, 0) ^ 2 + Cells(1, 0) ^ 2 + Cells(2, 0) ^ 2)
+            End Get
+        End Property
+        ''' <summary>The angle about Z that the X axis turns through.</summary>
+        Friend ReadOnly Property RotationZ As Double
+            Get
+                Return Math.Atan2(Cells(1, 0), Cells(0, 0))
             End Get
         End Property
     End Structure

@@ -1,4 +1,4 @@
-' Stand-in for the CAD host's runtime types (a plain replacement, not the host's library).
+' Stand-in for the CAD host's runtime types and progress meter (a plain replacement, not the host's library).
 #If ACAD Then
 Namespace Autodesk.AutoCAD.Runtime
 #Else
@@ -10,6 +10,35 @@ Namespace Teigha.Runtime
         Public ReadOnly Property DxfName As String
         Friend Sub New(name As String, dxfName As String)
             Me.Name = name : Me.DxfName = dxfName
+        End Sub
+    End Class
+
+    ''' <summary>The host's progress meter on the status bar, which is the console: each step prints.</summary>
+    Public Class ProgressMeter
+        Implements IDisposable
+        Private Message As String = "", Limit As Integer, Position As Integer, Running As Boolean
+        Public Sub Start(displayString As String)
+            Message = displayString : Position = 0 : Running = True
+            Show("")
+        End Sub
+        Public Sub SetLimit(max As Integer)
+            Limit = max
+            Show(" 0/" & Limit)
+        End Sub
+        Public Sub MeterProgress()
+            Position += 1
+            Show(" " & Position & "/" & Limit)
+        End Sub
+        Public Sub [Stop]()
+            If Not Running Then Return
+            Running = False
+            Show(" done")
+        End Sub
+        Private Sub Show(state As String)
+            CadHost.Host.Write(vbLf & "[progress] " & Message & state)
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            [Stop]()
         End Sub
     End Class
 End Namespace

@@ -99,6 +99,11 @@ Namespace Teigha.DatabaseServices
                 Return Name.StartsWith("*Model_Space", StringComparison.OrdinalIgnoreCase) OrElse Name.StartsWith("*Paper_Space", StringComparison.OrdinalIgnoreCase)
             End Get
         End Property
+        Public ReadOnly Property HasAttributeDefinitions As Boolean
+            Get
+                Return Entities.Any(Function(e) TypeOf e Is AttributeDefinition AndAlso Not e.IsErased)
+            End Get
+        End Property
         Public Function AppendEntity(entity As Entity) As ObjectId
             If entity.Db Is Nothing Then Db.AddObject(entity)
             AddChild(entity, Nothing)
@@ -124,13 +129,60 @@ Namespace Teigha.DatabaseServices
         End Sub
     End Class
 
+    Public Enum LineWeight
+        ByLineWeightDefault = -3
+        ByBlock = -2
+        ByLayer = -1
+        LineWeight000 = 0
+        LineWeight005 = 5
+        LineWeight009 = 9
+        LineWeight013 = 13
+        LineWeight015 = 15
+        LineWeight018 = 18
+        LineWeight020 = 20
+        LineWeight025 = 25
+        LineWeight030 = 30
+        LineWeight035 = 35
+        LineWeight040 = 40
+        LineWeight050 = 50
+        LineWeight053 = 53
+        LineWeight060 = 60
+        LineWeight070 = 70
+        LineWeight080 = 80
+        LineWeight090 = 90
+        LineWeight100 = 100
+        LineWeight106 = 106
+        LineWeight120 = 120
+        LineWeight140 = 140
+        LineWeight158 = 158
+        LineWeight200 = 200
+        LineWeight211 = 211
+    End Enum
+
     Public Class LayerTableRecord
         Inherits SymbolTableRecord
         Public Property Color As Color = Color.FromColorIndex(ColorMethod.ByAci, 7)
         Private LinetypeName As String = "Continuous"
+        Public Property IsOff As Boolean
+        Public Property IsFrozen As Boolean
+        Public Property IsLocked As Boolean
+        Public Property LineWeight As LineWeight = LineWeight.ByLineWeightDefault
+        Public Property Transparency As Transparency = New Transparency(255)
+        Public Property PlotStyleName As String = "Normal"
+        Public Property IsPlottable As Boolean = True
+        ''' <summary>True when the layer is frozen in new viewports.</summary>
+        Public Property ViewportVisibilityDefault As Boolean
+        Public Property Description As String = ""
         Friend Overrides ReadOnly Property DxfName As String
             Get
                 Return "LAYER"
+            End Get
+        End Property
+        ''' <summary>Layer 0 and the current layer are always in use; any other while an entity is on it.</summary>
+        Public ReadOnly Property IsUsed As Boolean
+            Get
+                If Db Is Nothing OrElse Name = "0" OrElse Db.Clayer.GetObjectInternal() Is Me Then Return True
+                Return Db.AllObjects().Any(Function(o) TypeOf o Is Entity AndAlso DwgFile.IsLive(o) AndAlso String.Equals(DirectCast(o, Entity).Layer, Name, StringComparison.OrdinalIgnoreCase))
             End Get
         End Property
         Public Property LinetypeObjectId As ObjectId
@@ -145,11 +197,25 @@ Namespace Teigha.DatabaseServices
             MyBase.WriteFields(r)
             r.Add("color", Color.ColorIndex.ToString())
             r.Add("linetype", LinetypeName)
+            If IsOff Then r.Add("off", True)
+            If IsFrozen Then r.Add("frozen", True)
+            If IsLocked Then r.Add("locked", True)
+            If LineWeight <> LineWeight.ByLineWeightDefault Then r.Add("lineweight", CInt(LineWeight))
+            If Transparency.Alpha <> 255 Then r.Add("alpha", Transparency.Alpha)
+            If PlotStyleName <> "Normal" Then r.Add("plotstyle", PlotStyleName)
+            If Not IsPlottable Then r.Add("plot", False)
+            If ViewportVisibilityDefault Then r.Add("vpfrozen", True)
+            If Description <> "" Then r.Add("description", Description)
         End Sub
         Friend Overrides Sub ReadFields(r As DwgRecord)
             MyBase.ReadFields(r)
             Color = Color.FromColorIndex(ColorMethod.ByAci, Short.Parse(r.Get("color", "7")))
             LinetypeName = r.Get("linetype", "Continuous")
+            IsOff = r.GetBool("off") : IsFrozen = r.GetBool("frozen") : IsLocked = r.GetBool("locked")
+            LineWeight = CType(CInt(r.GetDouble("lineweight", -3)), LineWeight)
+            Transparency = New Transparency(CByte(r.GetDouble("alpha", 255)))
+            PlotStyleName = r.Get("plotstyle", "Normal") : IsPlottable = r.GetBool("plot", True)
+            ViewportVisibilityDefault = r.GetBool("vpfrozen") : Description = r.Get("description", "")
         End Sub
     End Class
 
@@ -312,6 +378,11 @@ Namespace Teigha.DatabaseServices
                 Return Root.ObjectId
             End Get
         End Property
+        Public ReadOnly Property TableStyleDictionaryId As ObjectId
+            Get
+                Return Root("ACAD_TABLESTYLE")
+            End Get
+        End Property
         Public ReadOnly Property CurrentSpaceId As ObjectId
             Get
                 Return BlockTable(BlockTableRecord.ModelSpace)
@@ -381,6 +452,9 @@ Namespace Teigha.DatabaseServices
             AddMissing(LayerTable, New LayerTableRecord() With {.Name = "0"})
             AddMissing(TextStyleTable, New TextStyleTableRecord() With {.Name = "Standard"})
             AddMissing(RegAppTable, New RegAppTableRecord() With {.Name = "ACAD"})
+            If Not Root.Contains("ACAD_TABLESTYLE") Then Root.SetAt("ACAD_TABLESTYLE", New DBDictionary())
+            Dim styles = DirectCast(Root("ACAD_TABLESTYLE").GetObjectInternal(), DBDictionary)
+            If Not styles.Contains("Standard") Then styles.SetAt("Standard", New TableStyle())
             For Each extra In DefaultObjects
                 extra(Me)
             Next
