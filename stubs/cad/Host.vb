@@ -134,6 +134,18 @@ Namespace CadHost
                 Console.Error.WriteLine("usage: mono " & Flavour & ".exe <plug-in dll> [drawing]")
                 Return 2
             End If
+            ' A host program is not managed: the plug-in runs where no entry assembly exists, so that
+            ' My.Application.Info describes the plug-in, not this program.
+            If Reflection.Assembly.GetEntryAssembly() IsNot Nothing Then
+                Dim cad = AppDomain.CreateDomain(Flavour, Nothing, AppDomain.CurrentDomain.SetupInformation)
+                cad.SetData("args", args)
+                cad.DoCallBack(AddressOf RunHost)
+            End If
+            Return 0
+        End Function
+
+        Private Sub RunHost()
+            Dim args = DirectCast(AppDomain.CurrentDomain.GetData("args"), String())
             ' The plug-in was built against this assembly: hand it this one, wherever it is asked for.
             AddHandler AppDomain.CurrentDomain.AssemblyResolve,
                 Function(s, e) If(New AssemblyName(e.Name).Name = GetType(Host).Assembly.GetName().Name, GetType(Host).Assembly, Nothing)
@@ -149,8 +161,7 @@ Namespace CadHost
                 If line = "" OrElse Editor.IsEscape(line) Then Continue Do
                 If Not RunLine(line) Then Exit Do
             Loop
-            Return 0
-        End Function
+        End Sub
 
         ''' <summary>Registers the plug-in's commands, then calls its IExtensionApplication.Initialize.</summary>
         Friend Sub LoadPlugin(path As String)
@@ -191,7 +202,11 @@ Namespace CadHost
             If OfficeStandIn.OfficeHost.RunLine(line) Then Return True
             Select Case word(0).ToUpperInvariant()
                 Case "OPEN"
-                    Documents.Open(IO.Path.GetFullPath(rest))
+                    Try
+                        Documents.Open(IO.Path.GetFullPath(rest))
+                    Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is IO.InvalidDataException
+                        Write(vbLf & "Cannot open " & rest & ": " & ex.Message)
+                    End Try
                 Case "SAVE"
                     Dim db = ActiveDatabase
                     If rest = "" AndAlso db.Filename = "" Then
