@@ -1,8 +1,16 @@
 Imports System.IO
 
-''' <summary>Starts a part's host stand-in with its plug-in, types lines into it and keeps what it printed.</summary>
+''' <summary>
+''' A user's machine for one test: its own folder (the home, with Mono's registry) and temp folder. Run starts a part's
+''' host stand-in with its plug-in, types lines into it and returns what it printed.
+''' </summary>
 Public Class HostSession
     Public Shared ReadOnly Root As String = FindRoot()
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "wd2cad-tests", Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(Folder, "tmp"))
+    End Sub
 
     Private Shared Function FindRoot() As String
         Dim dir = AppDomain.CurrentDomain.BaseDirectory
@@ -12,21 +20,26 @@ Public Class HostSession
         Return dir
     End Function
 
-    ''' <summary>A new empty folder for one test's files.</summary>
-    Public Shared Function WorkFolder() As String
-        Dim dir = Path.Combine(Path.GetTempPath(), "wd2cad-tests", Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        Return dir
+    ''' <summary>A path in this session's folder.</summary>
+    Public Function PathOf(name As String) As String
+        Return Path.Combine(Folder, name)
     End Function
 
-    ''' <summary>Runs host (acad, icad, bcad) with part (e.g. 001) and a drawing, types the lines, returns standard output.</summary>
-    Public Shared Function Run(host As String, part As String, drawing As String, ParamArray lines As String()) As String
+    ''' <summary>The plug-in of a part (e.g. "002").</summary>
+    Public Shared Function Plugin(part As String) As String
+        Return Path.Combine(Root, part & "_wd2cad", "src", "bin", "WD2CAD.dll")
+    End Function
+
+    ''' <summary>Runs host (acad, icad, bcad) with a plug-in and a drawing (Nothing: a new one), types the lines, returns standard output and error.</summary>
+    Public Function Run(host As String, pluginPath As String, drawing As String, ParamArray lines As String()) As String
         Dim psi As New ProcessStartInfo("mono") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .RedirectStandardError = True,
-            .WorkingDirectory = If(drawing Is Nothing, Path.GetTempPath(), Path.GetDirectoryName(drawing))}
-        psi.ArgumentList_Add(Path.Combine(Root, "stubs", "cad", host, "bin", host & ".exe"))
-        psi.ArgumentList_Add(Path.Combine(Root, part & "_wd2cad", "src", "bin", "wd2cad.dll"))
-        If drawing IsNot Nothing Then psi.ArgumentList_Add(drawing)
+            .WorkingDirectory = Folder}
+        psi.EnvironmentVariables("HOME") = Folder
+        psi.EnvironmentVariables("TMPDIR") = Path.Combine(Folder, "tmp")
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        psi.Arguments = String.Join(" ", {Path.Combine(Root, "stubs", "cad", host, "bin", host & ".exe"), pluginPath, drawing}.
+                                    Where(Function(a) a IsNot Nothing).Select(Function(a) """" & a & """"))
         Using p = Process.Start(psi)
             Dim err = p.StandardError.ReadToEndAsync()
             Dim out = p.StandardOutput.ReadToEndAsync()
@@ -39,11 +52,3 @@ Public Class HostSession
         End Using
     End Function
 End Class
-
-Module StartInfoArguments
-    ''' <summary>Appends one quoted argument (net48's ProcessStartInfo has no ArgumentList).</summary>
-    <Runtime.CompilerServices.Extension>
-    Sub ArgumentList_Add(psi As ProcessStartInfo, arg As String)
-        psi.Arguments &= If(psi.Arguments = "", "", " ") & """" & arg & """"
-    End Sub
-End Module

@@ -9,8 +9,8 @@ Public Class Part001Tests
 
     <Fact>
     Public Sub CircleJigAddsTheDraggedCircle()
-        Dim dwg = Path.Combine(HostSession.WorkFolder(), "jig.dwg")
-        Dim out = HostSession.Run("bcad", "001", Nothing, "WD2CADCJ", "10,5", "2.5", "MODEMACRO", "SAVE " & dwg, "QUIT")
+        Dim ses As New HostSession(), dwg = ses.PathOf("jig.dwg")
+        Dim out = ses.Run("bcad", HostSession.Plugin("001"), Nothing, "WD2CADCJ", "10,5", "2.5", "MODEMACRO", "SAVE " & dwg, "QUIT")
         Assert.Contains(vbLf & "2.500", out)
         Dim c = Assert.Single(Circles(dwg))
         Assert.Contains(vbTab & "center=10,5,0", c)
@@ -19,8 +19,8 @@ Public Class Part001Tests
 
     <Fact>
     Public Sub RefusedRadiusIsAskedAgainAndEscAddsNothing()
-        Dim dwg = Path.Combine(HostSession.WorkFolder(), "esc.dwg")
-        Dim out = HostSession.Run("bcad", "001", Nothing, "WD2CADCJ", "1,1", "0", "-1", "ESC", "SAVE " & dwg, "QUIT")
+        Dim ses As New HostSession(), dwg = ses.PathOf("esc.dwg")
+        Dim out = ses.Run("bcad", HostSession.Plugin("001"), Nothing, "WD2CADCJ", "1,1", "0", "-1", "ESC", "SAVE " & dwg, "QUIT")
         Assert.Contains("Requires a nonzero value.", out)
         Assert.Contains("Value must be positive.", out)
         Assert.Equal(3, out.Split({"DS> Radius:"}, StringSplitOptions.None).Length - 1)

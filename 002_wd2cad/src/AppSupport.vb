@@ -148,7 +148,7 @@ Public Module AppSupport
         Return SvdGud
     End Function
 #End Region
-    Public Function VersionNum() As Single
+    Public Function VersionNum(Optional CurEdt As Object = Nothing) As Single
         Dim rtnVal As Single = 0.0
         rtnVal = Val(Application.GetSystemVariable("ICADVER"))     '18.1.6.0
         Return CSng(rtnVal.ToString("0.0"))

@@ -8,7 +8,7 @@ Imports System.Security.Permissions
 <Assembly: AssemblyVersion("3.2.0.0")>
 
 <Assembly: AssemblyTitle("wd2cad10i")>
-<Assembly: AssemblyDescription("")>
+<Assembly: AssemblyDescription("Word to CAD links")>
 <Assembly: AssemblyCulture("")>
 <Assembly: CLSCompliant(True)>
 <Assembly: ComVisible(False)>

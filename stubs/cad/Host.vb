@@ -140,17 +140,19 @@ Namespace CadHost
                 Dim cad = AppDomain.CreateDomain(Flavour, Nothing, AppDomain.CurrentDomain.SetupInformation)
                 cad.SetData("args", args)
                 cad.DoCallBack(AddressOf RunHost)
+                AppDomain.Unload(cad)
             End If
             Return 0
         End Function
 
         Private Sub RunHost()
             Dim args = DirectCast(AppDomain.CurrentDomain.GetData("args"), String())
-            ' The plug-in was built against this assembly: hand it this one, wherever it is asked for.
-            AddHandler AppDomain.CurrentDomain.AssemblyResolve,
-                Function(s, e) If(New AssemblyName(e.Name).Name = GetType(Host).Assembly.GetName().Name, GetType(Host).Assembly, Nothing)
+            ' The plug-in was built against this assembly: hand it this one, wherever it is asked for;
+            ' what else the plug-in needs is found beside it.
+            AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf ResolveAssembly
             StartInput()
             If HasDisplay Then Dialogs.Start()
+            Patches.Apply()
             OfficeStandIn.OfficeHost.Start(Function() MainCaption)
             Documents.Open(If(args.Length > 1, IO.Path.GetFullPath(args(1)), Nothing))
             LoadPlugin(IO.Path.GetFullPath(args(0)))
@@ -164,7 +166,16 @@ Namespace CadHost
         End Sub
 
         ''' <summary>Registers the plug-in's commands, then calls its IExtensionApplication.Initialize.</summary>
+        Private Function ResolveAssembly(sender As Object, e As ResolveEventArgs) As Assembly
+            Dim name = New AssemblyName(e.Name).Name
+            If name = GetType(Host).Assembly.GetName().Name Then Return GetType(Host).Assembly
+            Dim file = IO.Path.Combine(PluginFolder, name & ".dll")
+            Return If(PluginFolder IsNot Nothing AndAlso IO.File.Exists(file), Assembly.LoadFrom(file), Nothing)
+        End Function
+        Private PluginFolder As String
+
         Friend Sub LoadPlugin(path As String)
+            PluginFolder = IO.Path.GetDirectoryName(path)
             Dim asm = Assembly.LoadFrom(path)
             Dim starts As New List(Of Type)
             For Each t In asm.GetTypes()
