@@ -127,15 +127,17 @@ Public Module SupExtEditor
     End Sub
 
     ''' <summary>
-    ''' Opens the help page of a topic, an HTML file in the Help folder beside the plug-in
-    ''' ("Manager" is Help\Manager.htm), in the browser, and names it on the command line.
+    ''' Opens the help page of a topic ("Manager" is Help\Manager.htm) in the browser, and names it on
+    ''' the command line. The Help folder is the one WD2CADHLP opens: in the parent of the plug-in's folder
+    ''' (its path up to the last "\"); in a path with no "\", as on Linux, Help where the host started.
     ''' </summary>
     <Extension>
     Public Sub ShowHelp(ByVal Edt As Editor, ByVal Topic As String)
         If Topic = "" Then Topic = CmdHlp
         If Topic = "" Then Exit Sub
         If IO.Path.GetExtension(Topic) = "" Then Topic &= ".htm"
-        Dim HlpFil As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "Help", Topic)
+        Dim AppDir As String = My.Application.Info.DirectoryPath
+        Dim HlpFil As String = AppDir.Substring(0, InStrRev(AppDir, "\")) & "Help\" & Topic
         EchoString(Edt, "DS> Help: " & HlpFil, True)
         ShellOpen(Edt, HlpFil)
     End Sub

@@ -57,9 +57,9 @@ Public Class PriDwgUpdate
                         ' In VB, Nothing compares equal to "", so blank lines and the end-of-file
                         ' Nothing are both skipped.
                         If line <> "" Then
-                            ' A name without a backslash is taken as relative to the list file's
+                            ' A name without a folder separator is taken as relative to the list file's
                             ' folder. For example, a.dwg in C:\Lists\x.txt becomes C:\Lists\a.dwg.
-                            If InStr(line, "\") = 0 Then line = Path.GetDirectoryName(ofd.FileName) & "\" & line
+                            If InStr(line, Path.DirectorySeparatorChar) = 0 Then line = Path.GetDirectoryName(ofd.FileName) & "\" & line
                             If Not SrcLst.Items.Contains(line) Then SrcLst.Items.Add(line)
                         End If
                     Loop Until line Is Nothing
@@ -158,6 +158,8 @@ Public Class PriDwgUpdate
                                                                         mrkRegDate = rbItems(4)
                                                                 End Select
                                                             End If
+                                                            ' A relative path is seen from the drawing that holds it.
+                                                            If IsRelativeName(mrkDSfolder) Then mrkDSfolder = GetRelativeRev(DrgLst, mrkDSfolder)
                                                             ' A marker whose data file no longer exists never
                                                             ' flags the drawing.
                                                             If IO.File.Exists(mrkDSfolder) Then

@@ -76,7 +76,6 @@ Public Class PriStyleMan
         Dim STX As New List(Of String)
         Using Trans As Teigha.DatabaseServices.Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
             STX.AddRange(SupExtDatabase.StyleList(SupExtDatabase.ActDbs, False).ToArray)
-            STX.AddRange(SupExtDatabase.StyleList(SupExtDatabase.ActDbs, False).ToArray)
             STX.Sort()
             ' The blank entry is added after sorting so it stays last. It lets the user clear the
             ' style override.
@@ -175,9 +174,9 @@ Public Class PriStyleMan
         If SNM = "" Then Exit Sub
 
         Dim UPR As Boolean = True
-        ' LCase gives ".wss". Windows file names ignore case, so this is the same file the ".WSS"
-        ' paths used for delete and the existence check refer to.
-        Dim FNM As String = My.Application.Info.DirectoryPath & "\Data\" & SNM & "." & LCase("WSS")
+        ' The same ".WSS" as the style search, the delete and the existence check use: file names
+        ' keep their case where the system does not ignore it.
+        Dim FNM As String = My.Application.Info.DirectoryPath & "\Data\" & SNM & ".WSS"
 
         If IO.File.Exists(FNM) Then
             ' The save is refused when the file exists and is marked read-only. The attribute test

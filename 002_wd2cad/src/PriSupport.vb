@@ -3,7 +3,7 @@ Imports Teigha.DatabaseServices
 
 Public Module PriSupport
     Public AppPrcLst As New List(Of Teigha.DatabaseServices.ObjectId)
-    Public StySet As Dictionary(Of String, String)
+    Public StySet As New Dictionary(Of String, String)
 
     ' Link Data Management ...
     Public Function LinkDataEval(UseDat As Array) As LinkDataType
@@ -153,7 +153,7 @@ Public Module PriSupport
                             Dim LnkDat As LinkDataType = LinkDataEval(UseVal)
                             If IO.File.Exists(LnkDat.FilAct) Then
                                 Try
-                                    Dim InpDte As DateTime = IO.File.GetLastWriteTime(UseVal(2))
+                                    Dim InpDte As DateTime = IO.File.GetLastWriteTime(LnkDat.FilAct)
                                     ' OrgDat is a string, converted by DateDiff using the current
                                     ' culture. A date saved under another day/month order can fail
                                     ' here and is reported below.

@@ -40,7 +40,7 @@ Public Module SecLayerReport
                 Dim LclRow As DataRow = LclTbl.Rows.Add()
                 LclRow(0) = LyrTbl.IsUsed
                 LclRow(1) = LyrTbl.Name
-                LclRow(2) = LyrTbl.IsOff
+                LclRow(2) = Not LyrTbl.IsOff
                 LclRow(3) = LyrTbl.IsFrozen
                 LclRow(4) = LyrTbl.IsLocked
                 LclRow(5) = LyrTbl.Color.ToString
@@ -64,7 +64,7 @@ Public Module SecLayerReport
                 LclWrd.AddTable(LclTbl)
             Else
                 EchoString(ActEdt, LclWrd.LastError, True)
-                MsgBox("Excel Does Not Appear Ready", MsgBoxStyle.Exclamation, "XL2CAD Error")
+                MsgBox("Word Does Not Appear Ready", MsgBoxStyle.Exclamation, "WD2CAD Error")
             End If
         End Using
 

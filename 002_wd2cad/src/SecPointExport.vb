@@ -56,7 +56,7 @@ Friend Module SecPointExport
                     LclWrd.AddTable(LclTbl)
                 Else
                     EchoString(ActEdt, LclWrd.LastError, True)
-                    MsgBox("Excel Does Not Appear Ready", MsgBoxStyle.Exclamation, "XL2CAD Error")
+                    MsgBox("Word Does Not Appear Ready", MsgBoxStyle.Exclamation, "WD2CAD Error")
                 End If
             End Using
         End If

@@ -92,19 +92,19 @@ Public Class WordComDriver
 
         _WrdApp.ScreenUpdating = False
         If RotAng = 0 Then
-            Dim DtaPic = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, FilNam, Not FilNam, DtaRng)
+            Dim DtaPic = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, False, True, DtaRng)
             With DtaPic
                 ' The alternative text records the drawing's path.
-                .AlternativeText = Prefix(ActEdt()) & "\" & FullName(ActEdt)
+                .AlternativeText = FullName(ActEdt)
                 .Width *= HorScl
                 .Height *= VerScl
             End With
         Else
             ' A rotated picture is added as a floating shape so Rotation can be set, then made
             ' inline before scaling.
-            Dim DtaPic = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, FilNam, Not FilNam, , , , , DtaRng)
+            Dim DtaPic = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, False, True, , , , , DtaRng)
             With DtaPic
-                .AlternativeText = Prefix(ActEdt()) & "\" & FullName(ActEdt)
+                .AlternativeText = FullName(ActEdt)
                 .Rotation = RotAng
                 .ConvertToInlineShape()
                 .Width *= HorScl

@@ -55,7 +55,7 @@ Public Class AppStartup
             End If
         Next
         'LOAD MENU
-        If Not MenuLoaded Then Autodesk.AutoCAD.ApplicationServices.Application.MenuGroups.Load(DirPath & MenuName & MenuEXT)
+        If Not MenuLoaded Then Autodesk.AutoCAD.ApplicationServices.Application.AcadApplication.MenuGroups.Load(DirPath & MenuName & MenuEXT)
 
         'REPORT
         Dim IntBit = System.Runtime.InteropServices.Marshal.SizeOf(GetType(IntPtr)) * 8

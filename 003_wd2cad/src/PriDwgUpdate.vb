@@ -319,7 +319,7 @@ Public Class PriDwgUpdate
                                                 ' empty, so the File.Exists test below skips the
                                                 ' block.
                                                 Select Case AttDat(0)
-                                                    Case "ALVOVEX_WD2CAD"
+                                                    Case "DSTP_WD2CAD"
                                                         Select Case AttDat(1)
                                                             Case "1.0"
                                                                 SrcFil = AttDat(2)

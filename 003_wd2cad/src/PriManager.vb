@@ -38,7 +38,7 @@ Private Sub LinkGridFill()
     ' Group code 0 limits the selection to block references, and group code 1001 keeps only those
     ' carrying extended data registered under this application name.
     tValAry.SetValue(New TypedValue(0, "INSERT"), 0)
-    tValAry.SetValue(New TypedValue(1001, "ALVOVEX_WD2CAD"), 1)
+    tValAry.SetValue(New TypedValue(1001, "DSTP_WD2CAD"), 1)
 
     Dim SelFil As New SelectionFilter(tValAry)
 
@@ -101,7 +101,7 @@ Private Sub LnkGrd_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellE
 
             Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForRead)
 
-            If XdataGet(BlkDef, "ALVOVEX_WD2CAD", SelAry, ValAry) = True Then
+            If XdataGet(BlkDef, "DSTP_WD2CAD", SelAry, ValAry) = True Then
 
                 Dim LnkDat As LinkDataType = LinkDataEval(ValAry)
 
@@ -258,7 +258,7 @@ Private Sub OptLaunch_Click(ByVal sender As Object, ByVal e As EventArgs) Handle
 
             Dim WdsCcl As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
-            If XdataGet(BlkDef, "ALVOVEX_WD2CAD", SelAry, ValAry) = True Then
+            If XdataGet(BlkDef, "DSTP_WD2CAD", SelAry, ValAry) = True Then
                 Dim LnkDat As LinkDataType = LinkDataEval(ValAry)
                 Using WrdDrv As New WordComDriver(-1, True)
                     WrdDrv.ShowOpen(LnkDat.FilAct)

@@ -200,7 +200,7 @@ Public Sub UpdateDrawing(ByVal PrcAll As Boolean)
                         XecPrp = LinkDataEval(ArrVal)
                         If IO.File.Exists(XecPrp.FilAct) Then
                             Try         ' dependent on setting (21Jan2010)
-                                XecDat = IO.File.GetLastWriteTime(ArrVal(2))        ' get "date last modified"
+                                XecDat = IO.File.GetLastWriteTime(XecPrp.FilAct)        ' get "date last modified"
                                 ' OrgDat is parsed with the current date settings, so a record
                                 ' written under another day/month order can fail here.
                                 XecDay = DateDiff("n", XecPrp.OrgDat, XecDat)

@@ -53,7 +53,7 @@ Public Module SecLayerReport
                 DataRow = Layers_Table.Rows.Add()
                 DataRow(0) = LayerTblRec.IsUsed
                 DataRow(1) = LayerTblRec.Name
-                DataRow(2) = LayerTblRec.IsOff
+                DataRow(2) = Not LayerTblRec.IsOff
                 DataRow(3) = LayerTblRec.IsFrozen
                 DataRow(4) = LayerTblRec.IsLocked
                 DataRow(5) = LayerTblRec.Color.ToString

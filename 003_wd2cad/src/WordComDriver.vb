@@ -78,17 +78,17 @@ Public Class WordComDriver
         ' An angle of 0 inserts an inline picture. Otherwise a floating shape is used so Rotation
         ' can be set, then it is converted to inline.
         If RotAng = 0 Then
-            ImgOid = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, FilNam, Not FilNam, CurAnc)
+            ImgOid = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, False, True, CurAnc)
             With ImgOid
-                ' The alternative text records the drawing prefix and name of the active editor.
-                .AlternativeText = Prefix(ActEdt) & "\" & FullName(ActEdt)
+                ' The alternative text records the drawing's path.
+                .AlternativeText = FullName(ActEdt)
                 .Width *= HorScl
                 .Height *= VerScl
             End With
         Else
-            ImgOid = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, FilNam, Not FilNam, , , , , CurAnc)
+            ImgOid = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, False, True, , , , , CurAnc)
             With ImgOid
-                .AlternativeText = Prefix(ActEdt) & "\" & FullName(ActEdt)
+                .AlternativeText = FullName(ActEdt)
                 .Rotation = RotAng
                 .ConvertToInlineShape 'Fix the height as well
                 ' Scaling is applied after the conversion so it acts on the inline size.

@@ -9,9 +9,9 @@ Public Module PriSupport
     Public AppPrcLst As New List(Of ObjectId)
     ''' <summary>
     ''' Replaced only when a link's style file is found; otherwise the last loaded settings carry
-    ''' over to the next link.
+    ''' over to the next link. It starts empty, so a link met before any style imports nothing.
     ''' </summary>
-    Public StySet As Dictionary(Of String, String)
+    Public StySet As New Dictionary(Of String, String)
 
     ''' <summary>
     ''' Xdata layout: index 0 is the application name and 1 the format version. Version 1 keeps link
@@ -130,7 +130,7 @@ Public Module PriSupport
                             LinDat = LinkDataEval(NxtDat)
                             If (IO.File.Exists(LinDat.FilAct)) Then
                                 Try
-                                    ModTim = IO.File.GetLastWriteTime(NxtDat(2))
+                                    ModTim = IO.File.GetLastWriteTime(LinDat.FilAct)
                                     ' The stored date string is parsed with the current culture,
                                     ' so a date written under the other day/month order throws or
                                     ' misreads. Example: stored 10:00, modified 10:05, DelTim 3

@@ -3,13 +3,17 @@
 ' takes the typed lines and runs them as dialog words on the topmost open dialog:
 '   DIALOG                     prints its caption and its controls
 '   SET <control> <value>      text of a TextBox or ComboBox (which selects the matching item),
-'                              CheckBox/RadioButton 1 or 0, NumericUpDown value
+'                              CheckBox/RadioButton 1 or 0, NumericUpDown value, a folder tree
+'                              (Mono's folder dialog) the folder's path
 '   CLICK <control>            a button, check box, radio button or tool strip item, by name or text
 '                              (a message box's buttons by their text: OK, Yes, No, Cancel)
 '   PICK <control> <index|text> selects a row or item of a DataGridView, ListView, ListBox,
 '                              ComboBox or TreeView
 '   ESC                        the Esc key: the form's CancelButton, else closes it as Cancel
 '   SHOT <file.png>            a picture of the dialog
+' SET and CLICK give the control the focus first, so the control left is validated (its Validating runs).
+' Mono's file and folder dialogs leave their controls unnamed: they take the names of the dialog's
+' fields (fileNameComboBox, openSaveButton, folderBrowserTreeView, okButton ...).
 ' Host words (WORD ..., SAVE, a system variable) work there too. When the input ends, open dialogs
 ' are closed as Cancel so that the host can end.
 Imports System.Reflection
@@ -46,6 +50,7 @@ Namespace CadHost
                 Announced.Add(f)
                 ' Mono's finalizer of a closed dialog lays out its owner, which fails once the host is ending.
                 GC.SuppressFinalize(f)
+                NameFromOwner(f)
                 Host.Write(vbLf & "Dialog: " & f.Text)
             End If
             Dim line As String = Nothing
@@ -64,6 +69,19 @@ Namespace CadHost
                 spare.Dispose()
                 Busy.Remove(f)
             End Try
+        End Sub
+
+        ''' <summary>Names a common dialog's unnamed controls after the fields of the dialog that holds them.</summary>
+        Private Sub NameFromOwner(f As Form)
+            Dim owner = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
+            Dim t = owner?.GetType()
+            Do While t IsNot Nothing
+                For Each fld In t.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+                    Dim c = TryCast(fld.GetValue(owner), Control)
+                    If c IsNot Nothing AndAlso c.Name = "" Then c.Name = fld.Name
+                Next
+                t = t.BaseType
+            Loop
         End Sub
 
         Private Sub CloseAsCancel(f As Form)
@@ -96,6 +114,8 @@ Namespace CadHost
                     Dim c As Object = Find(f, word(1))
                     If c Is Nothing Then Host.Write(vbLf & "No control " & word(1)) : Return
                     If Not IsEnabled(c) Then Host.Write(vbLf & word(1) & " is disabled") : Return
+                    ' Typing into a control or clicking it gives it the focus: the control left is validated, as on Windows.
+                    If TypeOf c Is Control AndAlso word(0).ToUpperInvariant() <> "PICK" Then DirectCast(c, Control).Focus()
                     Select Case word(0).ToUpperInvariant()
                         Case "SET" : SetValue(c, arg)
                         Case "CLICK" : Click(c)
@@ -156,6 +176,8 @@ Namespace CadHost
                 Else
                     cb.Text = value
                 End If
+            ElseIf c.GetType().Name = "FolderBrowserTreeView" Then
+                DirectCast(c.GetType().GetField("parentDialog", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(c), FolderBrowserDialog).SelectedPath = value
             ElseIf TypeOf c Is Control Then
                 DirectCast(c, Control).Text = value
             Else

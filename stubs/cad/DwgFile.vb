@@ -164,7 +164,9 @@ Namespace Teigha.DatabaseServices
             For Each p In pending
                 p.Key.Restore(p.Value)
             Next
-            For Each p In pending
+            ' Entities are attached after the defaults, so that one with no owner finds model space.
+            For Each p In pending.OrderBy(Function(q) TypeOf q.Key Is Entity)
+                If TypeOf p.Key Is Entity AndAlso db.BlockTable.Find(BlockTableRecord.ModelSpace) Is Nothing Then db.AddDefaults()
                 p.Key.Attach(p.Value.Get("owner"), p.Value.Get("key"))
             Next
             db.AddDefaults()

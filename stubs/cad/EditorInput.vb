@@ -207,7 +207,7 @@ Namespace Bricscad.EditorInput
                                 If(options.UseDefaultValue, CType(options.DefaultValue, Double?), Nothing), options.AllowNone)
         End Function
 
-        ''' <summary>A distance typed as a number, or as a point measured from the base point.</summary>
+        ''' <summary>A distance typed as a number, as a point measured from the base point, or as two points.</summary>
         Friend Shared Function ReadDistance(message As String, useBase As Boolean, basePoint As Point3d, allowZero As Boolean, allowNegative As Boolean,
                                             defaultValue As Double?, allowNone As Boolean) As PromptDoubleResult
             Do
@@ -222,6 +222,12 @@ Namespace Bricscad.EditorInput
                 ElseIf Double.TryParse(text, Globalization.NumberStyles.Float, Inv, value) Then
                 ElseIf useBase AndAlso TryParsePoint(text, p) Then
                     value = basePoint.DistanceTo(p)
+                ElseIf TryParsePoint(text, p) Then
+                    ' The first of two points picked: the distance runs to the second.
+                    Dim second = CadHost.Host.Prompt("Specify second point:"), q As Point3d
+                    If second Is Nothing OrElse IsEscape(second) Then Return New PromptDoubleResult(PromptStatus.Cancel)
+                    If Not TryParsePoint(second, q) Then CadHost.Host.Write(vbLf & "Requires numeric distance or two points.") : Continue Do
+                    value = p.DistanceTo(q)
                 Else
                     CadHost.Host.Write(vbLf & "Requires numeric distance or two points.")
                     Continue Do

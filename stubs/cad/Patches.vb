@@ -1,7 +1,11 @@
 ' Stand-in for what the Windows host program gets from Windows and Mono does not give (a plain
 ' replacement, applied with Lib.Harmony when the host starts; nothing in the parts changes for it):
 ' - registry value names are found whatever their case, as on Windows;
-' - a RichTextBox's RTF starts its colour table with the automatic colour (";"), as RichEdit does.
+' - a RichTextBox's RTF starts its colour table with the automatic colour (";"), as RichEdit does;
+' - Select(start, length) selects that stretch whatever was selected before (Mono's can come out empty
+'   after an earlier selection, e.g. a last line after the line before it);
+' - Process.Start of a document (a "\" path too) or an address opens it with its program (xdg-open, which
+'   honours BROWSER), as Windows' shell does: Mono 6 no longer falls back to xdg-open itself.
 Imports HarmonyLib
 
 Namespace CadHost
@@ -14,6 +18,8 @@ Namespace CadHost
             For Each name In {"SelectedRtf", "Rtf"}
                 h.Patch(GetType(RichTextBox).GetProperty(name).GetGetMethod(), postfix:=New HarmonyMethod(GetType(Patches), NameOf(AutomaticColour)))
             Next
+            h.Patch(GetType(TextBoxBase).GetMethod("Select", {GetType(Integer), GetType(Integer)}), New HarmonyMethod(GetType(Patches), NameOf(SelectFromNothing)))
+            h.Patch(GetType(Process).GetMethod("StartWithShellExecuteEx", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), finalizer:=New HarmonyMethod(GetType(Patches), NameOf(OpenWithItsProgram)))
         End Sub
 
         ''' <summary>Looks a value up by the name it was stored under, ignoring case.</summary>
@@ -22,6 +28,19 @@ Namespace CadHost
             Dim stored = __instance.GetValueNames().FirstOrDefault(Function(n) String.Equals(n, asked, StringComparison.OrdinalIgnoreCase))
             If stored IsNot Nothing Then __0 = stored
         End Sub
+
+        ''' <summary>Drops the old selection first, which Mono's Select otherwise lets shorten the new one.</summary>
+        Private Sub SelectFromNothing(__instance As TextBoxBase)
+            __instance.SelectionLength = 0
+        End Sub
+
+        ''' <summary>When shell execute could not run the file, hands an existing one or an address to xdg-open.</summary>
+        Private Function OpenWithItsProgram(__exception As Exception, __0 As ProcessStartInfo) As Exception
+            Dim target = If(__0.FileName.Contains("://"), __0.FileName, __0.FileName.Replace("\"c, "/"c))
+            If __exception Is Nothing OrElse Not (target.Contains("://") OrElse IO.File.Exists(target)) Then Return __exception
+            Process.Start(New ProcessStartInfo("xdg-open", """" & target & """") With {.UseShellExecute = False})
+            Return Nothing
+        End Function
 
         ''' <summary>Puts the automatic colour first in the colour table and renumbers the \cf codes.</summary>
         Private Sub AutomaticColour(ByRef __result As String)
