@@ -122,7 +122,7 @@ Public Class PriDwgUpdate
                     If Not NxtWrd = "" Then
 
                         ' Add Path to Bare File Names
-                        If InStr(NxtWrd, "\") = 0 Then NxtWrd = IO.Path.GetDirectoryName(LstDlg.FileName) & "\" & NxtWrd
+                        If InStr(NxtWrd, IO.Path.DirectorySeparatorChar) = 0 Then NxtWrd = IO.Path.GetDirectoryName(LstDlg.FileName) & "\" & NxtWrd
 
                         ' Add Source File
                         If Not SrcLst.Items.Contains(NxtWrd) Then SrcLst.Items.Add(NxtWrd)
@@ -329,6 +329,8 @@ Public Class PriDwgUpdate
                                                                 SavDat = AttDat(4)
                                                         End Select
                                                 End Select
+                                                ' A relative path is seen from the drawing that holds it.
+                                                If IsRelativeName(SrcFil) Then SrcFil = GetRelativeRev(FndDrw, SrcFil)
 
                                                 ' Check Data
                                                 If IO.File.Exists(SrcFil) Then

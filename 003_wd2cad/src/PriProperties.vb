@@ -57,7 +57,6 @@ Public Class PriProperties
             Close()
         Else
             MsgBox("Designated File Does Not Exist! ", MsgBoxStyle.Exclamation, "WD2CAD Error")
-            AppPrcLst.Clear()
         End If
     End Sub
 

@@ -57,7 +57,6 @@ Public Class PriStyleMan
       Dim LstOvr As New List(Of String)
       Using Trx As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction
          LstOvr.AddRange(SupExtDatabase.StyleList(SupExtDatabase.ActDbs(), False).ToArray)
-         LstOvr.AddRange(SupExtDatabase.StyleList(SupExtDatabase.ActDbs(), False).ToArray)
          LstOvr.Sort()
          ' Added after the sort, so the blank entry is always last in the list.
          LstOvr.Add("")
@@ -142,7 +141,7 @@ Public Class PriStyleMan
       If StyNam <> "" Then
          Dim SavSty As Boolean = True
          Dim StyPth As String = My.Application.Info.DirectoryPath & _
-         "\Data\" & StyNam & "." & LCase("WSS")
+         "\Data\" & StyNam & ".WSS"
          If System.IO.File.Exists(StyPth) = True Then
             ' An existing read-only file blocks the save. A writable one is overwritten.
             If (GetAttr(StyPth) And vbReadOnly) <> 0 Then

@@ -5,7 +5,9 @@
 ' - Select(start, length) selects that stretch whatever was selected before (Mono's can come out empty
 '   after an earlier selection, e.g. a last line after the line before it);
 ' - Process.Start of a document (a "\" path too) or an address opens it with its program (xdg-open, which
-'   honours BROWSER), as Windows' shell does: Mono 6 no longer falls back to xdg-open itself.
+'   honours BROWSER), as Windows' shell does: Mono 6 no longer falls back to xdg-open itself;
+' - an item added to a sorted ListBox leaves its selection be, with no SelectedIndexChanged, as Windows'
+'   list box does (Mono clears the selection and selects again, raising the event twice).
 Imports HarmonyLib
 
 Namespace CadHost
@@ -19,6 +21,8 @@ Namespace CadHost
                 h.Patch(GetType(RichTextBox).GetProperty(name).GetGetMethod(), postfix:=New HarmonyMethod(GetType(Patches), NameOf(AutomaticColour)))
             Next
             h.Patch(GetType(TextBoxBase).GetMethod("Select", {GetType(Integer), GetType(Integer)}), New HarmonyMethod(GetType(Patches), NameOf(SelectFromNothing)))
+            h.Patch(GetType(ListBox.ObjectCollection).GetMethod("Add", {GetType(Object)}), New HarmonyMethod(GetType(Patches), NameOf(ListAddStarts)), finalizer:=New HarmonyMethod(GetType(Patches), NameOf(ListAddEnds)))
+            h.Patch(GetType(ListBox).GetMethod("OnSelectedIndexChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), New HarmonyMethod(GetType(Patches), NameOf(NotWhileAdding)))
             h.Patch(GetType(Process).GetMethod("StartWithShellExecuteEx", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), finalizer:=New HarmonyMethod(GetType(Patches), NameOf(OpenWithItsProgram)))
         End Sub
 
@@ -33,6 +37,20 @@ Namespace CadHost
         Private Sub SelectFromNothing(__instance As TextBoxBase)
             __instance.SelectionLength = 0
         End Sub
+
+        ''' <summary>How many ListBox Items.Add calls are under way.</summary>
+        Private ListAdds As Integer
+        Private Sub ListAddStarts()
+            ListAdds += 1
+        End Sub
+        Private Function ListAddEnds(__exception As Exception) As Exception
+            ListAdds -= 1
+            Return __exception
+        End Function
+        ''' <summary>Raises a ListBox's SelectedIndexChanged only outside Items.Add.</summary>
+        Private Function NotWhileAdding() As Boolean
+            Return ListAdds = 0
+        End Function
 
         ''' <summary>When shell execute could not run the file, hands an existing one or an address to xdg-open.</summary>
         Private Function OpenWithItsProgram(__exception As Exception, __0 As ProcessStartInfo) As Exception
