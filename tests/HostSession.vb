@@ -38,6 +38,8 @@ Public Class HostSession
         psi.EnvironmentVariables("HOME") = Folder
         psi.EnvironmentVariables("TMPDIR") = Path.Combine(Folder, "tmp")
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        ' A page the plug-in opens goes to the browser BROWSER names; none here unless a test sets one.
+        If Environment.GetEnvironmentVariable("BROWSER") Is Nothing Then psi.EnvironmentVariables("BROWSER") = "true"
         psi.Arguments = String.Join(" ", {Path.Combine(Root, "stubs", "cad", host, "bin", host & ".exe"), pluginPath, drawing}.
                                     Where(Function(a) a IsNot Nothing).Select(Function(a) """" & a & """"))
         Using p = Process.Start(psi)

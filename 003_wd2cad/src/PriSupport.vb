@@ -16,7 +16,7 @@ Public AppPrcLst As New List(Of ObjectId)
 ''' Replaced only when a link's style file is found; otherwise the settings from the previous link
 ''' stay in force.
 ''' </summary>
-Public StySet As Dictionary(Of String, String)
+Public StySet As New Dictionary(Of String, String)
 
 ''' <summary>
 ''' Index 0 must hold the app tag and index 1 the version; any other tag or version returns an

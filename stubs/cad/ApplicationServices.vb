@@ -66,13 +66,7 @@ Namespace Bricscad.ApplicationServices
                 Return CadHost.HostApplication.Running.Preferences
             End Get
         End Property
-#If ACAD Then
-        Public Shared ReadOnly Property MenuGroups As Object
-            Get
-                Return CadHost.MenuGroups.Loaded
-            End Get
-        End Property
-#ElseIf ICAD Then
+#If ICAD Then
         ''' <summary>Loads a menu file's group and puts its menus on the menu bar; False, with a message, when the file cannot be read.</summary>
         Public Shared Function LoadPartialMenu(menuFileName As String) As Boolean
             Dim group As CadHost.MenuGroup
