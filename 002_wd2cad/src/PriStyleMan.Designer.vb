@@ -111,7 +111,7 @@ Partial Class PriStyleMan
         '
         'StyFrm
         '
-        Me.StyFrm.AutoSize = False
+        Me.StyFrm.AutoSize = True
         Me.StyFrm.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.StyFrm.BackColor = System.Drawing.SystemColors.Control
         Me.StyFrm.Controls.Add(Me.StyLyo)
@@ -236,7 +236,7 @@ Partial Class PriStyleMan
         '
         'ColFrm
         '
-        Me.ColFrm.AutoSize = False
+        Me.ColFrm.AutoSize = True
         Me.ColFrm.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.ColFrm.BackColor = System.Drawing.SystemColors.Control
         Me.ColFrm.Controls.Add(Me.ColLyo)
@@ -400,7 +400,7 @@ Partial Class PriStyleMan
         '
         'PrmFrm
         '
-        Me.PrmFrm.AutoSize = False
+        Me.PrmFrm.AutoSize = True
         Me.PrmFrm.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.PrmFrm.BackColor = System.Drawing.SystemColors.Control
         Me.PrmFrm.Controls.Add(Me.PrmLyo)
@@ -806,7 +806,7 @@ Partial Class PriStyleMan
         '
         'OvrFrm
         '
-        Me.OvrFrm.AutoSize = False
+        Me.OvrFrm.AutoSize = True
         Me.OvrFrm.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.OvrFrm.BackColor = System.Drawing.SystemColors.Control
         Me.OvrFrm.Controls.Add(Me.OvrLyo)

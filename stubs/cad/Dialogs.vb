@@ -104,6 +104,9 @@ Namespace CadHost
                 Case "ESC", ChrW(27)
                     If f.CancelButton IsNot Nothing Then f.CancelButton.PerformClick() Else CloseAsCancel(f)
                 Case "SHOT"
+                    ' The dialog is painted before the screen is copied.
+                    f.Refresh()
+                    System.Windows.Forms.Application.DoEvents()
                     Dim area = f.RectangleToScreen(f.ClientRectangle)
                     Using bmp As New Bitmap(area.Width, area.Height), g = Graphics.FromImage(bmp)
                         g.CopyFromScreen(area.Location, Point.Empty, area.Size)

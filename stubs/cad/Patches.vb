@@ -7,7 +7,9 @@
 ' - Process.Start of a document (a "\" path too) or an address opens it with its program (xdg-open, which
 '   honours BROWSER), as Windows' shell does: Mono 6 no longer falls back to xdg-open itself;
 ' - an item added to a sorted ListBox leaves its selection be, with no SelectedIndexChanged, as Windows'
-'   list box does (Mono clears the selection and selects again, raising the event twice).
+'   list box does (Mono clears the selection and selects again, raising the event twice);
+' - a group box that sizes itself takes a child that fills it at that child's preferred size, as
+'   Windows does (Mono takes the child's bounds and grows a line of text at every layout).
 Imports HarmonyLib
 
 Namespace CadHost
@@ -24,7 +26,17 @@ Namespace CadHost
             h.Patch(GetType(ListBox.ObjectCollection).GetMethod("Add", {GetType(Object)}), New HarmonyMethod(GetType(Patches), NameOf(ListAddStarts)), finalizer:=New HarmonyMethod(GetType(Patches), NameOf(ListAddEnds)))
             h.Patch(GetType(ListBox).GetMethod("OnSelectedIndexChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), New HarmonyMethod(GetType(Patches), NameOf(NotWhileAdding)))
             h.Patch(GetType(Process).GetMethod("StartWithShellExecuteEx", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), finalizer:=New HarmonyMethod(GetType(Patches), NameOf(OpenWithItsProgram)))
+            h.Patch(GetType(GroupBox).GetMethod("GetPreferredSizeCore", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), New HarmonyMethod(GetType(Patches), NameOf(GroupBoxFitsItsContent)))
         End Sub
+
+        ''' <summary>A group box's preferred size from the preferred size of the child that fills it.</summary>
+        Private Function GroupBoxFitsItsContent(__instance As GroupBox, ByRef __result As Size) As Boolean
+            Dim fill = __instance.Controls.Cast(Of Control)().FirstOrDefault(Function(c) c.Dock = DockStyle.Fill)
+            If fill Is Nothing Then Return True
+            Dim pref = fill.GetPreferredSize(Size.Empty)
+            __result = New Size(pref.Width + __instance.Padding.Horizontal, pref.Height + __instance.Padding.Vertical + __instance.Font.Height)
+            Return False
+        End Function
 
         ''' <summary>Looks a value up by the name it was stored under, ignoring case.</summary>
         Private Sub ValueNameAnyCase(__instance As Microsoft.Win32.RegistryKey, ByRef __0 As String)
