@@ -1,7 +1,7 @@
 Imports IntelliCAD.ApplicationServices.Core
 Imports System.IO
 
-Public Module AppSupport
+Partial Public Module AppSupport
     Public Const AppKey As String = "WD2CAD"
     Public Const AppIni As String = "WD"
     Public Const AppSet As String = "AppGenSet"
@@ -148,23 +148,4 @@ Public Module AppSupport
         Return SvdGud
     End Function
 #End Region
-    Public Function VersionNum(Optional CurEdt As Object = Nothing) As Single
-        Dim rtnVal As Single = 0.0
-        rtnVal = Val(Application.GetSystemVariable("ICADVER"))     '18.1.6.0
-        Return CSng(rtnVal.ToString("0.0"))
-    End Function
-    Public Function VersionMax() As Single
-        Return 10.99
-    End Function
-    Public Function VersionSupported() As Boolean
-        Dim CurVer As Single = VersionNum()
-        Dim MaxVer As Single = VersionMax()
-        ' Any version above 10.99 shows a message and returns False.
-        If CurVer <= MaxVer Then
-            Return True
-        Else
-            MsgBox("Unsupported CAD Version", vbCritical, My.Application.Info.ProductName)
-            Return False
-        End If
-    End Function
 End Module
