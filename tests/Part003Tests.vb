@@ -201,14 +201,14 @@ Public Class Part003Tests
     <Fact>
     Public Sub VerticesLayersAndTableGoToTheRunningWord()
         Dim ses As New HostSession(), doc = Document(ses)
-        Dim out = Acad(ses, Drawing(ses, Exported), "WORD OPEN " & doc, "WD2CADTPE", "94", "WORD TYPE", "WORD QUIT",
-                       "WORD OPEN " & doc, "WD2CADTRP", "WORD TYPE", "WORD QUIT", "WORD OPEN " & doc, "WD2CADTTE", "97", "WORD TYPE", "QUIT")
-        Dim words = Typed(out)
+        Dim out = Acad(ses, Drawing(ses, Exported), "WORD OPEN " & doc, "WD2CADTPE", "94", "WD2CADTRP", "WD2CADTTE", "97", "WORD TYPE", "QUIT")
+        Dim words = Typed(out).Single()
+        ' Each export lands in the same document, the next one after the table the last one left the cursor in.
         Assert.StartsWith("Vertex" & vbTab & "XCoord" & vbTab & "YCoord" & vbTab & "ZCoord" & vbTab & "ObjectId" & vbLf & "1" & vbTab & "0" & vbTab & "0" & vbTab & "0" & vbTab & "148" & vbLf &
-                          "2" & vbTab & "10" & vbTab & "0" & vbTab & "0" & vbTab & "148" & vbLf, words(0))
-        Assert.Contains(vbLf & "True" & vbTab & "0" & vbTab & "True" & vbTab, words(1))
-        Assert.Contains(vbLf & "True" & vbTab & "Walls" & vbTab & "False" & vbTab & "False" & vbTab & "False" & vbTab & "1" & vbTab & "DASHED" & vbTab, words(1))
-        Assert.StartsWith("a" & vbTab & "b" & vbLf & "c" & vbTab & "d" & vbLf, words(2))
+                          "2" & vbTab & "10" & vbTab & "0" & vbTab & "0" & vbTab & "148" & vbLf & vbLf & "Status" & vbTab & "Name" & vbTab, words)
+        Assert.Contains(vbLf & "True" & vbTab & "0" & vbTab & "True" & vbTab, words)
+        Assert.Contains(vbLf & "True" & vbTab & "Walls" & vbTab & "False" & vbTab & "False" & vbTab & "False" & vbTab & "1" & vbTab & "DASHED" & vbTab & "Default" & vbTab & "0" & vbTab & "Normal" & vbTab & "True" & vbTab & "False" & vbTab & "Outer walls" & vbLf & vbLf &
+                        "a" & vbTab & "b" & vbLf & "c" & vbTab & "d" & vbLf & "Title" & vbLf, words)
     End Sub
 
     <Fact>

@@ -41,12 +41,21 @@ Namespace OfficeStandIn.Word
         End Property
 
         ''' <summary>Puts an empty table with equal columns across a 468 pt page in place of Range, in a paragraph
-        ''' of its own, and moves the selection into its first cell, as Word does.</summary>
+        ''' of its own, and moves the selection into its first cell, as Word does. Word would nest a table in the
+        ''' cell that holds Range; the stand-in holds no table inside a table, so it puts the new one after the table
+        ''' that holds Range, an empty paragraph between them (as after a user's earlier export into the same Word).</summary>
         Public Function Add(Range As Object, NumRows As Integer, NumColumns As Integer, Optional DefaultTableBehavior As Object = 1, Optional AutoFitBehavior As Object = 0) As Table
-            Dim s As Integer = Range.Start, e As Integer = Range.[End]
-            If Doc.RowAt(s) IsNot Nothing Then Throw New NotSupportedException("stand-in: no table inside a table")
+            Dim s As Integer = Range.Start, e As Integer = Range.[End], lead = ""
+            Dim holder = Doc.RowAt(s)
+            If holder IsNot Nothing Then
+                Dim tableEnd = holder.Item1.RowLines().Last().End
+                s = Math.Min(tableEnd + 1, Doc.Box.TextLength)
+                e = s
+                lead = If(tableEnd = Doc.Box.TextLength, vbLf, "") & vbLf
+            ElseIf s > 0 AndAlso Doc.Box.Text(s - 1) <> ControlChars.Lf Then
+                lead = vbLf
+            End If
             If e > s Then Doc.Replace(s, e - s, "")
-            Dim lead = If(s > 0 AndAlso Doc.Box.Text(s - 1) <> ControlChars.Lf, vbLf, "")
             Doc.Replace(s, 0, lead & String.Join(vbLf, Enumerable.Repeat(New String(ControlChars.Tab, NumColumns - 1), NumRows)) & vbLf)
             Dim t As New Table(Doc, s + lead.Length)
             For r = 1 To NumRows
