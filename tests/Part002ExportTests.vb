@@ -49,24 +49,15 @@ Public Class Part002ExportTests
         "LINE|handle=94|layer=Walls|start=0,0,0|end=10,0,0"}
 
     <Fact>
-    Public Sub TaeFreetextPutsTheTextGridInANewWord()
-        Dim ses As New HostSession()
-        Dim dwg = Drawing(ses, "TEXT|handle=A1|position=10,0,0|height=2|text=4", "TEXT|handle=A2|position=0,5,0|height=2|text=Part",
-                          "MTEXT|handle=A3|location=10,7,0|height=2|contents=Qty", "TEXT|handle=A4|position=0,0,0|height=2|text=Bolt",
-                          "LINE|handle=A5|start=0,0,0|end=9,9,0")
-        Dim out = Icad(ses, dwg, "WD2CADTAE", "", "ALL", "WORD TYPE", "QUIT")
-        Assert.Contains("[Linework/Freetext] <Freetext>:", out)
-        Assert.Equal(Rows("Part|Qty", "Bolt|4"), Typed(out))
-    End Sub
-
-    <Fact>
-    Public Sub FreeTextRowsRunTopDownAndColumnsLeftToRightWhateverTheirOrderOrSlightOffsets()
+    Public Sub TaeFreetextPutsTheTextGridInANewWordRowsTopDownAndColumnsLeftToRight()
         Dim ses As New HostSession()
         Dim dwg = Drawing(ses, "TEXT|handle=A1|position=21,0,0|height=2|text=C3", "MTEXT|handle=A2|location=10,12.3,0|height=2|contents=Qty",
                           "TEXT|handle=A3|position=0,10,0|height=2|text=Name", "TEXT|handle=A4|position=20,10.4,0|height=2|text=Price",
                           "TEXT|handle=A5|position=0,5,0|height=2|text=Bolt", "TEXT|handle=A6|position=19,5,0|height=2|text=1.50",
-                          "TEXT|handle=A7|position=1,-0.2,0|height=2|text=Nut", "TEXT|handle=A8|position=11,0,0|height=2|text=8")
-        Dim out = Icad(ses, dwg, "WD2CADTAE", "Freetext", "ALL", "WORD TYPE", "QUIT")
+                          "TEXT|handle=A7|position=1,-0.2,0|height=2|text=Nut", "TEXT|handle=A8|position=11,0,0|height=2|text=8",
+                          "LINE|handle=A9|start=0,0,0|end=9,9,0")
+        Dim out = Icad(ses, dwg, "WD2CADTAE", "", "ALL", "WORD TYPE", "QUIT")
+        Assert.Contains("[Linework/Freetext] <Freetext>:", out)
         Assert.Equal(Rows("Name|Qty|Price", "Bolt||1.50", "Nut|8|C3"), Typed(out))
     End Sub
 
@@ -84,20 +75,12 @@ Public Class Part002ExportTests
     End Sub
 
     <Fact>
-    Public Sub TbeInsertsOfOneBlockBecomeAWordTableOfTheirAttributes()
+    Public Sub TbeInsertsOfOneBlockBecomeAWordTableOfTheirAttributesTopToBottomThenLeftToRight()
         Dim ses As New HostSession()
-        Dim dwg = Drawing(ses, Attributed.Concat(Insert(30, "TAG", "0,0,0", "tag=DESC|text=low", "tag=NUM|text=2")).
-                                         Concat(Insert(40, "TAG", "0,9,0", "tag=NUM|text=1", "tag=DESC|text=high")).ToArray())
-        Dim out = Icad(ses, dwg, "WD2CADTBE", "ALL", "WORD TYPE", "QUIT")
-        Assert.Equal(Rows("NUM|DESC", "1|high", "2|low"), Typed(out))
-    End Sub
-
-    <Fact>
-    Public Sub AttributeRowsRunTopToBottomThenLeftToRightWithExactHeights()
-        Dim ses As New HostSession()
-        Dim ins = {"5,0", "0,10", "3,5", "1,5", "9,10.001"}.SelectMany(Function(p, i) Insert(30 + 3 * i, "TAG", p & ",0", "tag=NUM|text=" & p, "tag=DESC|text=d"))
+        ' Every insert holds DESC before NUM: the columns take the block's order of tags.
+        Dim ins = {"5,0", "0,10", "3,5", "1,5", "9,10.001"}.SelectMany(Function(p, i) Insert(30 + 3 * i, "TAG", p & ",0", "tag=DESC|text=d" & i, "tag=NUM|text=" & p))
         Dim out = Icad(ses, Drawing(ses, Attributed.Concat(ins).ToArray()), "WD2CADTBE", "ALL", "WORD TYPE", "QUIT")
-        Assert.Equal(Rows("NUM|DESC", "9,10.001|d", "0,10|d", "1,5|d", "3,5|d", "5,0|d"), Typed(out))
+        Assert.Equal(Rows("NUM|DESC", "9,10.001|d4", "0,10|d1", "1,5|d3", "3,5|d2", "5,0|d0"), Typed(out))
     End Sub
 
     <Fact>
@@ -149,19 +132,12 @@ Public Class Part002ExportTests
     End Sub
 
     <Fact>
-    Public Sub TrpEveryLayerGoesToWordSortedByName()
+    Public Sub TrpEveryLayerGoesToWordSortedByNameWithItsStateColourLinetypeWeightTransparencyAndPlotting()
         Dim ses As New HostSession()
         Dim out = Icad(ses, Drawing(ses, Layered), "WORD OPEN " & Document(ses), "WD2CADTRP", "WORD TYPE", "QUIT")
         Dim lines = Typed(out).Split({vbLf}, StringSplitOptions.None)
         Assert.Equal(Rows("Status|Name|On|Freeze|Lock|Color|Linetype|Lineweight|Transparency|PlotStyle|Plot|NewVP|Description"), lines(0))
         Assert.Equal({"0", "axis", "Doors", "Walls"}, lines.Skip(1).Take(4).Select(Function(l) l.Split(ControlChars.Tab)(1)))
-    End Sub
-
-    <Fact>
-    Public Sub ALayersRowShowsItsStateColourLinetypeWeightTransparencyAndPlotting()
-        Dim ses As New HostSession()
-        Dim out = Icad(ses, Drawing(ses, Layered), "WORD OPEN " & Document(ses), "WD2CADTRP", "WORD TYPE", "QUIT")
-        Dim lines = Typed(out).Split({vbLf}, StringSplitOptions.None)
         Assert.Contains(Rows("True|Walls|True|False|False|1|DASHED|0.35 mm|50|Thick|False|True|Outer walls"), lines)
         Assert.Contains(Rows("False|Doors|False|True|True|3|Continuous|Default|0|Normal|True|False|"), lines)
     End Sub

@@ -81,12 +81,15 @@ Public Class Part002SetupTests
     End Sub
 
     <Fact>
-    Public Sub WdcuiLeavesTheLoadedMenuAsItIs()
-        Dim ses As New HostSession()
-        Dim out = ses.Run("icad", Install(ses), Nothing, "WDCUI", "QUIT")
-        Assert.Equal(1, Count(out, "Menu group WD2CAD loaded from"))
-        Assert.Contains("Style Manager... (WD2CADSM)", out)
-        Assert.DoesNotContain("already loaded", out)
+    Public Sub WdcuiReplacesAStaleRoamableMenuWithTheShippedOne()
+        Dim ses As New HostSession(), roaming = ses.PathOf("tmp/icad-roaming/WD2CAD.cuix")
+        Directory.CreateDirectory(Path.GetDirectoryName(roaming))
+        ' The stale copy comes after start-up: the drawing saved under the menu's name.
+        Dim out = ses.Run("icad", Install(ses), Nothing, "SAVE " & roaming, "WDCUI", "QUIT")
+        Dim wdcui = out.Substring(out.IndexOf("Saved " & roaming))
+        Assert.Contains("Menu group WD2CAD unloaded." & vbLf & "Menu group WD2CAD loaded from " & ses.Folder & "\WD2CAD.cuix", wdcui)
+        Assert.Contains("Style Manager... (WD2CADSM)", wdcui)
+        Assert.False(File.Exists(roaming), "the stale roamable menu is deleted")
     End Sub
 
     <Fact>

@@ -148,4 +148,15 @@ Partial Public Module AppSupport
         Return SvdGud
     End Function
 #End Region
+    Public Function VersionSupported() As Boolean
+        Dim CurVer As Single = VersionNum()
+        Dim MaxVer As Single = VersionMax()
+        ' Any version above 10.99 shows a message and returns False.
+        If CurVer <= MaxVer Then
+            Return True
+        Else
+            MsgBox("Unsupported CAD Version", vbCritical, My.Application.Info.ProductName)
+            Return False
+        End If
+    End Function
 End Module

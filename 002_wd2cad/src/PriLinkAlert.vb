@@ -4,7 +4,7 @@ Public Class PriLinkAlert
         Me.Close()
     End Sub
 
-    Private Sub PriLinkAlert_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         If ActEdt.DarkTheme Then SetDark(Me)
     End Sub
 

@@ -10,15 +10,4 @@ Partial Public Module AppSupport
     Public Function VersionMax() As Single
         Return 24.99
     End Function
-    Public Function VersionSupported() As Boolean
-        Dim CurVer As Single = VersionNum()
-        Dim MaxVer As Single = VersionMax()
-        ' Any version above 24.99 shows a message and returns False.
-        If CurVer <= MaxVer Then
-            Return True
-        Else
-            MsgBox("Unsupported CAD Version", vbCritical, My.Application.Info.ProductName)
-            Return False
-        End If
-    End Function
 End Module

@@ -61,11 +61,6 @@ Namespace Teigha.DatabaseServices
                 Return Obj?.Db
             End Get
         End Property
-        Public ReadOnly Property ObjectClass As Runtime.RXClass
-            Get
-                Return New Runtime.RXClass(Obj.GetType().Name, Obj.DxfName)
-            End Get
-        End Property
         ''' <summary>Opens the object through the top transaction of the database that owns it.</summary>
         Public Function GetObject(mode As OpenMode, Optional openErased As Boolean = False) As DBObject
             If Obj Is Nothing OrElse Obj.Db Is Nothing Then Throw New InvalidOperationException("eNullObjectId")
@@ -124,9 +119,6 @@ Namespace Teigha.DatabaseServices
         Public Sub Add(value As TypedValue)
             Items.Add(value)
         End Sub
-        Public Function AsArray() As TypedValue()
-            Return Items.ToArray()
-        End Function
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Items.GetEnumerator()
         End Function
@@ -183,8 +175,6 @@ Namespace Teigha.DatabaseServices
         End Sub
         Public Sub UpgradeOpen()
         End Sub
-        Public Sub DowngradeOpen()
-        End Sub
 
         ''' <summary>The xdata of every application, Nothing when there is none.</summary>
         Public Property XData As ResultBuffer
@@ -209,18 +199,6 @@ Namespace Teigha.DatabaseServices
                 Next
             End Set
         End Property
-        Public Function GetXDataForApplication(appName As String) As ResultBuffer
-            Dim found As New List(Of TypedValue)
-            For Each tv In Xd
-                If tv.TypeCode = 1001 Then
-                    If found.Count > 0 Then Exit For
-                    If String.Equals(CStr(tv.Value), appName, StringComparison.OrdinalIgnoreCase) Then found.Add(tv)
-                ElseIf found.Count > 0 Then
-                    found.Add(tv)
-                End If
-            Next
-            Return If(found.Count = 0, Nothing, New ResultBuffer(found.ToArray()))
-        End Function
         Private Sub RemoveXdata(appName As String)
             Dim keep As New List(Of TypedValue), skip As Boolean = False
             For Each tv In Xd
@@ -328,11 +306,6 @@ Namespace Teigha.DatabaseServices
                 ColorAci = value.ColorIndex
             End Set
         End Property
-        Public ReadOnly Property BlockId As ObjectId
-            Get
-                Return OwnerId
-            End Get
-        End Property
         Public ReadOnly Property Ecs As Matrix3d
             Get
                 Return Matrix3d.Identity
@@ -387,11 +360,6 @@ Namespace Teigha.DatabaseServices
         Public Shared ReadOnly Property Current As HostApplicationServices
             Get
                 Return Instance
-            End Get
-        End Property
-        Public Shared ReadOnly Property WorkingDatabase As Database
-            Get
-                Return CadHost.Host.ActiveDatabase
             End Get
         End Property
         ''' <summary>The product's key under HKEY_CURRENT_USER, one per host.</summary>

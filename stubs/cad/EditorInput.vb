@@ -110,14 +110,6 @@ Namespace Bricscad.EditorInput
         End Sub
     End Class
 
-    Public Class PromptStringOptions
-        Inherits PromptOptions
-        Public Property AllowSpaces As Boolean
-        Public Sub New(message As String)
-            MyBase.New(message)
-        End Sub
-    End Class
-
     Public Class PromptResult
         Public ReadOnly Property Status As PromptStatus
         Public ReadOnly Property StringResult As String
@@ -277,13 +269,6 @@ Namespace Bricscad.EditorInput
                 If k IsNot Nothing Then Return New PromptResult(PromptStatus.OK, k)
                 WriteMessage(vbLf & "Invalid option keyword.")
             Loop
-        End Function
-
-        Public Function GetString(options As PromptStringOptions) As PromptResult
-            Dim text = CadHost.Host.Prompt(options.Message)
-            If text Is Nothing OrElse IsEscape(text) Then Return New PromptResult(PromptStatus.Cancel)
-            If Not options.AllowSpaces Then text = text.Split(" "c)(0)
-            Return New PromptResult(PromptStatus.OK, text)
         End Function
 
         ''' <summary>The entity of the drawing's current space with a typed (hex) handle; Nothing when there is none.</summary>

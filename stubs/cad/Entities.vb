@@ -86,13 +86,6 @@ Namespace Teigha.DatabaseServices
                 Return "ATTRIB"
             End Get
         End Property
-        ''' <summary>Takes the definition's tag, value and look, placed through the insert's transform.</summary>
-        Public Sub SetAttributeFromBlock(attDef As AttributeDefinition, blockTransform As Matrix3d)
-            Tag = attDef.Tag : TextString = attDef.TextString : StyleName = attDef.StyleName
-            Layer = attDef.Layer : ColorIndex = attDef.ColorIndex
-            Position = blockTransform.Apply(attDef.Position)
-            Height = attDef.Height * blockTransform.ScaleX : Rotation = attDef.Rotation + blockTransform.RotationZ
-        End Sub
         Friend Overrides Sub WriteFields(r As DwgRecord)
             MyBase.WriteFields(r)
             r.Add("tag", Tag)
@@ -110,12 +103,6 @@ Namespace Teigha.DatabaseServices
         Friend Sub New(insert As BlockReference)
             Me.Insert = insert
         End Sub
-        Public Function AppendAttribute(attributeToAdd As AttributeReference) As ObjectId
-            If Insert.Db Is Nothing Then Throw New InvalidOperationException("eNoDatabase: append the insert first")
-            If attributeToAdd.Db Is Nothing Then Insert.Db.AddObject(attributeToAdd)
-            Insert.AddChild(attributeToAdd, Nothing)
-            Return attributeToAdd.ObjectId
-        End Function
         Public ReadOnly Property Count As Integer
             Get
                 Return Insert.Attributes.Where(Function(a) Not a.IsErased).Count()
@@ -243,9 +230,6 @@ Namespace Teigha.DatabaseServices
                 Return Vertices.Count
             End Get
         End Property
-        Public Sub AddVertexAt(index As Integer, pt As Point2d, bulge As Double, startWidth As Double, endWidth As Double)
-            Vertices.Insert(index, {pt.X, pt.Y, bulge, startWidth, endWidth})
-        End Sub
         Public Function GetPoint3dAt(value As Integer) As Point3d
             Return New Point3d(Vertices(value)(0), Vertices(value)(1), 0)
         End Function

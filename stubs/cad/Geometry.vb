@@ -43,13 +43,6 @@ Namespace Teigha.Geometry
         End Property
     End Structure
 
-    Public Structure Point2d
-        Public ReadOnly X As Double, Y As Double
-        Public Sub New(x As Double, y As Double)
-            Me.X = x : Me.Y = y
-        End Sub
-    End Structure
-
     Public Structure Vector2d
         Public ReadOnly X As Double, Y As Double
         Public Sub New(x As Double, y As Double)
@@ -161,9 +154,6 @@ Namespace Teigha.Geometry
                 Next
             Next
             Return r
-        End Function
-        Public Function PreMultiplyBy(leftSide As Matrix3d) As Matrix3d
-            Return leftSide.PostMultiplyBy(Me)
         End Function
         Friend Function Apply(p As Point3d) As Point3d
             Dim c = Cells

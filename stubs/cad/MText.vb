@@ -127,11 +127,6 @@ Namespace Teigha.DatabaseServices
                 Return MTextLayout.Measure(Contents, TextHeight, Width).Height
             End Get
         End Property
-        Public ReadOnly Property ActualWidth As Double
-            Get
-                Return MTextLayout.Measure(Contents, TextHeight, Width).Width
-            End Get
-        End Property
         Public Overrides ReadOnly Property GeometricExtents As Extents3d
             Get
                 Dim lay = MTextLayout.Measure(Contents, TextHeight, Width)

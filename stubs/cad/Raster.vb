@@ -14,7 +14,6 @@ Namespace Teigha.DatabaseServices
         Private Const DictionaryName As String = "ACAD_IMAGE_DICT"
         Public Property SourceFileName As String = ""
         Public ReadOnly Property Size As Vector2d
-        Public ReadOnly Property IsLoaded As Boolean
         Friend Overrides ReadOnly Property DxfName As String
             Get
                 Return "IMAGEDEF"
@@ -24,7 +23,6 @@ Namespace Teigha.DatabaseServices
             Using img = Drawing.Image.FromFile(SourceFileName)
                 _Size = New Vector2d(img.Width, img.Height)
             End Using
-            _IsLoaded = True
         End Sub
         ''' <summary>The image dictionary of a database, Null when it has none yet.</summary>
         Public Shared Function GetImageDictionary(database As Database) As ObjectId
@@ -42,7 +40,7 @@ Namespace Teigha.DatabaseServices
             MyBase.ReadFields(r)
             SourceFileName = r.Get("file", "")
             Dim p = r.GetPoint("size")
-            _Size = New Vector2d(p.X, p.Y) : _IsLoaded = False
+            _Size = New Vector2d(p.X, p.Y)
         End Sub
     End Class
 

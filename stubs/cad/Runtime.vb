@@ -4,15 +4,6 @@ Namespace Autodesk.AutoCAD.Runtime
 #Else
 Namespace Teigha.Runtime
 #End If
-    ''' <summary>The run-time class of a database object, as the selection filters and allowed classes see it.</summary>
-    Public Class RXClass
-        Public ReadOnly Property Name As String
-        Public ReadOnly Property DxfName As String
-        Friend Sub New(name As String, dxfName As String)
-            Me.Name = name : Me.DxfName = dxfName
-        End Sub
-    End Class
-
     ''' <summary>The host's progress meter on the status bar, which is the console: each step prints.</summary>
     Public Class ProgressMeter
         Implements IDisposable

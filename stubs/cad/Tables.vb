@@ -99,11 +99,6 @@ Namespace Teigha.DatabaseServices
                 Return Name.StartsWith("*Model_Space", StringComparison.OrdinalIgnoreCase) OrElse Name.StartsWith("*Paper_Space", StringComparison.OrdinalIgnoreCase)
             End Get
         End Property
-        Public ReadOnly Property HasAttributeDefinitions As Boolean
-            Get
-                Return Entities.Any(Function(e) TypeOf e Is AttributeDefinition AndAlso Not e.IsErased)
-            End Get
-        End Property
         Public Function AppendEntity(entity As Entity) As ObjectId
             If entity.Db Is Nothing Then Db.AddObject(entity)
             AddChild(entity, Nothing)
@@ -276,9 +271,6 @@ Namespace Teigha.DatabaseServices
                 Return o.ObjectId
             End Get
         End Property
-        Public Function GetAt(entryName As String) As ObjectId
-            Return Item(entryName)
-        End Function
         Public Function SetAt(searchKey As String, newValue As DBObject) As ObjectId
             Dim old = Find(searchKey)
             If old IsNot Nothing Then RemoveChild(old)
@@ -371,11 +363,6 @@ Namespace Teigha.DatabaseServices
         Public ReadOnly Property RegAppTableId As ObjectId
             Get
                 Return RegAppTable.ObjectId
-            End Get
-        End Property
-        Public ReadOnly Property NamedObjectsDictionaryId As ObjectId
-            Get
-                Return Root.ObjectId
             End Get
         End Property
         Public ReadOnly Property TableStyleDictionaryId As ObjectId
@@ -485,11 +472,6 @@ Namespace Teigha.DatabaseServices
         Public ReadOnly Property TopTransaction As Transaction
             Get
                 Return If(Active.Count = 0, Nothing, Active(Active.Count - 1))
-            End Get
-        End Property
-        Public ReadOnly Property NumberOfActiveTransactions As Integer
-            Get
-                Return Active.Count
             End Get
         End Property
         Public Function GetObject(id As ObjectId, mode As OpenMode) As DBObject

@@ -106,13 +106,5 @@ Namespace OfficeStandIn.Excel
                 If v Is Nothing OrElse v.Equals("") Then Sheet.Values.Remove((Row, Column)) Else Sheet.Values((Row, Column)) = v
             End Set
         End Property
-        Public Property Value2 As Object
-            Get
-                Return Value
-            End Get
-            Set(v As Object)
-                Value = v
-            End Set
-        End Property
     End Class
 End Namespace
