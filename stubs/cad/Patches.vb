@@ -9,7 +9,11 @@
 ' - an item added to a sorted ListBox leaves its selection be, with no SelectedIndexChanged, as Windows'
 '   list box does (Mono clears the selection and selects again, raising the event twice);
 ' - a group box that sizes itself takes a child that fills it at that child's preferred size, as
-'   Windows does (Mono takes the child's bounds and grows a line of text at every layout).
+'   Windows does (Mono takes the child's bounds and grows a line of text at every layout);
+' - a form that sizes itself is at least its MinimumSize, as on Windows (Mono shrinks it to its padding
+'   around a child that fills it);
+' - an up-down control's edit box ends beside its spinner, as on Windows (Mono docks it under the spinner,
+'   which hides a right-aligned value).
 Imports HarmonyLib
 
 Namespace CadHost
@@ -27,6 +31,8 @@ Namespace CadHost
             h.Patch(GetType(ListBox).GetMethod("OnSelectedIndexChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), New HarmonyMethod(GetType(Patches), NameOf(NotWhileAdding)))
             h.Patch(GetType(Process).GetMethod("StartWithShellExecuteEx", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), finalizer:=New HarmonyMethod(GetType(Patches), NameOf(OpenWithItsProgram)))
             h.Patch(GetType(GroupBox).GetMethod("GetPreferredSizeCore", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), New HarmonyMethod(GetType(Patches), NameOf(GroupBoxFitsItsContent)))
+            h.Patch(GetType(ContainerControl).GetMethod("GetPreferredSizeCore", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance), postfix:=New HarmonyMethod(GetType(Patches), NameOf(FormKeepsItsMinimumSize)))
+            h.Patch(GetType(UpDownBase).GetConstructor(Type.EmptyTypes), postfix:=New HarmonyMethod(GetType(Patches), NameOf(EditBoxBesideTheSpinner)))
         End Sub
 
         ''' <summary>A group box's preferred size from the preferred size of the child that fills it.</summary>
@@ -37,6 +43,17 @@ Namespace CadHost
             __result = New Size(pref.Width + __instance.Padding.Horizontal, pref.Height + __instance.Padding.Vertical + __instance.Font.Height)
             Return False
         End Function
+
+        ''' <summary>A form's preferred size, which Mono's auto-sized form takes, no smaller than its MinimumSize.</summary>
+        Private Sub FormKeepsItsMinimumSize(__instance As ContainerControl, ByRef __result As Size)
+            If Not TypeOf __instance Is Form Then Return
+            __result = New Size(Math.Max(__result.Width, __instance.MinimumSize.Width), Math.Max(__result.Height, __instance.MinimumSize.Height))
+        End Sub
+
+        ''' <summary>Docks the edit box after the spinner (first in the child order), so that it fills what the spinner leaves.</summary>
+        Private Sub EditBoxBesideTheSpinner(__instance As UpDownBase, ___txtView As TextBox)
+            __instance.Controls.SetChildIndex(___txtView, 0)
+        End Sub
 
         ''' <summary>Looks a value up by the name it was stored under, ignoring case.</summary>
         Private Sub ValueNameAnyCase(__instance As Microsoft.Win32.RegistryKey, ByRef __0 As String)
