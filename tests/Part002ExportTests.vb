@@ -98,14 +98,18 @@ Public Class Part002ExportTests
         Dim ses As New HostSession()
         Dim dwg = Drawing(ses, "TEXT|handle=A1|position=0,0,0|height=2|text=Plan", "TEXT|handle=A2|position=0,5,0|height=2|text=Level 1")
         Dim out = Icad(ses, dwg, "WORD OPEN " & Document(ses), "WD2CADTED", "CLICK Accept", "A1 A2",
-                          "WD2CADTED", "SET VerScl 2", "SET HorScl 0.5", "SET RotAng 30", "CLICK Accept", "A1 A2", "WORD TYPE", "QUIT")
+                          "WD2CADTED", "SET VerScl 2", "SET HorScl 0.5", "SET RotAng 30", "CLICK Accept", "A1 A2",
+                          "WD2CADTED", "SET VerScl x", "CLICK Accept", "A1", "WORD TYPE", "QUIT")
         Dim pics = Typed(out).Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("Picture ")).
             Select(Function(l) Text.RegularExpressions.Regex.Match(l, ": ([\d.]+) x ([\d.]+) pt, rotation (\d+), inline at \d+, alternative text (.*)$")).ToArray()
-        Assert.Equal(2, pics.Length)
+        Assert.Equal(3, pics.Length)
         Dim size = Function(m As Text.RegularExpressions.Match, g As Integer) Double.Parse(m.Groups(g).Value, Globalization.CultureInfo.InvariantCulture)
         Assert.Equal(size(pics(0), 1) * 0.5, size(pics(1), 1), 1)
         Assert.Equal(size(pics(0), 2) * 2, size(pics(1), 2), 1)
-        Assert.Equal({"0", "30"}, pics.Select(Function(m) m.Groups(3).Value))
+        ' A scale box that holds no number scales by 0; the temporary metafile is deleted all the same.
+        Assert.Equal(0, size(pics(2), 2))
+        Assert.False(File.Exists(ses.PathOf("tmp/tempfile.wmf")))
+        Assert.Equal({"0", "30", "0"}, pics.Select(Function(m) m.Groups(3).Value))
         Assert.All(pics, Sub(m) Assert.Equal(dwg, m.Groups(4).Value))
     End Sub
 

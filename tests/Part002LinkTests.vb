@@ -209,9 +209,9 @@ Public Class Part002LinkTests
     <Fact>
     Public Sub ManagerShowsTheLinkAndActsOnIt()
         Dim ses As New HostSession(), dwg = Linked(ses, Fresh), rtf = ses.PathOf("doc.rtf")
-        Dim out = Icad(ses, dwg, "WD2CADMG", "PICK LnkGrd 0", "DIALOG", "CLICK OptZom", "VIEWCTR", "CLICK TbrCpy", "CLICK TbrSav", "CLICK openSaveButton",
+        Dim out = Icad(ses, dwg, "WD2CADMG", "PICK LnkGrd 0", "DIALOG", "CLICK ShoHlp", "CLICK OptZom", "VIEWCTR", "CLICK TbrCpy", "CLICK TbrSav", "CLICK openSaveButton",
                        "CLICK TbrTbl", "100,100", "CLICK TbrExl", "EXCEL TYPE", "CLICK TbrWrd", "WORD TYPE", "CLICK OptRun", "WORD TYPE",
-                       "CLICK OptUpd", "CLICK OptDel", "CLICK Yes", "DIALOG", "CLICK Cancel", "SAVE " & dwg, "QUIT")
+                       "CLICK OptUpd", "CLICK OptDel", "CLICK Yes", "CLICK OptDel", "DIALOG", "CLICK Cancel", "SAVE " & dwg, "QUIT")
         Assert.Contains("LnkFrm GroupBox ""Drawing Links (1)""", out)
         Dim details = out.Substring(out.IndexOf("PICK LnkGrd 0"), out.IndexOf("CLICK OptZom") - out.IndexOf("PICK LnkGrd 0"))
         For Each row In {"Link Name:" & vbTab & Name, "Stored File:" & vbTab & rtf, "Style:" & vbTab & "Standard", "Created:", "Updated:",
@@ -226,6 +226,7 @@ Public Class Part002LinkTests
         Assert.Contains("Word: " & rtf, out.Substring(out.IndexOf("CLICK OptRun")))
         Assert.Contains("DS> Processing (" & Name & ") of (" & rtf & ") ... Done.", out)
         Assert.Contains("LnkFrm GroupBox ""Drawing Links (0)""", out)
+        Assert.Contains("OptDel is disabled", out)
         Assert.Empty(Objects(dwg, "INSERT"))
         Assert.Contains("cell1,1=" & Name, Assert.Single(Objects(dwg, "ACAD_TABLE")))
     End Sub

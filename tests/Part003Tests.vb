@@ -111,9 +111,14 @@ Public Class Part003Tests
         Dim wss = Path.Combine(Path.GetDirectoryName(HostSession.Plugin("003")), "Data", name & ".WSS")
         Try
             Dim out = Acad(New HostSession(), Nothing, "WD2CADSM", "SET OvrSiz 3", "CLICK PagPik", "250", "CLICK LaySel", "PICK ItmLst 0", "CLICK Accept",
-                           "CLICK StySaveExt", "SET InpTxt " & name, "CLICK Accept", "PICK StyLst !Defaults", "PICK StyLst " & name, "DIALOG",
+                           "SET OvrFnt Standard", "CLICK StySaveExt", "SET InpTxt " & name, "CLICK Accept", "PICK StyLst !Defaults", "DIALOG",
+                           "PICK StyLst " & name, "DIALOG",
                            "CLICK StyKillExt", "DIALOG", "ESC", "QUIT")
-            Dim saved = out.Substring(0, out.IndexOf("CLICK StyKillExt")), deleted = out.Substring(out.IndexOf("CLICK StyKillExt"))
+            Dim defaults = out.IndexOf("PICK StyLst !Defaults"), picked = out.IndexOf("PICK StyLst " & name), killed = out.IndexOf("CLICK StyKillExt")
+            Dim saved = out.Substring(picked, killed - picked), deleted = out.Substring(killed)
+            ' Each style picked loads its override font.
+            Assert.Contains("OvrFnt ComboBox """" ", out.Substring(defaults, picked - defaults))
+            Assert.Contains("OvrFnt ComboBox ""Standard""", saved)
             Assert.Contains("* " & name, saved)
             Assert.Contains("OvrSiz TextBox ""3""", saved)
             Assert.Contains("PagWid TextBox ""250.0000""", saved)
@@ -129,13 +134,16 @@ Public Class Part003Tests
     Public Sub ManagerListsTheLinkThatCreateNewMade()
         Dim ses As New HostSession(), doc = Document(ses), dwg = ses.PathOf("new.dwg")
         Dim out = Acad(ses, Nothing, "WORD OPEN " & doc, "WORD SELECT ALL", "WD2CADCN", "SET HorPos 10", "SET VerPos 20", "CLICK Accept", "DIALOG", "CLICK OK", "ESC",
-                       "WD2CADMG", "PICK LnkGrd 0", "DIALOG", "CLICK TbrExl", "ESC", "EXCEL TYPE", "WORD TYPE", "SAVE " & dwg, "QUIT")
+                       "WD2CADMG", "PICK LnkGrd 0", "DIALOG", "CLICK ShoHlp", "CLICK TbrExl", "SAVE " & dwg, "CLICK OptDel", "CLICK Yes", "CLICK OptDel", "ESC",
+                       "EXCEL TYPE", "WORD TYPE", "QUIT")
         Dim link = Text.RegularExpressions.Regex.Match(out, "LinkName Label ""Name: (WD2CAD_\d{14})""").Groups(1).Value
         Assert.Contains("LnkFrm GroupBox ""Drawing Links (1)""", out)
         Assert.Contains("* " & link, out)
         Assert.Contains("Stored File:" & vbTab & doc, out)
         Assert.Contains(vbLf & "Link Name:" & vbTab & link & vbLf, out.Substring(out.IndexOf("Excel: ")))
         Assert.Contains("Bookmark " & link & ": 0 ", out)
+        ' Help leaves the manager open; with its only link deleted, Delete is turned off.
+        Assert.Contains("OptDel is disabled", out)
         Dim ins = Assert.Single(Lines(dwg, "INSERT"))
         Assert.Contains("block=" & link & vbTab & "position=10,20,0", ins)
         Assert.Contains("x1001=DSTP_WD2CAD" & vbTab & "x1000=2.0" & vbTab & "x1000=" & doc & vbTab & "x1000=" & link, ins)
@@ -214,8 +222,11 @@ Public Class Part003Tests
     <Fact>
     Public Sub TextPictureGoesToWordRotatedWithTheDrawingsName()
         Dim ses As New HostSession(), dwg = Drawing(ses, Exported)
-        Dim out = Acad(ses, dwg, "WORD OPEN " & Document(ses), "WD2CADTED", "SET RotAng 30", "CLICK Accept", "A1 A2", "WORD TYPE", "QUIT")
+        Dim out = Acad(ses, dwg, "WORD OPEN " & Document(ses), "WD2CADTED", "SET RotAng 30", "CLICK Accept", "A1 A2",
+                       "WD2CADTED", "SET HorScl x", "CLICK Accept", "A1", "WORD TYPE", "QUIT")
         Assert.Matches("Picture .*\.wmf: [\d.]+ x [\d.]+ pt, rotation 30, inline at \d+, alternative text " & Text.RegularExpressions.Regex.Escape(dwg) & vbLf, out)
+        ' A scale box that holds no number scales by 0.
+        Assert.Matches("Picture .*\.wmf: 0\.0 x [\d.]+ pt, rotation 0,", out)
     End Sub
 
     <Fact>

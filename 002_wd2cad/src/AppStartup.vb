@@ -20,6 +20,7 @@ Public Class AppStartup
             appKey.SetValue("LOADER", AppDll, Microsoft.Win32.RegistryValueKind.String)
             appKey.SetValue("LOADCTRLS", &O2, Microsoft.Win32.RegistryValueKind.DWord)
             appKey.SetValue("MANAGED", &O1, Microsoft.Win32.RegistryValueKind.DWord)
+            appKey.Close()
             Dim msgStr As String = vbCr & "*** " & AppNam & " Registered for Autoloading ***" & vbCrLf
             IntelliCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(msgStr)
         Else
@@ -31,6 +32,7 @@ Public Class AppStartup
                 Dim msgStr As String = vbCr & "*** " & AppNam & " Autoloading Registration Updated ***" & vbCrLf
                 IntelliCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(msgStr)
             End If
+            appKey.Close()
         End If
 
         Dim DefNam As String = My.Application.Info.ProductName

@@ -68,7 +68,7 @@ Partial Public Module AppSupport
 
     Public Function FindStyleByName(BasNam As String, FilExt As String) As String
         Dim rtnVal As String = ""
-        Dim StyLst As List(Of String) = FindStylesAll("WSS")
+        Dim StyLst As List(Of String) = FindStylesAll(FilExt)
         For Each FilNam As String In StyLst
             ' Case-insensitive match. An empty string is returned when nothing matches.
             If Path.GetFileNameWithoutExtension(FilNam).ToUpper = BasNam.ToUpper Then

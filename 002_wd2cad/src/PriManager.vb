@@ -168,6 +168,13 @@ Public Class PriManager
             SupExtEditor.ActEdt().UpdateScreen()
 
             Me.LnkGrd.Rows.RemoveAt(Me.LnkGrd.CurrentCell.RowIndex)
+            ' With the last row gone no link is current, so its actions are turned off.
+            If Me.LnkGrd.RowCount = 0 Then
+                Me.OptDel.Enabled = False
+                Me.OptRun.Enabled = False
+                Me.OptUpd.Enabled = False
+                Me.OptZom.Enabled = False
+            End If
 
         End If
 

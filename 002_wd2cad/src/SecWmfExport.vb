@@ -16,8 +16,8 @@ Public Class SecWmfExport
                 If GenMetafile.ExportWMF(New List(Of Teigha.DatabaseServices.ObjectId)(SsGet.Value.GetObjectIds), Temp, True) Then
                     Using WrdCom As WordComDriver = New WordComDriver(0, True)
                         If WrdCom.Connected Then
-                            ' Both scale boxes must hold numbers, because CDbl throws otherwise.
-                            WrdCom.AddMetafile(Temp, CDbl(VerScl.Text), CDbl(HorScl.Text), CType(RotAng.Value, Double))
+                            ' A scale box that holds no number gives a scale of 0.
+                            WrdCom.AddMetafile(Temp, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), CType(RotAng.Value, Double))
                         Else
                             SupExtEditor.EchoString(SupExtEditor.ActEdt, WrdCom.LastError, True)
                             MsgBox("Word Does Not Appear Ready", MsgBoxStyle.Exclamation, "WD2CAD Error")

@@ -24,6 +24,7 @@ Public Class AppStartup
             RKey.SetValue("LOADER", AssName, RegistryValueKind.String)
             RKey.SetValue("LOADCTRLS", 2, RegistryValueKind.DWord)
             RKey.SetValue("MANAGED", 1, RegistryValueKind.DWord)
+            RKey.Close()
             Dim RecordAdd As String = vbCr & "*** " & ProductName & " Registered for Autoloading ***" & vbCrLf
             Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(RecordAdd)
         Else
@@ -37,6 +38,7 @@ Public Class AppStartup
                 Dim RecordUpdate As String = vbCr & "*** " & ProductName & " Autoloading Registration Updated ***" & vbCrLf
                 Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(RecordUpdate)
             End If
+            RKey.Close()
         End If
 
         'MENU LOADING

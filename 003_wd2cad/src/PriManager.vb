@@ -235,6 +235,13 @@ Private Sub OptDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handle
         ActEdt.UpdateScreen()
 
         LnkGrd.Rows.RemoveAt(SelIdx)
+        ' With the last row gone no link is current, so its actions are turned off.
+        If LnkGrd.RowCount = 0 Then
+            OptDel.Enabled = False
+            OptRun.Enabled = False
+            OptUpd.Enabled = False
+            OptZom.Enabled = False
+        End If
 
     End If
 

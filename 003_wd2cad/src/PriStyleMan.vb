@@ -312,7 +312,7 @@ Public Class PriStyleMan
       ImgInd.Text = SetDic.Item("ImgInd")
       ImgScl.Text = SetDic.Item("ImgScl")
       ColScl.Text = SetDic.Item("ColScl")
-      ColScl.Text = SetDic.Item("ColScl")
+      OvrFnt.Text = SetDic.Item("OvrFnt")
       WrdFnt.Text = SetDic.Item("WrdFnt")
       InsLay.Text = SetDic.Item("InsLay")
       WrpCol.Checked = SupExtStrings.ToBoolean(SetDic.Item("WrpCol"))

@@ -25,7 +25,7 @@ Public Class SecWmfExport
                 If GenMetafile.ExportWMF(lseids, sectmp, True) Then
                     Using leWord As New WordComDriver(0, True)
                         If leWord.Connected() Then
-                            leWord.AddMetafile(sectmp, VerScl.Text, HorScl.Text, RotAng.Value)
+                            leWord.AddMetafile(sectmp, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), RotAng.Value)
                         Else
                             Call SupExtEditor.EchoString(SupExtEditor.ActEdt(), leWord.LastError, True)
                             MsgBox("Word Does Not Appear Ready", MsgBoxStyle.Exclamation, "WD2CAD Error")
