@@ -238,14 +238,22 @@ Public Class Part002LinkTests
         Dim a = Links(ses.PathOf("a.dwg"), V2(Name, rtf, Stale)), b = Links(ses.PathOf("b.dwg"), V2(Name, rtf, Fresh))
         Dim c = Links(Path.Combine(sub1, "c.dwg"), V2(Name, "../doc.rtf", Stale)), n = Links(ses.PathOf("new.dwg"), V2(Name, rtf, Stale))
         File.WriteAllLines(n, {"AC1040"}.Concat(File.ReadAllLines(n).Skip(1)))
+        ' A corrupt drawing is reported and the search goes on; d.dwg is found outdated, then overwritten (by Word) so it no longer opens.
+        Dim bad = ses.PathOf("corrupt.dwg"), d = Links(ses.PathOf("d.dwg"), V2(Name, rtf, Stale))
+        File.WriteAllLines(bad, {"AC1032", "JUNK" & vbTab & "handle=1"})
         Dim list = ses.PathOf("list.txt")
         Dim out = Icad(ses, Nothing, "WD2CADUD", "CLICK AddFil", "SET fileNameComboBox """ & a & """ """ & b & """", "CLICK openSaveButton",
                        "SET IncSub 1", "CLICK AddFol", "SET folderBrowserTreeView " & ses.Folder, "CLICK okButton",
                        "CLICK AddSav", "SET fileNameComboBox " & list, "CLICK openSaveButton", "CLICK AddClr", "CLICK AddLst",
-                       "SET fileNameComboBox " & list, "CLICK openSaveButton", "CLICK StaStp", "DIALOG", "CLICK CpyClp", "CLICK UpdRes", "ESC", "QUIT")
-        Assert.Equal({a, b, n, c}, File.ReadAllLines(list))
+                       "SET fileNameComboBox " & list, "CLICK openSaveButton", "CLICK StaStp", "DIALOG", "CLICK CpyClp",
+                       "WORD OPEN " & rtf, "WORD SAVE " & d, "CLICK UpdRes", "ESC", "QUIT")
+        Assert.Equal({a, b, bad, d, n, c}, File.ReadAllLines(list))
         Assert.Contains("[new.dwg] Incompatible Drawing!", out)
-        Assert.Contains("ResLst CheckedListBox" & vbLf & "                  [x] " & a & vbLf & "                  [x] " & c & vbLf, out)
+        Assert.Contains("[corrupt.dwg] Error Reading Drawing!", out)
+        Assert.Contains("ResLst CheckedListBox" & vbLf & "                  [x] " & a & vbLf & "                  [x] " & d & vbLf & "                  [x] " & c & vbLf, out)
+        Assert.Contains("StaStp Button ""Start Search""", out)
+        Assert.Contains("[d.dwg] Error Updating Drawing!", out)
+        Assert.DoesNotContain("Dialog word failed", out)
         Assert.Contains("Saved " & a, out)
         Assert.Contains("Saved " & c, out)
         For Each updated In {a, c}

@@ -174,9 +174,19 @@ Public Class Part003Tests
     <Fact>
     Public Sub DrawingUpdateFindsTheOutdatedLinkAndUpdatesItInASecondInstance()
         Dim ses As New HostSession(), doc = Document(ses), dwg = Linked(ses, "./doc.rtf"), lst = ses.PathOf("list.txt")
-        Dim out = Acad(ses, Nothing, "WD2CADUD", "CLICK AddFil", "SET fileNameComboBox " & dwg, "CLICK openSaveButton",
+        ' A listed drawing that is gone is reported and the search goes on; copy.dwg is found outdated, then overwritten (by Word) so it no longer opens.
+        Dim cpy = ses.PathOf("job/copy.dwg"), old = ses.PathOf("job/old.txt")
+        File.Copy(dwg, cpy)
+        File.WriteAllText(old, "gone.dwg")
+        Dim out = Acad(ses, Nothing, "WD2CADUD", "CLICK AddFil", "SET fileNameComboBox """ & dwg & """ """ & cpy & """", "CLICK openSaveButton",
                        "CLICK AddSav", "SET fileNameComboBox " & lst, "CLICK openSaveButton", "CLICK AddClr",
-                       "CLICK AddLst", "SET fileNameComboBox " & lst, "CLICK openSaveButton", "CLICK StaStp", "DIALOG", "CLICK UpdRes", "ESC", "QUIT")
+                       "CLICK AddLst", "SET fileNameComboBox " & lst, "CLICK openSaveButton", "CLICK AddLst", "SET fileNameComboBox " & old, "CLICK openSaveButton",
+                       "CLICK StaStp", "DIALOG", "WORD OPEN " & doc, "WORD SAVE " & cpy, "CLICK UpdRes", "ESC", "QUIT")
+        Assert.Contains("[gone.dwg] Error Reading Drawing!", out)
+        Assert.Contains("StaStp Button ""Start Search""", out)
+        Assert.Contains("[x] " & cpy, out)
+        Assert.Contains("[copy.dwg] Error Updating Drawing!", out)
+        Assert.DoesNotContain("Dialog word failed", out)
         Assert.Contains("[x] " & dwg, out)
         Assert.Contains("Saved " & dwg, out)
         Assert.Equal({"New text", "More text"}, Texts(dwg))

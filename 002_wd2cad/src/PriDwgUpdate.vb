@@ -25,69 +25,78 @@ Public Class PriDwgUpdate
         End Using
     End Sub
     Private Sub AddFol_Click(sender As Object, e As EventArgs) Handles AddFol.Click
-        Dim fol As FolderBrowserDialog = New FolderBrowserDialog
-        fol.Description = "Select Folder to Scan"
-        fol.ShowNewFolderButton = False
-        If fol.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim selFolder As String = fol.SelectedPath
-            Dim sArr() As String
-            If Not IncSub.Checked Then
-                sArr = Directory.GetFiles(selFolder, "*.dwg", SearchOption.TopDirectoryOnly)
-            Else
-                sArr = Directory.GetFiles(selFolder, "*.dwg", SearchOption.AllDirectories)
+        Using fol As New FolderBrowserDialog
+            fol.Description = "Select Folder to Scan"
+            fol.ShowNewFolderButton = False
+            If fol.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Dim selFolder As String = fol.SelectedPath
+                Dim sArr() As String
+                Try
+                    If Not IncSub.Checked Then
+                        sArr = Directory.GetFiles(selFolder, "*.dwg", SearchOption.TopDirectoryOnly)
+                    Else
+                        sArr = Directory.GetFiles(selFolder, "*.dwg", SearchOption.AllDirectories)
+                    End If
+                Catch ex As Exception
+                    ' A folder or subfolder that cannot be read is reported, and no files are added.
+                    MsgBox("Error Reading Folder!", MsgBoxStyle.Exclamation, Nothing)
+                    Exit Sub
+                End Try
+                For Each chkArr As String In sArr
+                    If Not SrcLst.Items.Contains(chkArr) Then
+                        SrcLst.Items.Add(chkArr)
+                    End If
+                Next
             End If
-            For Each chkArr As String In sArr
-                If Not SrcLst.Items.Contains(chkArr) Then
-                    SrcLst.Items.Add(chkArr)
-                End If
-            Next
-        End If
+        End Using
     End Sub
     Private Sub AddLst_Click(sender As Object, e As EventArgs) Handles AddLst.Click
-        Dim ofd As New OpenFileDialog
-        ofd.Title = "Select Data Source"
-        ofd.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
-        ofd.RestoreDirectory = True
-        If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Try
-                Using MyReader As New System.IO.StreamReader(ofd.FileName)
-                    Dim line As String
-                    Do
-                        line = MyReader.ReadLine()
-                        ' In VB, Nothing compares equal to "", so blank lines and the end-of-file
-                        ' Nothing are both skipped.
-                        If line <> "" Then
-                            ' A name without a folder separator is taken as relative to the list file's
-                            ' folder. For example, a.dwg in C:\Lists\x.txt becomes C:\Lists\a.dwg.
-                            If InStr(line, Path.DirectorySeparatorChar) = 0 Then line = Path.GetDirectoryName(ofd.FileName) & "\" & line
-                            If Not SrcLst.Items.Contains(line) Then SrcLst.Items.Add(line)
-                        End If
-                    Loop Until line Is Nothing
-                    MyReader.Close()
-                End Using
-            Catch ex As Exception
-                MsgBox("Error Reading File!", MsgBoxStyle.Exclamation, Nothing)
-            End Try
-        End If
+        Using ofd As New OpenFileDialog
+            ofd.Title = "Select Data Source"
+            ofd.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
+            ofd.RestoreDirectory = True
+            If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Try
+                    Using MyReader As New System.IO.StreamReader(ofd.FileName)
+                        Dim line As String
+                        Do
+                            line = MyReader.ReadLine()
+                            ' In VB, Nothing compares equal to "", so blank lines and the end-of-file
+                            ' Nothing are both skipped.
+                            If line <> "" Then
+                                ' A name without a folder separator is taken as relative to the list file's
+                                ' folder. For example, a.dwg in C:\Lists\x.txt becomes C:\Lists\a.dwg.
+                                If InStr(line, Path.DirectorySeparatorChar) = 0 Then line = Path.GetDirectoryName(ofd.FileName) & "\" & line
+                                If Not SrcLst.Items.Contains(line) Then SrcLst.Items.Add(line)
+                            End If
+                        Loop Until line Is Nothing
+                        MyReader.Close()
+                    End Using
+                Catch ex As Exception
+                    MsgBox("Error Reading File!", MsgBoxStyle.Exclamation, Nothing)
+                End Try
+            End If
+        End Using
     End Sub
     Private Sub AddSav_Click(sender As Object, e As EventArgs) Handles AddSav.Click
-        Dim sfd As New SaveFileDialog
-        sfd.Title = "Create Data File"
-        sfd.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
-        sfd.RestoreDirectory = True
-        If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Try
-                Using MyWriter As New System.IO.StreamWriter(sfd.FileName)
-                    Dim i As Int16
-                    For i = 0 To SrcLst.Items.Count - 1
-                        MyWriter.WriteLine(SrcLst.Items.Item(i))
-                    Next
-                    MyWriter.Close()
-                End Using
-            Catch ex As Exception
-                MsgBox("Error Creating File!", MsgBoxStyle.Exclamation, Nothing)
-            End Try
-        End If
+        Using sfd As New SaveFileDialog
+            sfd.Title = "Create Data File"
+            sfd.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
+            sfd.RestoreDirectory = True
+            If sfd.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Try
+                    Using MyWriter As New System.IO.StreamWriter(sfd.FileName)
+                        Dim i As Int16
+                        For i = 0 To SrcLst.Items.Count - 1
+                            MyWriter.WriteLine(SrcLst.Items.Item(i))
+                        Next
+                        MyWriter.Close()
+                    End Using
+                Catch ex As Exception
+                    MsgBox("Error Creating File!", MsgBoxStyle.Exclamation, Nothing)
+                End Try
+            End If
+        End Using
     End Sub
     Private Sub DoProcess()
         If SrcLst.Items.Count > 0 Then
@@ -98,8 +107,10 @@ Public Class PriDwgUpdate
 
             Dim cnt As Int16 = 0
             ' SrcLst is sorted, so drawings are checked in alphabetical path order, not the order
-            ' they were added.
-            For Each DrgLst As String In SrcLst.Items
+            ' they were added. A copy is walked, as Clear and the Add buttons still run during the
+            ' DoEvents calls below.
+            Dim DrgArr() As String = SrcLst.Items.Cast(Of String).ToArray()
+            For Each DrgLst As String In DrgArr
                 Dim cInvMrk As Boolean = False
                 ' Clicking Stop while this loop runs clears PrcAct through the DoEvents call
                 ' below, so the loop ends before the next drawing rather than mid-drawing.
@@ -107,88 +118,94 @@ Public Class PriDwgUpdate
                 'update the label
                 PrcFrm.Text = "Processing [" + Path.GetFileName(DrgLst) + "]"
                 'check if acad/dwg and fileversion is not higher
-                If DwgVersInt(DrgLst) <= DwgVersMax() Then
-                    'read the dwg file to a database
-                    Using tmpDb As New Database(False, True)
-                        Using tmpTrs As Transaction = tmpDb.TransactionManager.StartTransaction
-                            ' ReadWrite sharing lets a drawing that is already open elsewhere
-                            ' still be read.
-                            tmpDb.ReadDwgFile(DrgLst, IO.FileShare.ReadWrite, False, Nothing)
-                            Using tmpBtr As BlockTable = tmpDb.BlockTableId.GetObject(OpenMode.ForRead)
-                                For Each btrID As ObjectId In tmpBtr
-                                    ' One stale marker is enough to list the drawing, so no more
-                                    ' records are scanned.
-                                    If cInvMrk Then Exit For
-                                    Dim tmpBtrRcd As BlockTableRecord = tmpTrs.GetObject(btrID, OpenMode.ForRead)
-                                    ' Only layout records (model and paper space) are searched.
-                                    ' Markers nested inside other block definitions are not seen.
-                                    If tmpBtrRcd.IsLayout Then
-                                        For Each EntID As ObjectId In tmpBtrRcd
-                                            Dim tmpObj As Entity = tmpTrs.GetObject(EntID, OpenMode.ForRead)
-                                            'check if object is blockreference
-                                            If TypeOf tmpObj Is BlockReference Then
-                                                Dim tmpBtrf As BlockReference = tmpObj
-                                                Dim tmpBtrfRcd As BlockTableRecord = CType(tmpTrs.GetObject(tmpBtrf.BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
-                                                If tmpBtrfRcd.Name.StartsWith("WD2CAD_") Then
-                                                    Using rb As ResultBuffer = tmpObj.XData
-                                                        If Not rb Is Nothing Then
-                                                            'get the data from the marker
-                                                            Dim rbItems As New List(Of String)
-                                                            Dim rbEnumerator As IEnumerator = rb.GetEnumerator()
-                                                            While (rbEnumerator.MoveNext())
-                                                                Dim rbValue As TypedValue = CType(rbEnumerator.Current, TypedValue)
-                                                                rbItems.Add(rbValue.Value.ToString)
-                                                            End While
-                                                            Dim mrkDSfolder As String = ""
-                                                            Dim mrkRegDate As Date
-                                                            ' Item 0 must be the marker tag and item 1 its
-                                                            ' format. Format 1.0 keeps the date at index 3 and
-                                                            ' 2.0 at index 4. Any other tag or format leaves
-                                                            ' mrkDSfolder empty, so the File.Exists test below
-                                                            ' skips the marker.
-                                                            If rbItems(0) = "DSTP_WD2CAD" Then
-                                                                Select Case rbItems(1)
-                                                                    Case "1.0"
-                                                                        mrkDSfolder = rbItems(2)
-                                                                        ' The stored text is turned into a Date with the
-                                                                        ' current culture's date rules.
-                                                                        mrkRegDate = rbItems(3)
-                                                                    Case "2.0"
-                                                                        mrkDSfolder = rbItems(2)
-                                                                        mrkRegDate = rbItems(4)
-                                                                End Select
-                                                            End If
-                                                            ' A relative path is seen from the drawing that holds it.
-                                                            If IsRelativeName(mrkDSfolder) Then mrkDSfolder = GetRelativeRev(DrgLst, mrkDSfolder)
-                                                            ' A marker whose data file no longer exists never
-                                                            ' flags the drawing.
-                                                            If IO.File.Exists(mrkDSfolder) Then
-                                                                Dim actFileDate As Date = FileDateTime(mrkDSfolder)
-                                                                'check if datasource is newer
-                                                                If DateDiff("n", mrkRegDate, actFileDate) > 0 Then
-                                                                    cInvMrk = True
-                                                                    ' Jumping here leaves the entity loop, and the check
-                                                                    ' at the top of the record loop then stops scanning
-                                                                    ' the rest of the drawing.
-                                                                    GoTo EndProcInvMrk
+                Try
+                    If DwgVersInt(DrgLst) <= DwgVersMax() Then
+                        'read the dwg file to a database
+                        Using tmpDb As New Database(False, True)
+                            Using tmpTrs As Transaction = tmpDb.TransactionManager.StartTransaction
+                                ' ReadWrite sharing lets a drawing that is already open elsewhere
+                                ' still be read.
+                                tmpDb.ReadDwgFile(DrgLst, IO.FileShare.ReadWrite, False, Nothing)
+                                Using tmpBtr As BlockTable = tmpDb.BlockTableId.GetObject(OpenMode.ForRead)
+                                    For Each btrID As ObjectId In tmpBtr
+                                        ' One stale marker is enough to list the drawing, so no more
+                                        ' records are scanned.
+                                        If cInvMrk Then Exit For
+                                        Dim tmpBtrRcd As BlockTableRecord = tmpTrs.GetObject(btrID, OpenMode.ForRead)
+                                        ' Only layout records (model and paper space) are searched.
+                                        ' Markers nested inside other block definitions are not seen.
+                                        If tmpBtrRcd.IsLayout Then
+                                            For Each EntID As ObjectId In tmpBtrRcd
+                                                Dim tmpObj As Entity = tmpTrs.GetObject(EntID, OpenMode.ForRead)
+                                                'check if object is blockreference
+                                                If TypeOf tmpObj Is BlockReference Then
+                                                    Dim tmpBtrf As BlockReference = tmpObj
+                                                    Dim tmpBtrfRcd As BlockTableRecord = CType(tmpTrs.GetObject(tmpBtrf.BlockTableRecord, OpenMode.ForRead), BlockTableRecord)
+                                                    If tmpBtrfRcd.Name.StartsWith("WD2CAD_") Then
+                                                        Using rb As ResultBuffer = tmpObj.XData
+                                                            If Not rb Is Nothing Then
+                                                                'get the data from the marker
+                                                                Dim rbItems As New List(Of String)
+                                                                Dim rbEnumerator As IEnumerator = rb.GetEnumerator()
+                                                                While (rbEnumerator.MoveNext())
+                                                                    Dim rbValue As TypedValue = CType(rbEnumerator.Current, TypedValue)
+                                                                    rbItems.Add(rbValue.Value.ToString)
+                                                                End While
+                                                                Dim mrkDSfolder As String = ""
+                                                                Dim mrkRegDate As Date
+                                                                ' Item 0 must be the marker tag and item 1 its
+                                                                ' format. Format 1.0 keeps the date at index 3 and
+                                                                ' 2.0 at index 4. Any other tag or format leaves
+                                                                ' mrkDSfolder empty, so the File.Exists test below
+                                                                ' skips the marker.
+                                                                If rbItems(0) = "DSTP_WD2CAD" Then
+                                                                    Select Case rbItems(1)
+                                                                        Case "1.0"
+                                                                            mrkDSfolder = rbItems(2)
+                                                                            ' The stored text is turned into a Date with the
+                                                                            ' current culture's date rules.
+                                                                            mrkRegDate = rbItems(3)
+                                                                        Case "2.0"
+                                                                            mrkDSfolder = rbItems(2)
+                                                                            mrkRegDate = rbItems(4)
+                                                                    End Select
+                                                                End If
+                                                                ' A relative path is seen from the drawing that holds it.
+                                                                If IsRelativeName(mrkDSfolder) Then mrkDSfolder = GetRelativeRev(DrgLst, mrkDSfolder)
+                                                                ' A marker whose data file no longer exists never
+                                                                ' flags the drawing.
+                                                                If IO.File.Exists(mrkDSfolder) Then
+                                                                    Dim actFileDate As Date = FileDateTime(mrkDSfolder)
+                                                                    'check if datasource is newer
+                                                                    If DateDiff("n", mrkRegDate, actFileDate) > 0 Then
+                                                                        cInvMrk = True
+                                                                        ' Jumping here leaves the entity loop, and the check
+                                                                        ' at the top of the record loop then stops scanning
+                                                                        ' the rest of the drawing.
+                                                                        GoTo EndProcInvMrk
+                                                                    End If
                                                                 End If
                                                             End If
-                                                        End If
-                                                    End Using
+                                                        End Using
+                                                    End If
                                                 End If
-                                            End If
-                                        Next
-                                    End If
+                                            Next
+                                        End If
 EndProcInvMrk:
-                                Next
+                                    Next
+                                End Using
                             End Using
                         End Using
-                    End Using
-                Else
-                    ' An incompatible drawing is reported, not listed, and still counts toward
-                    ' progress.
-                    EchoString(ActEdt, "[" & Path.GetFileName(DrgLst) & "] Incompatible Drawing!", True)
-                End If
+                    Else
+                        ' An incompatible drawing is reported, not listed, and still counts toward
+                        ' progress.
+                        EchoString(ActEdt, "[" & Path.GetFileName(DrgLst) & "] Incompatible Drawing!", True)
+                    End If
+                Catch ex As Exception
+                    ' A drawing that cannot be read (missing, locked or corrupt) is reported, not
+                    ' listed, and still counts toward progress.
+                    EchoString(ActEdt, "[" & Path.GetFileName(DrgLst) & "] Error Reading Drawing!", True)
+                End Try
 
                 'check if invalid marker switch is true
                 If cInvMrk Then
@@ -199,7 +216,7 @@ EndProcInvMrk:
                 End If
                 cnt += 1
                 'Calculate progress and update progress bar and checks
-                Dim prog As Short = CShort((cnt / SrcLst.Items.Count) * 100)
+                Dim prog As Short = CShort((cnt / DrgArr.Length) * 100)
                 ProBar.Value = prog
                 ProLbl.Text = prog.ToString & "%"
                 DoEvents()
@@ -296,7 +313,13 @@ EndProcInvMrk:
                     PrcFrm.Text = "Processing [" + DrgLst + "]"
 
                     'opening the file
-                    acAp.Documents.Open(DrgLst).Close(True)
+                    Try
+                        acAp.Documents.Open(DrgLst).Close(True)
+                    Catch ex As Exception
+                        ' A drawing that cannot be opened or saved is reported, and the rest are still
+                        ' processed before the hidden application quits.
+                        EchoString(ActEdt, "[" & Path.GetFileName(DrgLst) & "] Error Updating Drawing!", True)
+                    End Try
                 End If
                 'Calculate progress and update progress bar and checks
                 cnt = CShort((i + 1) / ResLst.Items.Count * 100)

@@ -50,40 +50,49 @@ Public Class PriDwgUpdate
             ByVal e As System.EventArgs) Handles AddFol.Click
 
         ' Create FolderBrowserDialog
-        Dim FldBrw As New FolderBrowserDialog
+        Using FldBrw As New FolderBrowserDialog
 
-        ' Set Properties
-        FldBrw.Description = "Select Folder to Scan"
-        ' Only existing folders can be picked.
-        FldBrw.ShowNewFolderButton = False
-        Dim FldRes As DialogResult = FldBrw.ShowDialog()
+            ' Set Properties
+            FldBrw.Description = "Select Folder to Scan"
+            ' Only existing folders can be picked.
+            FldBrw.ShowNewFolderButton = False
+            Dim FldRes As DialogResult = FldBrw.ShowDialog()
 
-        ' Folder Browse
-        If FldRes = Windows.Forms.DialogResult.OK Then
+            ' Folder Browse
+            If FldRes = Windows.Forms.DialogResult.OK Then
 
-            ' Declarations
-            Dim DrwLst() As String
-            Dim ChkFil As String
+                ' Declarations
+                Dim DrwLst() As String
+                Dim ChkFil As String
 
-            ' Retrieve Folder Path
-            Dim ChkPth As String = FldBrw.SelectedPath
+                ' Retrieve Folder Path
+                Dim ChkPth As String = FldBrw.SelectedPath
 
-            ' Capture File List
-            If Not IncSub.Checked Then
-                ' Only the chosen folder is searched when Search Subfolders is cleared.
-                DrwLst = System.IO.Directory.GetFiles(ChkPth, "*.dwg", IO.SearchOption.TopDirectoryOnly)
-            Else
-                ' All nested folders are searched when Search Subfolders is checked.
-                DrwLst = System.IO.Directory.GetFiles(ChkPth, "*.dwg", IO.SearchOption.AllDirectories)
+                ' Capture File List
+                Try
+                    If Not IncSub.Checked Then
+                        ' Only the chosen folder is searched when Search Subfolders is cleared.
+                        DrwLst = System.IO.Directory.GetFiles(ChkPth, "*.dwg", IO.SearchOption.TopDirectoryOnly)
+                    Else
+                        ' All nested folders are searched when Search Subfolders is checked.
+                        DrwLst = System.IO.Directory.GetFiles(ChkPth, "*.dwg", IO.SearchOption.AllDirectories)
+                    End If
+                Catch
+                    ' Display Message
+                    ' A folder or subfolder that cannot be read adds no files.
+                    MsgBox("Error Reading Folder!", vbExclamation)
+                    Exit Sub
+                End Try
+
+                ' Add Found Files to ListBox
+                For Each ChkFil In DrwLst
+                    ' Add Files
+                    If Not SrcLst.Items.Contains(ChkFil) Then SrcLst.Items.Add(ChkFil)
+                Next
+
             End If
 
-            ' Add Found Files to ListBox
-            For Each ChkFil In DrwLst
-                ' Add Files
-                If Not SrcLst.Items.Contains(ChkFil) Then SrcLst.Items.Add(ChkFil)
-            Next
-
-        End If
+        End Using
 
     End Sub
 
@@ -92,56 +101,58 @@ Public Class PriDwgUpdate
             ByVal e As System.EventArgs) Handles AddLst.Click
 
         ' File Dialog
-        Dim LstDlg As New OpenFileDialog
+        Using LstDlg As New OpenFileDialog
 
-        ' Set Properties
-        LstDlg.Title = "Select Data Source"
-        ' The filter and title match AddSav, so a saved list can be read back here.
-        LstDlg.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
-        LstDlg.RestoreDirectory = True
+            ' Set Properties
+            LstDlg.Title = "Select Data Source"
+            ' The filter and title match AddSav, so a saved list can be read back here.
+            LstDlg.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
+            LstDlg.RestoreDirectory = True
 
-        ' Browse Dialog
-        If LstDlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+            ' Browse Dialog
+            If LstDlg.ShowDialog() <> DialogResult.OK Then Exit Sub
 
-        ' Open Import File
-        Try
+            ' Open Import File
+            Try
 
-            ' Open File
-            Using LstFil As New System.IO.StreamReader(LstDlg.FileName)
+                ' Open File
+                Using LstFil As New System.IO.StreamReader(LstDlg.FileName)
 
-                ' Parse File
-                Dim NxtWrd As String
-                ' The loop condition is tested after the body, so the final ReadLine result of
-                ' Nothing still passes through the body. In VB, Nothing = "" is True, so both
-                ' blank lines and end of file are skipped.
-                Do
-                    ' Read Next Line
-                    NxtWrd = LstFil.ReadLine
+                    ' Parse File
+                    Dim NxtWrd As String
+                    ' The loop condition is tested after the body, so the final ReadLine result of
+                    ' Nothing still passes through the body. In VB, Nothing = "" is True, so both
+                    ' blank lines and end of file are skipped.
+                    Do
+                        ' Read Next Line
+                        NxtWrd = LstFil.ReadLine
 
-                    ' Check for New File
-                    If Not NxtWrd = "" Then
+                        ' Check for New File
+                        If Not NxtWrd = "" Then
 
-                        ' Add Path to Bare File Names
-                        If InStr(NxtWrd, IO.Path.DirectorySeparatorChar) = 0 Then NxtWrd = IO.Path.GetDirectoryName(LstDlg.FileName) & "\" & NxtWrd
+                            ' Add Path to Bare File Names
+                            If InStr(NxtWrd, IO.Path.DirectorySeparatorChar) = 0 Then NxtWrd = IO.Path.GetDirectoryName(LstDlg.FileName) & "\" & NxtWrd
 
-                        ' Add Source File
-                        If Not SrcLst.Items.Contains(NxtWrd) Then SrcLst.Items.Add(NxtWrd)
+                            ' Add Source File
+                            If Not SrcLst.Items.Contains(NxtWrd) Then SrcLst.Items.Add(NxtWrd)
 
-                    End If
+                        End If
 
-                Loop While Not NxtWrd Is Nothing
+                    Loop While Not NxtWrd Is Nothing
 
-                ' Close File
-                LstFil.Close()
+                    ' Close File
+                    LstFil.Close()
 
-            End Using
+                End Using
 
-        Catch
+            Catch
 
-            ' Display Message
-            MsgBox("Error Reading File!", vbExclamation)
+                ' Display Message
+                MsgBox("Error Reading File!", vbExclamation)
 
-        End Try
+            End Try
+
+        End Using
 
     End Sub
 
@@ -150,41 +161,43 @@ Public Class PriDwgUpdate
             ByVal e As System.EventArgs) Handles AddSav.Click
 
         ' File Dialog
-        Dim SavDlg As New SaveFileDialog
+        Using SavDlg As New SaveFileDialog
 
-        ' Set Properties
-        SavDlg.Title = "Create Data File"
-        ' The filter matches AddLst's dialog.
-        SavDlg.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
-        SavDlg.RestoreDirectory = True
+            ' Set Properties
+            SavDlg.Title = "Create Data File"
+            ' The filter matches AddLst's dialog.
+            SavDlg.Filter = "File Name List (*.txt)|*.txt|All files (*.*)|*.*"
+            SavDlg.RestoreDirectory = True
 
-        ' Browse Dialog
-        If SavDlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+            ' Browse Dialog
+            If SavDlg.ShowDialog() <> DialogResult.OK Then Exit Sub
 
-        ' Save Data Table
-        Try
+            ' Save Data Table
+            Try
 
-            ' Open Export File
-            Using FilOut As New System.IO.StreamWriter(SavDlg.FileName)
+                ' Open Export File
+                Using FilOut As New System.IO.StreamWriter(SavDlg.FileName)
 
-                ' Write Each Line
-                Dim RowCnt As Short
-                For RowCnt = 0 To SrcLst.Items.Count - 1
-                    ' The file holds one path per line, which is the format AddLst reads.
-                    FilOut.WriteLine(SrcLst.Items(RowCnt))
-                Next
+                    ' Write Each Line
+                    Dim RowCnt As Short
+                    For RowCnt = 0 To SrcLst.Items.Count - 1
+                        ' The file holds one path per line, which is the format AddLst reads.
+                        FilOut.WriteLine(SrcLst.Items(RowCnt))
+                    Next
 
-                ' Close File
-                FilOut.Close()
+                    ' Close File
+                    FilOut.Close()
 
-            End Using
+                End Using
 
-        Catch
+            Catch
 
-            ' Display Generic Error Message
-            MsgBox("Error Creating File!", vbExclamation)
+                ' Display Generic Error Message
+                MsgBox("Error Creating File!", vbExclamation)
 
-        End Try
+            End Try
+
+        End Using
 
     End Sub
 
@@ -213,8 +226,12 @@ Public Class PriDwgUpdate
         ' search ends only after the current drawing is finished.
         Dim FndDrw As String
 
+        ' Copy List
+        ' A copy is walked, as Clear and the Add buttons still run during the DoEvents pauses.
+        Dim DrwArr() As String = SrcLst.Items.Cast(Of String).ToArray()
+
         ' Process List
-        For Each FndDrw In SrcLst.Items
+        For Each FndDrw In DrwArr
 
             ' Set Add Switch
             ItmAdd = False
@@ -225,150 +242,162 @@ Public Class PriDwgUpdate
             ' Update Progress Title
             PrcFrm.Text = "Processing [" & IO.Path.GetFileName(FndDrw) & "]"
 
-            ' Check Compatibility
-            If SupExtEditor.DwgVersInt(FndDrw) > SupExtEditor.DwgVersMax() Then
+            ' Read Drawing
+            Try
 
-                ' Report Incompatible Drawing
-                SupExtEditor.EchoString(SupExtEditor.ActEdt, "[" & _
-                        IO.Path.GetFileName(FndDrw) & "] Incompatible Drawing!", True)
+                ' Check Compatibility
+                If SupExtEditor.DwgVersInt(FndDrw) > SupExtEditor.DwgVersMax() Then
 
-            Else
+                    ' Report Incompatible Drawing
+                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "[" & _
+                            IO.Path.GetFileName(FndDrw) & "] Incompatible Drawing!", True)
 
-                ' Check File in Database
-                Using ReaDb As New Autodesk.AutoCAD.DatabaseServices.Database(False, True)
+                Else
 
-                    ' Read
-                    Using ExtTrn As Autodesk.AutoCAD.DatabaseServices.Transaction = _
-                            ReaDb.TransactionManager.StartTransaction
+                    ' Check File in Database
+                    Using ReaDb As New Autodesk.AutoCAD.DatabaseServices.Database(False, True)
 
-                        ' Read DwgFile into Database Variable
-                        ReaDb.ReadDwgFile(FndDrw, IO.FileShare.ReadWrite, False, Nothing)
+                        ' Read
+                        Using ExtTrn As Autodesk.AutoCAD.DatabaseServices.Transaction = _
+                                ReaDb.TransactionManager.StartTransaction
 
-                        ' Open the Block Table
-                        Using DwgBlkTbl As Autodesk.AutoCAD.DatabaseServices.BlockTable = _
-                                ReaDb.BlockTableId.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+                            ' Read DwgFile into Database Variable
+                            ReaDb.ReadDwgFile(FndDrw, IO.FileShare.ReadWrite, False, Nothing)
 
-                            ' Declarations
-                            Dim BtrTbl As Autodesk.AutoCAD.DatabaseServices.ObjectId
-                            ' One outdated link is enough. Exit For leaves the entity loop, and
-                            ' the ItmAdd test at the top of the layout loop then leaves that loop
-                            ' too.
-                            Dim BtrRcd As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord
-                            Dim EntObj As Autodesk.AutoCAD.DatabaseServices.ObjectId
-                            Dim DrwEnt As Autodesk.AutoCAD.DatabaseServices.Entity
-                            Dim BlkRef As Autodesk.AutoCAD.DatabaseServices.BlockReference
-                            Dim BlkTbl As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord
+                            ' Open the Block Table
+                            Using DwgBlkTbl As Autodesk.AutoCAD.DatabaseServices.BlockTable = _
+                                    ReaDb.BlockTableId.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
-                            ' Open the each layout BlockTableRecord
-                            For Each BtrTbl In DwgBlkTbl
+                                ' Declarations
+                                Dim BtrTbl As Autodesk.AutoCAD.DatabaseServices.ObjectId
+                                ' One outdated link is enough. Exit For leaves the entity loop, and
+                                ' the ItmAdd test at the top of the layout loop then leaves that loop
+                                ' too.
+                                Dim BtrRcd As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord
+                                Dim EntObj As Autodesk.AutoCAD.DatabaseServices.ObjectId
+                                Dim DrwEnt As Autodesk.AutoCAD.DatabaseServices.Entity
+                                Dim BlkRef As Autodesk.AutoCAD.DatabaseServices.BlockReference
+                                Dim BlkTbl As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord
 
-                                ' Check Break Switch
-                                If ItmAdd Then Exit For
+                                ' Open the each layout BlockTableRecord
+                                For Each BtrTbl In DwgBlkTbl
 
-                                ' Open
-                                BtrRcd = ExtTrn.GetObject(BtrTbl, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+                                    ' Check Break Switch
+                                    If ItmAdd Then Exit For
 
-                                ' Check BlockTableRecord is a Layout
-                                If Not BtrRcd.IsLayout Then Continue For
+                                    ' Open
+                                    BtrRcd = ExtTrn.GetObject(BtrTbl, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
-                                ' Open each Entity in BlockTableRecord
-                                For Each EntObj In BtrRcd
+                                    ' Check BlockTableRecord is a Layout
+                                    If Not BtrRcd.IsLayout Then Continue For
 
-                                    ' Open Drawing Entity
-                                    DrwEnt = ExtTrn.GetObject(EntObj, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+                                    ' Open each Entity in BlockTableRecord
+                                    For Each EntObj In BtrRcd
 
-                                    ' Check Entity is a Block Reference
-                                    If TypeOf DrwEnt Is Autodesk.AutoCAD.DatabaseServices.BlockReference Then
+                                        ' Open Drawing Entity
+                                        DrwEnt = ExtTrn.GetObject(EntObj, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
-                                        ' Retrieve Block Reference
-                                        BlkRef = DrwEnt
+                                        ' Check Entity is a Block Reference
+                                        If TypeOf DrwEnt Is Autodesk.AutoCAD.DatabaseServices.BlockReference Then
 
-                                        ' Check for WD2CAD Detail Link Block
-                                        BlkTbl = ExtTrn.GetObject(BlkRef.BlockTableRecord, _
-                                                Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
-                                        ' Only block definitions whose names begin with WD2CAD_
-                                        ' are checked. The match is case-sensitive.
-                                        If Not BlkTbl.Name.StartsWith("WD2CAD_") Then Continue For
+                                            ' Retrieve Block Reference
+                                            BlkRef = DrwEnt
 
-                                        ' Get XData
-                                        Using DrwDat As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = DrwEnt.XData
+                                            ' Check for WD2CAD Detail Link Block
+                                            BlkTbl = ExtTrn.GetObject(BlkRef.BlockTableRecord, _
+                                                    Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+                                            ' Only block definitions whose names begin with WD2CAD_
+                                            ' are checked. The match is case-sensitive.
+                                            If Not BlkTbl.Name.StartsWith("WD2CAD_") Then Continue For
 
-                                            ' Check AttData
-                                            If Not DrwDat Is Nothing Then
+                                            ' Get XData
+                                            Using DrwDat As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = DrwEnt.XData
 
-                                                ' Copy Result Buffer to Array
-                                                Dim AttDat As New List(Of String)
-                                                ' Every XData value is converted to a string in
-                                                ' order, including the leading application name, so
-                                                ' the indexes below count from that name.
-                                                Dim ChkDat As Autodesk.AutoCAD.DatabaseServices.TypedValue
-                                                For Each ChkDat In DrwDat
-                                                    AttDat.Add(ChkDat.Value.ToString)
-                                                Next
+                                                ' Check AttData
+                                                If Not DrwDat Is Nothing Then
 
-                                                ' Capture Values
-                                                Dim SrcFil As String = ""
-                                                ' SavDat is filled by VB string-to-date conversion
-                                                ' from the stored XData text.
-                                                Dim SavDat As DateTime
-                                                ' The first value names the writing application and
-                                                ' the second its format version. Version 1.0 keeps
-                                                ' the save date at index 3 and version 2.0 keeps it
-                                                ' at index 4, with the source file at index 2 in
-                                                ' both. Any other name or version leaves SrcFil
-                                                ' empty, so the File.Exists test below skips the
-                                                ' block.
-                                                Select Case AttDat(0)
-                                                    Case "DSTP_WD2CAD"
-                                                        Select Case AttDat(1)
-                                                            Case "1.0"
-                                                                SrcFil = AttDat(2)
-                                                                SavDat = AttDat(3)
-                                                            Case "2.0"
-                                                                SrcFil = AttDat(2)
-                                                                SavDat = AttDat(4)
-                                                        End Select
-                                                End Select
-                                                ' A relative path is seen from the drawing that holds it.
-                                                If IsRelativeName(SrcFil) Then SrcFil = GetRelativeRev(FndDrw, SrcFil)
+                                                    ' Copy Result Buffer to Array
+                                                    Dim AttDat As New List(Of String)
+                                                    ' Every XData value is converted to a string in
+                                                    ' order, including the leading application name, so
+                                                    ' the indexes below count from that name.
+                                                    Dim ChkDat As Autodesk.AutoCAD.DatabaseServices.TypedValue
+                                                    For Each ChkDat In DrwDat
+                                                        AttDat.Add(ChkDat.Value.ToString)
+                                                    Next
 
-                                                ' Check Data
-                                                If IO.File.Exists(SrcFil) Then
+                                                    ' Capture Values
+                                                    Dim SrcFil As String = ""
+                                                    ' SavDat is filled by VB string-to-date conversion
+                                                    ' from the stored XData text.
+                                                    Dim SavDat As DateTime
+                                                    ' The first value names the writing application and
+                                                    ' the second its format version. Version 1.0 keeps
+                                                    ' the save date at index 3 and version 2.0 keeps it
+                                                    ' at index 4, with the source file at index 2 in
+                                                    ' both. Any other name or version leaves SrcFil
+                                                    ' empty, so the File.Exists test below skips the
+                                                    ' block.
+                                                    Select Case AttDat(0)
+                                                        Case "DSTP_WD2CAD"
+                                                            Select Case AttDat(1)
+                                                                Case "1.0"
+                                                                    SrcFil = AttDat(2)
+                                                                    SavDat = AttDat(3)
+                                                                Case "2.0"
+                                                                    SrcFil = AttDat(2)
+                                                                    SavDat = AttDat(4)
+                                                            End Select
+                                                    End Select
+                                                    ' A relative path is seen from the drawing that holds it.
+                                                    If IsRelativeName(SrcFil) Then SrcFil = GetRelativeRev(FndDrw, SrcFil)
 
-                                                    ' Read Saved File Time
-                                                    Dim FleDat As DateTime = FileDateTime(SrcFil)
+                                                    ' Check Data
+                                                    If IO.File.Exists(SrcFil) Then
 
-                                                    ' Calculate Age
-                                                    Dim NewDif As Long = DateDiff("n", SavDat, FleDat)
+                                                        ' Read Saved File Time
+                                                        Dim FleDat As DateTime = FileDateTime(SrcFil)
 
-                                                    ' Compare Date Differences
-                                                    If NewDif > 0 Then
+                                                        ' Calculate Age
+                                                        Dim NewDif As Long = DateDiff("n", SavDat, FleDat)
 
-                                                        ' Set Add Switch
-                                                        ItmAdd = True
+                                                        ' Compare Date Differences
+                                                        If NewDif > 0 Then
 
-                                                        ' Close Open Item
-                                                        Exit For
+                                                            ' Set Add Switch
+                                                            ItmAdd = True
+
+                                                            ' Close Open Item
+                                                            Exit For
+
+                                                        End If
 
                                                     End If
 
                                                 End If
 
-                                            End If
+                                            End Using
 
-                                        End Using
+                                        End If
 
-                                    End If
-
+                                    Next
                                 Next
-                            Next
+                            End Using
+
                         End Using
 
                     End Using
 
-                End Using
+                End If
 
-            End If
+            Catch
+
+                ' Report Unreadable Drawing
+                ' A missing, locked or corrupt drawing is not listed and still counts toward progress.
+                SupExtEditor.EchoString(SupExtEditor.ActEdt, "[" & _
+                        IO.Path.GetFileName(FndDrw) & "] Error Reading Drawing!", True)
+
+            End Try
 
             ' Add Item to ListBox
             If ItmAdd Then
@@ -383,7 +412,7 @@ Public Class PriDwgUpdate
             PrsCnt += 1
 
             ' Update Progress
-            Dim PrcPct As Short = CInt(PrsCnt / SrcLst.Items.Count * 100)
+            Dim PrcPct As Short = CInt(PrsCnt / DrwArr.Length * 100)
 
             ' Update Progress Indicator
             ProBar.Value = CInt(PrcPct)
@@ -558,10 +587,17 @@ Public Class PriDwgUpdate
                 PrcFrm.Text = "Processing [" & FilNam & "]"
 
                 ' Perform Updates
-                ChkItm = AcdApp.Documents.Open(FilNam)
-                ' Closing with True saves the drawing, so the copy opened by the hidden instance
-                ' is written back to disk.
-                ChkItm.Close(True)
+                Try
+                    ChkItm = AcdApp.Documents.Open(FilNam)
+                    ' Closing with True saves the drawing, so the copy opened by the hidden instance
+                    ' is written back to disk.
+                    ChkItm.Close(True)
+                Catch
+                    ' Report Failed Update
+                    ' The rest are still processed before the hidden instance quits.
+                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "[" & _
+                            IO.Path.GetFileName(FilNam) & "] Error Updating Drawing!", True)
+                End Try
 
             End If
 
