@@ -34,7 +34,7 @@ Public Class Part002ExportTests
     End Function
 
     Private Shared ReadOnly Attributed As String() = {
-        "BLOCK|handle=10|name=TAG", "ATTDEF|handle=11|owner=10|height=1|tag=NUM", "ATTDEF|handle=12|owner=10|height=1|tag=DESC",
+        "BLOCK|handle=10|name=TAG", "ATTDEF|handle=11|owner=10|height=1|tag=NUM", "ATTDEF|handle=12|owner=10|height=1|tag=DESC", "ATTDEF|handle=13|owner=10|height=1|tag=NOTE",
         "BLOCK|handle=20|name=OTHER", "ATTDEF|handle=21|owner=20|height=1|tag=X"}
 
     Private Shared Function Insert(handle As Integer, block As String, position As String, ParamArray attributes As String()) As String()
@@ -77,10 +77,10 @@ Public Class Part002ExportTests
     <Fact>
     Public Sub TbeInsertsOfOneBlockBecomeAWordTableOfTheirAttributesTopToBottomThenLeftToRight()
         Dim ses As New HostSession()
-        ' Every insert holds DESC before NUM: the columns take the block's order of tags.
+        ' Every insert holds DESC before NUM and none holds NOTE: the columns take the block's order of tags, a missing one stays empty.
         Dim ins = {"5,0", "0,10", "3,5", "1,5", "9,10.001"}.SelectMany(Function(p, i) Insert(30 + 3 * i, "TAG", p & ",0", "tag=DESC|text=d" & i, "tag=NUM|text=" & p))
         Dim out = Icad(ses, Drawing(ses, Attributed.Concat(ins).ToArray()), "WD2CADTBE", "ALL", "WORD TYPE", "QUIT")
-        Assert.Equal(Rows("NUM|DESC", "9,10.001|d4", "0,10|d1", "1,5|d3", "3,5|d2", "5,0|d0"), Typed(out))
+        Assert.Equal(Rows("NUM|DESC|NOTE", "9,10.001|d4|", "0,10|d1|", "1,5|d3|", "3,5|d2|", "5,0|d0|"), Typed(out))
     End Sub
 
     <Fact>

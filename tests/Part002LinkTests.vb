@@ -106,8 +106,13 @@ Public Class Part002LinkTests
         Dim ses As New HostSession(), dwg = ses.PathOf("d.dwg")
         File.WriteAllText(dwg, "AC1032" & vbLf)
         Style(ses.Folder)
-        Dim out = Icad(ses, dwg, "WD2CADCN", "DIALOG", "CLICK OK", "CLICK Accept", "CLICK OK", "CLICK Cancel", "SAVE " & dwg, "QUIT")
+        ' Then Word runs, but its document is empty: nothing can be copied.
+        Dim empty = ses.PathOf("empty.rtf")
+        File.WriteAllText(empty, "{\rtf1\ansi }")
+        Dim out = Icad(ses, dwg, "WD2CADCN", "DIALOG", "CLICK OK", "CLICK Accept", "CLICK OK", "CLICK Cancel",
+                       "WORD OPEN " & empty, "WORD SELECT ALL", "WD2CADCN", "CLICK Accept", "DIALOG", "CLICK OK", "CLICK Cancel", "SAVE " & dwg, "QUIT")
         Assert.Contains("message: Microsoft Word does not appear to be running.", out)
+        Assert.Contains("message: Word Selection Could Not Be Copied!", out)
         Assert.Empty(Objects(dwg, "INSERT"))
     End Sub
 
@@ -149,6 +154,8 @@ Public Class Part002LinkTests
         Dim inserts = Objects(dwg, "INSERT")
         Assert.DoesNotContain(Stale, inserts(0))
         Assert.Contains(Stale, inserts(1))
+        ' The failed link keeps its stamp, so the next run tries it again.
+        Assert.Contains(Stale, inserts(2))
         Assert.Contains(Fresh, inserts(3))
         Dim texts = Objects(dwg, "MTEXT")
         Assert.EndsWith(";Second text", Assert.Single(texts, Function(t) t.Contains("owner=100" & vbTab)))

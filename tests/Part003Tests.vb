@@ -128,9 +128,14 @@ Public Class Part003Tests
     <Fact>
     Public Sub ManagerListsTheLinkThatCreateNewMade()
         Dim ses As New HostSession(), doc = Document(ses), dwg = ses.PathOf("new.dwg")
-        Dim out = Acad(ses, Nothing, "WORD OPEN " & doc, "WORD SELECT ALL", "WD2CADCN", "SET HorPos 10", "SET VerPos 20", "CLICK Accept", "DIALOG", "CLICK OK", "ESC",
+        ' First from an empty document: nothing can be copied, so nothing is linked.
+        Dim empty = ses.PathOf("empty.rtf")
+        File.WriteAllText(empty, "{\rtf1\ansi }")
+        Dim out = Acad(ses, Nothing, "WORD OPEN " & empty, "WORD SELECT ALL", "WD2CADCN", "CLICK Accept", "DIALOG", "CLICK OK", "ESC",
+                       "WORD OPEN " & doc, "WORD SELECT ALL", "WD2CADCN", "SET HorPos 10", "SET VerPos 20", "CLICK Accept", "DIALOG", "CLICK OK", "ESC",
                        "WD2CADMG", "PICK LnkGrd 0", "DIALOG", "CLICK TbrExl", "ESC", "EXCEL TYPE", "WORD TYPE", "SAVE " & dwg, "QUIT")
         Dim link = Text.RegularExpressions.Regex.Match(out, "LinkName Label ""Name: (WD2CAD_\d{14})""").Groups(1).Value
+        Assert.Contains("message: Word Selection Could Not Be Copied!", out)
         Assert.Contains("LnkFrm GroupBox ""Drawing Links (1)""", out)
         Assert.Contains("* " & link, out)
         Assert.Contains("Stored File:" & vbTab & doc, out)
@@ -144,11 +149,17 @@ Public Class Part003Tests
     <Fact>
     Public Sub UpdateRebuildsAChangedLinkStoredRelative()
         Dim ses As New HostSession(), doc = Document(ses), dwg = Linked(ses, "./doc.rtf")
+        ' A second link, to a bookmark that the document lacks.
+        File.AppendAllText(dwg, ("BLOCK|handle=3A|name=WD2CAD_20200101000001" & vbLf & "INSERT|handle=3F|block=WD2CAD_20200101000001|position=0,0,0|x1001=DSTP_WD2CAD" &
+                                 "|x1000=2.0|x1000=./doc.rtf|x1000=WD2CAD_20200101000001|x1000=01/01/2020 00:00:00|x1000=!Defaults|x1000=1.0").Replace("|", vbTab) & vbLf)
         ' Update on open is turned off first, so that WD2CADUS does the update.
-        Dim out = Acad(ses, Nothing, "WD2CADDE", "SET UpdOpn 0", "CLICK Accept", "OPEN " & dwg, "WD2CADUS", "2F", "SAVE", "QUIT")
+        Dim out = Acad(ses, Nothing, "WD2CADDE", "SET UpdOpn 0", "CLICK Accept", "OPEN " & dwg, "WD2CADUS", "2F 3F", "SAVE", "QUIT")
         Assert.Contains("DS> Processing (" & Bookmark & ") of (./doc.rtf) ... Done.", out)
+        Assert.Contains("DS> Processing (WD2CAD_20200101000001) of (./doc.rtf) ... Error!", out)
         Assert.Equal({"New text", "More text"}, Texts(dwg))
-        Assert.Contains("x1000=./doc.rtf" & vbTab & "x1000=" & Bookmark & vbTab & "x1000=" & File.GetLastWriteTime(doc).ToString & vbTab, Lines(dwg, "INSERT").Single())
+        Assert.Contains("x1000=./doc.rtf" & vbTab & "x1000=" & Bookmark & vbTab & "x1000=" & File.GetLastWriteTime(doc).ToString & vbTab, Lines(dwg, "INSERT")(0))
+        ' The failed link keeps its stamp, so the next run tries it again.
+        Assert.Contains(vbTab & "x1000=01/01/2020 00:00:00" & vbTab, Lines(dwg, "INSERT")(1))
     End Sub
 
     <Fact>
@@ -186,7 +197,7 @@ Public Class Part003Tests
         "TEXT|handle=A1|position=10,0,0|height=2|text=4", "TEXT|handle=A2|position=0,5,0|height=2|text=Part",
         "MTEXT|handle=A3|location=10,7,0|height=2|contents=Qty", "TEXT|handle=A4|position=0,0,0|height=2|text=Bolt",
         "BLOCK|handle=10|name=TAG", "ATTDEF|handle=11|owner=10|height=1|tag=NUM", "ATTDEF|handle=12|owner=10|height=1|tag=DESC",
-        "INSERT|handle=30|block=TAG|position=0,0,0", "ATTRIB|handle=31|owner=30|height=1|tag=NUM|text=2", "ATTRIB|handle=32|owner=30|height=1|tag=DESC|text=low",
+        "ATTDEF|handle=13|owner=10|height=1|tag=NOTE", "INSERT|handle=30|block=TAG|position=0,0,0", "ATTRIB|handle=31|owner=30|height=1|tag=NUM|text=2", "ATTRIB|handle=32|owner=30|height=1|tag=DESC|text=low",
         "INSERT|handle=40|block=TAG|position=0,9,0", "ATTRIB|handle=41|owner=40|height=1|tag=NUM|text=1", "ATTRIB|handle=42|owner=40|height=1|tag=DESC|text=high",
         "LTYPE|handle=90|name=DASHED", "LAYER|handle=91|name=Walls|color=1|linetype=DASHED|off=1|description=Outer walls",
         "LINE|handle=94|layer=Walls|start=0,0,0|end=10,0,0", "ACAD_TABLE|handle=97|widths=10,10|heights=3,3|cell0,0=a|cell0,1=b|cell1,0=c|cell1,1=d"}
@@ -195,7 +206,7 @@ Public Class Part003Tests
     Public Sub TextGridAndAttributesGoToNewWordTables()
         Dim ses As New HostSession()
         Dim out = Acad(ses, Drawing(ses, Exported), "WD2CADTAE", "", "A1 A2 A3 A4", "WORD TYPE", "WD2CADTBE", "30 40", "WORD TYPE", "QUIT")
-        Assert.Equal({"Part" & vbTab & "Qty" & vbLf & "Bolt" & vbTab & "4", "NUM" & vbTab & "DESC" & vbLf & "1" & vbTab & "high" & vbLf & "2" & vbTab & "low"}, Typed(out))
+        Assert.Equal({"Part" & vbTab & "Qty" & vbLf & "Bolt" & vbTab & "4", "NUM" & vbTab & "DESC" & vbTab & "NOTE" & vbLf & "1" & vbTab & "high" & vbTab & vbLf & "2" & vbTab & "low" & vbTab}, Typed(out))
     End Sub
 
     <Fact>

@@ -53,12 +53,16 @@ Public Class Part004Tests
         Style(ses.PathOf("job/Memo.WSS"), "2.5")
         Dim dwg = Drawing(ses, "job/links.dwg",
                           Link(&H30, "A", "2.0", "memo.rtf", "WD2CAD_A", written.AddDays(-1).ToString, "Memo", "1.0"),
-                          Link(&H40, "B", "2.0", "memo.rtf", "WD2CAD_B", written.ToString, "Memo", "1.0"))
-        Dim out = ses.Run("bcad", HostSession.Plugin("004"), dwg, "WD2CADUS", "32 42", "SAVE " & saved, "QUIT")
+                          Link(&H40, "B", "2.0", "memo.rtf", "WD2CAD_B", written.ToString, "Memo", "1.0"),
+                          Link(&H50, "C", "2.0", "memo.rtf", "WD2CAD_C", written.AddDays(-1).ToString, "Memo", "1.0"))
+        Dim out = ses.Run("bcad", HostSession.Plugin("004"), dwg, "WD2CADUS", "32 42 52", "SAVE " & saved, "QUIT")
         Assert.Contains("DS> Link [WD2CAD_B] Appears Unchanged, Skipped.", out)
         Assert.Contains("DS> Processing (WD2CAD_A) of (memo.rtf) ... Done.", out)
+        ' The document has no bookmark WD2CAD_C: the link fails and keeps its stamp, so the next run tries it again.
+        Assert.Contains("DS> Processing (WD2CAD_C) of (memo.rtf) ... Error!", out)
+        Assert.Contains(vbTab & "x1000=WD2CAD_C" & vbTab & "x1000=" & written.AddDays(-1).ToString & vbTab, Lines(saved, "INSERT")(2))
         Dim texts = Lines(saved, "MTEXT")
-        Assert.Equal(3, texts.Length)
+        Assert.Equal(4, texts.Length)
         Assert.Contains(texts, Function(t) t.Contains("owner=30") AndAlso t.Contains("height=2.5") AndAlso t.EndsWith(";First linked paragraph"))
         Assert.Contains(texts, Function(t) t.Contains("owner=30") AndAlso t.EndsWith(";Second linked paragraph"))
         Assert.Contains(texts, Function(t) t.Contains("owner=40") AndAlso t.EndsWith("=Old text B"))
@@ -115,6 +119,7 @@ Public Class Part004Tests
             Fields("BLOCK", "handle=30", "name=TAG"),
             Fields("ATTDEF", "handle=31", "owner=30", "height=1", "tag=NUM", "text="),
             Fields("ATTDEF", "handle=32", "owner=30", "height=1", "tag=DESC", "text="),
+            Fields("ATTDEF", "handle=34", "owner=30", "height=1", "tag=NOTE", "text="),
             Fields("LINE", "handle=33", "start=0,0,0", "end=1,1,0")}
         For Each ins In {"40,0,10,B2,Second", "43,0,20,A1,First", "46,5,10,C3,Third"}
             Dim v = ins.Split(","c), h = Convert.ToInt32(v(0), 16)
@@ -123,7 +128,8 @@ Public Class Part004Tests
             rows.Add(Fields("ATTRIB", "handle=" & Hex(h + 2), "owner=" & v(0), "height=1", "tag=DESC", "text=" & v(4)))
         Next
         Dim out = ses.Run("bcad", HostSession.Plugin("004"), Drawing(ses, "att.dwg", rows.ToArray()), "WD2CADTBE", "ALL", "WORD TYPE", "QUIT")
-        Assert.Contains(vbLf & "NUM" & vbTab & "DESC" & vbLf & "A1" & vbTab & "First" & vbLf & "B2" & vbTab & "Second" & vbLf & "C3" & vbTab & "Third" & vbLf, out)
+        ' No insert holds NOTE: its column stays empty.
+        Assert.Contains(vbLf & "NUM" & vbTab & "DESC" & vbTab & "NOTE" & vbLf & "A1" & vbTab & "First" & vbTab & vbLf & "B2" & vbTab & "Second" & vbTab & vbLf & "C3" & vbTab & "Third" & vbTab & vbLf, out)
     End Sub
 
     <Fact>

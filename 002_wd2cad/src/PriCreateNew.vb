@@ -30,6 +30,8 @@ Partial Public Class PriCreateNew
 						If SavFil.Checked Then
 							WrdCom.SaveFile
 						End If
+					Else
+						ErrMsg = "Word Selection Could Not Be Copied!"
 					End If
 					Cursor = Cursors.Default
 				Else
@@ -37,8 +39,8 @@ Partial Public Class PriCreateNew
 					ErrMsg = WrdCom.LastError
 				End If
 			End Using
-			' ErrMsg stays empty unless Word was not connected, so the block is inserted only
-			' after the selection was copied into the block definition.
+			' ErrMsg stays empty only when Word was connected and the selection was copied into
+			' the block definition, so the block is inserted only then.
 			If IsInvalid(ErrMsg) Then
 				Dim BlkRec As BlockTableRecord = BlkID.GetObject(OpenMode.ForRead)
 				Dim InsPnt As New Point3d(HorPos.Text.ToDouble(), VerPos.Text.ToDouble(), 0.0)
@@ -88,6 +90,7 @@ Partial Public Class PriCreateNew
 					Else
 						LnkFrm.ShowDialog()
 					End If
+					LnkFrm.Dispose()
 				End If
 			Else
 				MsgBox(ErrMsg, MsgBoxStyle.Exclamation, "WD2CAD Error")

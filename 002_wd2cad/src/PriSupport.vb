@@ -97,7 +97,7 @@ Public Module PriSupport
                                 SupGenSystem.DoEvents()
                             End If
                         End Using
-                        LnkDat.OrgDat = IO.File.GetLastWriteTime(LnkDat.FilAct).ToString
+                        If TagSet = False Then LnkDat.OrgDat = IO.File.GetLastWriteTime(LnkDat.FilAct).ToString
                         LinkDataSet(UseVal, LnkDat)
                         XdataSet(UseObj, UseCod, UseVal)
                         If TagSet = False Then

@@ -95,9 +95,9 @@ Public Module SecAttrExport
                         ' the row index.
                         Dim NodAtt As Dictionary(Of String, String) = SupExtBlockRef.GetAttributes(SngNod.NodOid.GetObject(OpenMode.ForRead))
                         For Yor As Integer = 0 To TagLst.Count - 1
-                            ' Every insert must carry an attribute for each tag of the definition,
-                            ' or the dictionary lookup throws.
-                            LclTbl.Rows(Cnt)(Yor) = NodAtt(TagLst(Yor))
+                            ' An insert that lacks an attribute for a tag of the definition leaves
+                            ' its cell empty.
+                            If NodAtt.ContainsKey(TagLst(Yor)) Then LclTbl.Rows(Cnt)(Yor) = NodAtt(TagLst(Yor))
                         Next
                     Next
 

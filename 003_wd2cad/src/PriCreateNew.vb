@@ -46,13 +46,15 @@ Public Class PriCreateNew
                         If SavFil.Checked Then
                             Wrd.SaveFile()
                         End If
+                    Else
+                        ErrMsg = "Word Selection Could Not Be Copied!"
                     End If
                     Cursor = Cursors.Default
                 Else
                     '-- Error Handler
                     EchoString(ActEdt, Wrd.LastError, True)
-                    ' ErrMsg is set only in this branch. It is what sends the code to the message
-                    ' box instead of the insert.
+                    ' ErrMsg is set here or when the copy fails. It is what sends the code to the
+                    ' message box instead of the insert.
                     ErrMsg = Wrd.LastError
                 End If
             End Using
@@ -126,6 +128,7 @@ Public Class PriCreateNew
                         Else
                             LnkNot.ShowDialog()
                         End If
+                        LnkNot.Dispose()
                     End If
                 End If
             Else

@@ -138,7 +138,7 @@ Public Sub UpdateCollection()
                         End If
                     End Using
                     ' This timestamp is what UpdateDrawing compares against on the next run.
-                    XecPrp.OrgDat = IO.File.GetLastWriteTime(XecPrp.FilAct).ToString
+                    If ButFnd = False Then XecPrp.OrgDat = IO.File.GetLastWriteTime(XecPrp.FilAct).ToString
                     LinkDataSet(ArrVal, XecPrp)
                     SupExtEntity.XdataSet(BliObj, ArrSht, ArrVal)
                     If ButFnd = False Then

@@ -89,9 +89,8 @@ Public Sub AttrExportSub()
                     DtaBli = DatNde.NodOid.GetObject(OpenMode.ForRead)  ' read only
                     BtgSet = SupExtBlockRef.GetAttributes(DtaBli)       ' get attributes dictionary for block ref
                     For NodIdx = 0 To BjaLst.Count - 1                  ' for each tag in block:
-                        ' A reference that lacks one of the definition's tags makes Item throw,
-                        ' which ends the export before Word is started.
-                        BliTab.Rows(LstIdx).Item(NodIdx) = BtgSet.Item(BjaLst.Item(NodIdx)) ' get value
+                        ' A reference that lacks one of the definition's tags leaves its cell empty.
+                        If BtgSet.ContainsKey(BjaLst.Item(NodIdx)) Then BliTab.Rows(LstIdx).Item(NodIdx) = BtgSet.Item(BjaLst.Item(NodIdx)) ' get value
                     Next
                 Next
                 AcTrs.Commit()                                          '  Commit transaction

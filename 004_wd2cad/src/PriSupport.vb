@@ -90,9 +90,9 @@ Public Module PriSupport
                             End If
                         End Using
 
-                        ' Restamped with the file's current write time whatever the outcome;
-                        ' UpdateDrawing compares later edits against this value.
-                        LinDat.OrgDat = IO.File.GetLastWriteTime(LinDat.FilAct).ToString
+                        ' Restamped with the file's current write time only on success, so a failed
+                        ' link is tried again; UpdateDrawing compares later edits against this value.
+                        If Not (ErrChk) Then LinDat.OrgDat = IO.File.GetLastWriteTime(LinDat.FilAct).ToString
                         Call LinkDataSet(DatVal, LinDat) : Call NxtBlkRef.XdataSet(TypCod, DatVal)
                         If Not (ErrChk) Then EchoString(ActEdt, "DS> Processing (" & LinDat.LnkNam & ") of (" & DatVal(2) & ") ... Done.", True) _
                         Else EchoString(ActEdt, "DS> Processing (" & LinDat.LnkNam & ") of (" & DatVal(2) & ") ... Error!", True)

@@ -39,14 +39,14 @@ Public Module SecAttrExport
                     BlkDef = ActDbs.BlockTableId.GetObject(OpenMode.ForRead)
                     BlkRec = BlkDef.Item(CmpNam).GetObject(OpenMode.ForRead)
                     ' Columns come from the definition's tags; an instance lacking one of them
-                    ' makes the dictionary lookup below throw.
+                    ' gets an empty cell.
                     FldLst = BlkRec.TagList() : For Each NxtFld As String In FldLst : DatTab.Columns.Add(NxtFld, GetType(String)) : Next
                     For CntVar As Integer = 0 To (InsLst.Count - 1)
                         Dim CurOpt As VecPnt, CurIns As BlockReference, AttLst As Dictionary(Of String, String)
                         ' The table starts empty, so the new row's index equals CntVar.
                         DatTab.Rows.Add() : CurOpt = InsLst(CntVar) : CurIns = CurOpt.NodOid.GetObject(OpenMode.ForRead)
                         AttLst = CurIns.GetAttributes()
-                        For CntTag As Integer = 0 To (FldLst.Count - 1) : DatTab.Rows(CntVar).Item(CntTag) = AttLst(FldLst(CntTag)) : Next
+                        For CntTag As Integer = 0 To (FldLst.Count - 1) : DatTab.Rows(CntVar).Item(CntTag) = If(AttLst.ContainsKey(FldLst(CntTag)), AttLst(FldLst(CntTag)), "") : Next
                     Next
                     CadTrn.Commit()
                 End Using ' CadTrn = ActDbs.TransactionManager.StartTransaction()
