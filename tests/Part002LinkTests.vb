@@ -99,6 +99,16 @@ Public Class Part002LinkTests
         Assert.Contains("Bookmark " & name & ": 0 ", out)
         Assert.Contains("{\*\bkmkstart " & name & "}", File.ReadAllText(rtf))
         Assert.Contains("Zoom window", out)
+        ' A selection from the second row of the document's second table, whose last row has a cell across two columns.
+        Dim tables = ses.PathOf("tables.rtf"), dwt = ses.PathOf("t.dwg"), abc = "\trowd\cellx1000\cellx2000\cellx3000 \pard\intbl "
+        File.WriteAllText(tables, "{\rtf1\ansi{\fonttbl{\f0 Arial;}}\pard\f0 Intro\par\trowd\cellx1000\cellx2000 \pard\intbl A1\cell A2\cell\row\pard Middle\par" &
+                          abc & "a\cell b\cell c\cell\row" & abc & "d\cell e\cell f\cell\row\trowd\cellx2000\cellx3000 \pard\intbl wide\cell z\cell\row\pard End\par}")
+        File.WriteAllText(dwt, "AC1032" & vbLf)
+        Icad(ses, dwt, "WORD OPEN " & tables, "WORD SELECT 25 16", "WD2CADCN", "SET StyLst Standard", "CLICK Accept", "CLICK OK", "CLICK Cancel", "SAVE " & dwt, "QUIT")
+        Dim grid = Assert.Single(Objects(dwt, "ACAD_TABLE"))
+        For Each cell In {"merge=1,0,1,1", "cell0,0=\fArial|b0|i0;d", "cell0,2=\fArial|b0|i0;f", "cell1,0=\fArial|b0|i0;wide", "cell1,2=\fArial|b0|i0;z"}
+            Assert.Contains(cell, grid)
+        Next
     End Sub
 
     <Fact>

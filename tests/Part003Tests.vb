@@ -139,6 +139,15 @@ Public Class Part003Tests
         Dim ins = Assert.Single(Lines(dwg, "INSERT"))
         Assert.Contains("block=" & link & vbTab & "position=10,20,0", ins)
         Assert.Contains("x1001=DSTP_WD2CAD" & vbTab & "x1000=2.0" & vbTab & "x1000=" & doc & vbTab & "x1000=" & link, ins)
+        ' A selection from the second row of the document's second table, whose last row has a cell across two columns.
+        Dim tables = ses.PathOf("tables.rtf"), abc = "\trowd\cellx1000\cellx2000\cellx3000 \pard\intbl "
+        File.WriteAllText(tables, "{\rtf1\ansi{\fonttbl{\f0 Arial;}}\pard\f0 Intro\par\trowd\cellx1000\cellx2000 \pard\intbl A1\cell A2\cell\row\pard Middle\par" &
+                          abc & "a\cell b\cell c\cell\row" & abc & "d\cell e\cell f\cell\row\trowd\cellx2000\cellx3000 \pard\intbl wide\cell z\cell\row\pard End\par}")
+        Acad(ses, Nothing, "WORD OPEN " & tables, "WORD SELECT 25 16", "WD2CADCN", "CLICK Accept", "CLICK OK", "ESC", "SAVE " & dwg, "QUIT")
+        Dim grid = Assert.Single(Lines(dwg, "ACAD_TABLE"))
+        For Each cell In {"merge=1,0,1,1", "cell0,0=\fArial|b0|i0;d", "cell0,2=\fArial|b0|i0;f", "cell1,0=\fArial|b0|i0;wide", "cell1,2=\fArial|b0|i0;z"}
+            Assert.Contains(cell, grid)
+        Next
     End Sub
 
     <Fact>

@@ -77,8 +77,8 @@ Public Class WordComDriver
             For DtaRow = 0 To WrkGrd.RowCount - 1
                 For DtaCol = 0 To WrkGrd.ColumnCount - 1
                     ' DataGridView is indexed column first, while Word cells are 1-based. A cell
-                    ' whose Value is Nothing stops filling at that cell and the error is echoed.
-                    DtaTbl.Cell(DtaRow + 1, DtaCol + 1).Range.Text = WrkGrd(DtaCol, DtaRow).Value.ToString
+                    ' whose Value is Nothing, such as an empty one, gives an empty Word cell.
+                    DtaTbl.Cell(DtaRow + 1, DtaCol + 1).Range.Text = Convert.ToString(WrkGrd(DtaCol, DtaRow).Value)
                 Next
             Next
 
@@ -91,27 +91,31 @@ Public Class WordComDriver
         Dim DtaRng = _WrdApp.Selection.Range
 
         _WrdApp.ScreenUpdating = False
-        If RotAng = 0 Then
-            Dim DtaPic = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, False, True, DtaRng)
-            With DtaPic
-                ' The alternative text records the drawing's path.
-                .AlternativeText = FullName(ActEdt)
-                .Width *= HorScl
-                .Height *= VerScl
-            End With
-        Else
-            ' A rotated picture is added as a floating shape so Rotation can be set, then made
-            ' inline before scaling.
-            Dim DtaPic = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, False, True, , , , , DtaRng)
-            With DtaPic
-                .AlternativeText = FullName(ActEdt)
-                .Rotation = RotAng
-                .ConvertToInlineShape()
-                .Width *= HorScl
-                .Height *= VerScl
-            End With
-        End If
-        _WrdApp.ScreenUpdating = True
+        Try
+            If RotAng = 0 Then
+                Dim DtaPic = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, False, True, DtaRng)
+                With DtaPic
+                    ' The alternative text records the drawing's path.
+                    .AlternativeText = FullName(ActEdt)
+                    .Width *= HorScl
+                    .Height *= VerScl
+                End With
+            Else
+                ' A rotated picture is added as a floating shape so Rotation can be set, then made
+                ' inline before scaling.
+                Dim DtaPic = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, False, True, , , , , DtaRng)
+                With DtaPic
+                    .AlternativeText = FullName(ActEdt)
+                    .Rotation = RotAng
+                    .ConvertToInlineShape()
+                    .Width *= HorScl
+                    .Height *= VerScl
+                End With
+            End If
+        Finally
+            ' Screen updating is turned back on even when the insert fails.
+            _WrdApp.ScreenUpdating = True
+        End Try
     End Sub
     Public Sub AddTable(ByVal WrkTbl As DataTable)
         Try
@@ -261,11 +265,19 @@ Public Class WordComDriver
             If File.Exists(RtfTmp) Then
                 Using RtfCom As New RichTextBox
                     RtfCom.LoadFile(RtfTmp)
-                    ' Assigning Text replaces the RTF with plain uppercase text. An all-caps
-                    ' selection therefore loses its run formatting.
+                    ' An all-caps selection is upper-cased a letter at a time: the capital is
+                    ' put in just after the letter, whose formatting it takes, and the letter is
+                    ' removed, so that the formatting, tables and pictures stay.
                     If _WrdApp.Selection.Range.Font.AllCaps = True Then
-                        RtfCom.SelectAll()
-                        RtfCom.Text = RtfCom.Text.ToUpper
+                        Dim CapTxt As String = RtfCom.Text
+                        For ChrIdx = 0 To CapTxt.Length - 1
+                            If Char.IsLower(CapTxt(ChrIdx)) Then
+                                RtfCom.Select(ChrIdx + 1, 0)
+                                RtfCom.SelectedText = Char.ToUpper(CapTxt(ChrIdx))
+                                RtfCom.Select(ChrIdx, 1)
+                                RtfCom.SelectedText = ""
+                            End If
+                        Next
                     End If
                     If RtfCom.TextLength > 0 Then
                         Dim CurStp As Integer = 0
@@ -297,10 +309,14 @@ Public Class WordComDriver
                 EmptyContents(BlkRef, Nothing)
 
                 Dim RowIdx As Integer = 0, TabIdx As Integer = 0
+                ' The selected range is kept here because reading merged cells below moves the
+                ' selection. SelRow is the row where the selection starts when that is inside a
+                ' table (Information 13 gives -1 outside a table).
+                Dim SelRng = _WrdApp.Selection.Range
+                Dim SelRow As Integer = _WrdApp.Selection.Information(13)
 
                 ' Cell lines that follow one another form one table. The n-th such block is read
-                ' from ActiveDocument.Tables(n), so the selected tables must line up with the
-                ' document's tables from the first one on.
+                ' from SelRng.Tables(n), the n-th table of the selected range.
                 While RowIdx < RtfLst.Count
                     WrkWrd = RtfLst(RowIdx)
                     If WrkWrd.Contains("\cell") Then
@@ -325,8 +341,11 @@ Public Class WordComDriver
                             PosVer -= LinSpc
                             TabIdx += 1
 
-                            Dim DtaTbl = _WrdApp.ActiveDocument.Tables(TabIdx)
-                            Dim RowCnt As Integer = DtaTbl.Rows.Count
+                            Dim DtaTbl = SelRng.Tables(TabIdx)
+                            ' The cell lines hold only the selected rows: a first table that the
+                            ' selection enters part way down starts at Word row RowOfs + 1.
+                            Dim RowOfs As Integer = If(TabIdx = 1 AndAlso SelRow > 1, SelRow - 1, 0)
+                            Dim RowCnt As Integer = TabCon.Count
                             Dim ColCnt As Integer = DtaTbl.Columns.Count
 
                             Dim ColWid As New List(Of Double)
@@ -343,11 +362,11 @@ Public Class WordComDriver
                             ' Column widths are the widest cell per column, taken only from full
                             ' rows. A cell that cannot be read is skipped, leaving that column at
                             ' its current width.
-                            For ChkRow = 0 To DtaTbl.Rows.Count - 1
+                            For ChkRow = 0 To RowCnt - 1
                                 If TabCon(ChkRow) = ColCnt Then
                                     For ChkCol = 0 To DtaTbl.Columns.Count - 1
                                         Try
-                                            Dim CelWid As Single = DtaTbl.Cell(ChkRow + 1, ChkCol + 1).Width
+                                            Dim CelWid As Single = DtaTbl.Cell(RowOfs + ChkRow + 1, ChkCol + 1).Width
                                             ColWid(ChkCol) = Math.Max(ColWid(ChkCol), CelWid)
                                         Catch eX As System.Exception
                                         End Try
@@ -390,7 +409,7 @@ Public Class WordComDriver
                                         Dim NxtCel As Integer = ColWrk
 
                                         Try
-                                            Dim CelPro = DtaTbl.Cell(RowWrk, ColWrk)
+                                            Dim CelPro = DtaTbl.Cell(RowOfs + RowWrk, ColWrk)
                                             Dim CelTxt As String = CelPro.Range.Text
                                             ' Word cell text ends with an end-of-cell mark of two
                                             ' characters, which is removed here.
@@ -409,10 +428,13 @@ Public Class WordComDriver
                                                 If DtaTbl.UniForm = False Then
                                                     CelPro.Select()
                                                     DoEvents()
-                                                    Dim BegRow As Integer = _WrdApp.Selection.Information(13)
-                                                    Dim EndRow As Integer = _WrdApp.Selection.Information(14)
+                                                    Dim BegRow As Integer = _WrdApp.Selection.Information(13) - RowOfs
+                                                    Dim EndRow As Integer = Math.Min(_WrdApp.Selection.Information(14) - RowOfs, RowCnt)
                                                     Dim WrkCnt As Integer = Math.Max(ColWrk, LstCel)
                                                     Dim MerLst As Integer = Math.Max(ColWrk, LstCel)
+                                                    ' The text goes to the first column after an
+                                                    ' earlier span in this row.
+                                                    NxtCel = WrkCnt
                                                     Dim CelWid As Single = CelPro.Width
                                                     ' A cell wider than its own column spans further
                                                     ' columns. Column widths are subtracted from WrkCnt
@@ -461,8 +483,8 @@ Public Class WordComDriver
                                                     TabWrk.Cells(RowWrk - 1, NxtCel - 1).TextString = CelTxt
                                                 End If
 
-                                                TxtAli = DtaTbl.Cell(RowWrk, ColWrk).Range.ParagraphFormat.Alignment
-                                                CelAli = DtaTbl.Cell(RowWrk, ColWrk).VerticalAlignment
+                                                TxtAli = DtaTbl.Cell(RowOfs + RowWrk, ColWrk).Range.ParagraphFormat.Alignment
+                                                CelAli = DtaTbl.Cell(RowOfs + RowWrk, ColWrk).VerticalAlignment
                                                 ' Paragraph alignment 0, 1 and 2 (left, centre,
                                                 ' right) is combined with vertical alignment (top,
                                                 ' centre, bottom). Other paragraph alignments keep
@@ -471,29 +493,29 @@ Public Class WordComDriver
                                                     Case 0
                                                         Select Case CelAli
                                                             Case 0, 2
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.TopLeft
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.TopLeft
                                                             Case 1
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.MiddleLeft
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.MiddleLeft
                                                             Case 3
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.BottomLeft
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.BottomLeft
                                                         End Select
                                                     Case 1
                                                         Select Case CelAli
                                                             Case 0, 2
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.TopCenter
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.TopCenter
                                                             Case 1
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.MiddleCenter
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.MiddleCenter
                                                             Case 3
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.BottomCenter
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.BottomCenter
                                                         End Select
                                                     Case 2
                                                         Select Case CelAli
                                                             Case 0, 2
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.TopRight
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.TopRight
                                                             Case 1
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.MiddleRight
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.MiddleRight
                                                             Case 3
-                                                                TabWrk.Cells(RowWrk - 1, ColWrk - 1).Alignment = CellAlignment.BottomRight
+                                                                TabWrk.Cells(RowWrk - 1, NxtCel - 1).Alignment = CellAlignment.BottomRight
                                                         End Select
                                                 End Select
                                             End If
@@ -554,14 +576,17 @@ Public Class WordComDriver
                             ' continues below the image's actual lower edge.
                             PosVer = PicVie.GeometricExtents.MinPoint.Y
                             PosVer -= LinSpc * 0.75
-                            If WrpAbl AndAlso Math.Abs(PosVer) + PicVie.Height > WrpHgt Then
-                                Dim NewPos As Point3d = New Point3d(PagWid + WrpGap, -PosVer, 0)
+                            ' The wrap test and move take the image's top, PicPnt; PosVer, already
+                            ' below the image, moves up with it.
+                            If WrpAbl AndAlso Math.Abs(PicPnt.Y) + PicVie.Height > WrpHgt Then
+                                Dim NewPos As Point3d = New Point3d(PagWid + WrpGap, -PicPnt.Y, 0)
                                 Dim NewMov As Matrix3d = Matrix3d.Displacement(New Vector3d(NewPos.X, NewPos.Y, NewPos.Z))
                                 PicVie.TransformBy(PicVie.Ecs.PostMultiplyBy(NewMov))
 
                                 PosHor += PagWid + WrpGap
-                                PosVer = 0.0
+                                PosVer += NewPos.Y
                             End If
+                            TmpPic.Dispose()
                         End If
                         System.Windows.Forms.Clipboard.Clear()
                         RowIdx += 1

@@ -61,9 +61,8 @@ Public Class WordComDriver
             '
             For RowCnt As Integer = 0 To WrkGrd.RowCount - 1
                 For ColCnt As Integer = 0 To WrkGrd.ColumnCount - 1
-                    ' A cell whose Value is Nothing raises an error here. The catch below reports
-                    ' it and leaves the table partly filled.
-                    CurTbl.Cell(RowCnt + 1, ColCnt + 1).Range.Text = WrkGrd(ColCnt, RowCnt).Value.ToString
+                    ' A cell whose Value is Nothing, such as an empty one, gives an empty Word cell.
+                    CurTbl.Cell(RowCnt + 1, ColCnt + 1).Range.Text = Convert.ToString(WrkGrd(ColCnt, RowCnt).Value)
                 Next
             Next
             CurTbl.Columns.AutoFit()
@@ -75,29 +74,32 @@ Public Class WordComDriver
         Dim CurAnc As Object = _WrdApp.Selection.Range
         Dim ImgOid As Object
         _WrdApp.ScreenUpdating = False
-        ' An angle of 0 inserts an inline picture. Otherwise a floating shape is used so Rotation
-        ' can be set, then it is converted to inline.
-        If RotAng = 0 Then
-            ImgOid = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, False, True, CurAnc)
-            With ImgOid
-                ' The alternative text records the drawing's path.
-                .AlternativeText = FullName(ActEdt)
-                .Width *= HorScl
-                .Height *= VerScl
-            End With
-        Else
-            ImgOid = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, False, True, , , , , CurAnc)
-            With ImgOid
-                .AlternativeText = FullName(ActEdt)
-                .Rotation = RotAng
-                .ConvertToInlineShape 'Fix the height as well
-                ' Scaling is applied after the conversion so it acts on the inline size.
-                .Width *= HorScl
-                .Height *= VerScl
-            End With
-        End If
-        ' Screen updating is turned back on only when both insert paths complete.
-        _WrdApp.ScreenUpdating = True
+        Try
+            ' An angle of 0 inserts an inline picture. Otherwise a floating shape is used so Rotation
+            ' can be set, then it is converted to inline.
+            If RotAng = 0 Then
+                ImgOid = _WrdApp.ActiveDocument.InlineShapes.AddPicture(FilNam, False, True, CurAnc)
+                With ImgOid
+                    ' The alternative text records the drawing's path.
+                    .AlternativeText = FullName(ActEdt)
+                    .Width *= HorScl
+                    .Height *= VerScl
+                End With
+            Else
+                ImgOid = _WrdApp.ActiveDocument.Shapes.AddPicture(FilNam, False, True, , , , , CurAnc)
+                With ImgOid
+                    .AlternativeText = FullName(ActEdt)
+                    .Rotation = RotAng
+                    .ConvertToInlineShape 'Fix the height as well
+                    ' Scaling is applied after the conversion so it acts on the inline size.
+                    .Width *= HorScl
+                    .Height *= VerScl
+                End With
+            End If
+        Finally
+            ' Screen updating is turned back on even when the insert fails.
+            _WrdApp.ScreenUpdating = True
+        End Try
     End Sub
     ''' <param name="WrkTbl">A .Net Table</param>
     ''' <remarks></remarks>
@@ -289,10 +291,19 @@ Public Class WordComDriver
                 Try
                     RtfCtl.LoadFile(RtfFnm)
                     ' All caps is a display format that is not stored in the text, so the text is
-                    ' upper-cased here to match what Word shows.
+                    ' upper-cased here to match what Word shows, a letter at a time: the capital is
+                    ' put in just after the letter, whose formatting it takes, and the letter is
+                    ' removed, so that the formatting, tables and pictures stay.
                     If _WrdApp.Selection.Range.Font.AllCaps = True Then
-                        RtfCtl.SelectAll()
-                        RtfCtl.Text = RtfCtl.Text.ToUpper()
+                        Dim CapTxt As String = RtfCtl.Text
+                        For ChrIdx As Integer = 0 To CapTxt.Length - 1
+                            If Char.IsLower(CapTxt(ChrIdx)) Then
+                                RtfCtl.Select(ChrIdx + 1, 0)
+                                RtfCtl.SelectedText = Char.ToUpper(CapTxt(ChrIdx))
+                                RtfCtl.Select(ChrIdx, 1)
+                                RtfCtl.SelectedText = ""
+                            End If
+                        Next
                     End If
                     If RtfCtl.TextLength > 0 Then
                         '
@@ -338,6 +349,11 @@ Public Class WordComDriver
                 EmptyContents(BlkRec, Nothing)
                 Dim LinCnt As Integer = 0
                 Dim TblCnt As Integer = 0
+                ' Tables are read from the selected range, kept here because reading merged cells
+                ' below moves the selection. SelRow is the row where the selection starts when that
+                ' is inside a table (Information 13 gives -1 outside a table).
+                Dim SelRng As Object = _WrdApp.Selection.Range
+                Dim SelRow As Integer = _WrdApp.Selection.Information(13)    'wdStartOfRangeRowNumber
                 While (LinCnt < RawLst.Count)
                     Dim LinTxt As String = RawLst(LinCnt)
                     ' Consecutive RTF lines that contain \cell form one table. TblLen holds the
@@ -361,11 +377,12 @@ Public Class WordComDriver
                             ' A line space is left above each table.
                             Ofs -= LinSpc
                             TblCnt += 1
-                            ' TblCnt counts from the first table of the whole active document, not
-                            ' of the selection. The Nth table found in the fragment is matched to
-                            ' the Nth table of the document.
-                            Dim WrdTbl As Object = _WrdApp.ActiveDocument.Tables(TblCnt)
-                            Dim TblRws As Integer = WrdTbl.Rows.Count
+                            ' The Nth table found in the fragment is the Nth table of the selected
+                            ' range. The fragment holds only the selected rows: a first table that the
+                            ' selection enters part way down starts at Word row RowOfs + 1.
+                            Dim WrdTbl As Object = SelRng.Tables(TblCnt)
+                            Dim RowOfs As Integer = If(TblCnt = 1 AndAlso SelRow > 1, SelRow - 1, 0)
+                            Dim TblRws As Integer = TblLen.Count
                             Dim TblCls As Integer = WrdTbl.Columns.Count
                             Dim ColWid As New List(Of Double)
                             AddValues(ColWid, TblCls, 0.0)
@@ -377,13 +394,13 @@ Public Class WordComDriver
                                 TblWid = WrdTbl.Rows.LeftIndent * ColFac
                                 TblLft = TblWid
                             End If
-                            For RowCnt As Integer = 0 To WrdTbl.Rows.Count - 1
+                            For RowCnt As Integer = 0 To TblRws - 1
                                 ' Only rows with one \cell per column add to the column widths, so
                                 ' merged or spanning rows do not widen single columns.
                                 If TblLen(RowCnt) = TblCls Then
                                     For ColCnt As Integer = 0 To WrdTbl.Columns.Count - 1
                                         Try
-                                            Dim ColAtr As Single = WrdTbl.Cell(RowCnt + 1, ColCnt + 1).Width
+                                            Dim ColAtr As Single = WrdTbl.Cell(RowOfs + RowCnt + 1, ColCnt + 1).Width
                                             ColWid(ColCnt) = Math.Max(ColWid(ColCnt), ColAtr)
                                         Catch Exc As Exception
 
@@ -460,7 +477,7 @@ Public Class WordComDriver
                                         For CelCnt As Integer = 1 To TblCls
                                             Dim CelIdx As Integer = CelCnt
                                             Try
-                                                Dim CelRng As Object = WrdTbl.Cell(RowCnt, CelCnt)
+                                                Dim CelRng As Object = WrdTbl.Cell(RowOfs + RowCnt, CelCnt)
                                                 Dim StrNum As String = CelRng.Range.Text
                                                 ' Word cell text ends with a paragraph mark plus an
                                                 ' end-of-cell character, so the last two characters
@@ -479,13 +496,14 @@ Public Class WordComDriver
                                                     If WrdTbl.UniForm = False Then
                                                         CelRng.Select()
                                                         DoEvents()
-                                                        Dim StrNumLFn As Integer = _WrdApp.Selection.Information(13)    'wdStartOfRangeRowNumber
-                                                        Dim StrNumLLn As Integer = _WrdApp.Selection.Information(14)    'wdEndOfRangeRowNumber
+                                                        Dim StrNumLFn As Integer = _WrdApp.Selection.Information(13) - RowOfs    'wdStartOfRangeRowNumber
+                                                        Dim StrNumLLn As Integer = Math.Min(_WrdApp.Selection.Information(14) - RowOfs, TblRws)    'wdEndOfRangeRowNumber
                                                         ' ColCnt is one past the last column covered by the
                                                         ' previous merge in this row, so a later cell cannot
-                                                        ' start inside an earlier span.
+                                                        ' start inside an earlier span; its text goes there.
                                                         Dim StrNumLSt As Integer = Math.Max(CelCnt, ColCnt)
                                                         Dim StrNumLEn As Integer = Math.Max(CelCnt, ColCnt)
+                                                        CelIdx = StrNumLSt
                                                         '-------------------------------------------------------------------
                                                         ' Add a test for unmerged cells that are wider than normal
                                                         ' as inferred by the average column width
@@ -547,8 +565,8 @@ Public Class WordComDriver
                                                     Else
                                                         TblGrd.Cells(RowCnt - 1, CelIdx - 1).TextString = StrNum
                                                     End If
-                                                    Dim WrdAln As Integer = WrdTbl.Cell(RowCnt, CelCnt).Range.ParagraphFormat.Alignment
-                                                    Dim VerAln As Integer = WrdTbl.Cell(RowCnt, CelCnt).VerticalAlignment
+                                                    Dim WrdAln As Integer = WrdTbl.Cell(RowOfs + RowCnt, CelCnt).Range.ParagraphFormat.Alignment
+                                                    Dim VerAln As Integer = WrdTbl.Cell(RowOfs + RowCnt, CelCnt).VerticalAlignment
                                                     Select Case WrdAln
                                                         ' Justified paragraphs (3) and any other value fall
                                                         ' through and keep the alignment from the table
@@ -556,29 +574,29 @@ Public Class WordComDriver
                                                         Case 0      'wdAlignParagraphLeft
                                                             Select Case VerAln
                                                                 Case 0, 2       'wdCellAlignVerticalTop
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.TopLeft
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.TopLeft
                                                                 Case 1          'wdCellAlignVerticalCenter
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.MiddleLeft
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.MiddleLeft
                                                                 Case 3          'wdCellAlignVerticalBottom
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.BottomLeft
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.BottomLeft
                                                             End Select
                                                         Case 1      'wdAlignParagraphCenter
                                                             Select Case VerAln
                                                                 Case 0, 2       'wdCellAlignVerticalTop
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.TopCenter
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.TopCenter
                                                                 Case 1          'wdCellAlignVerticalCenter
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.MiddleCenter
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.MiddleCenter
                                                                 Case 3          'wdCellAlignVerticalBottom
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.BottomCenter
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.BottomCenter
                                                             End Select
                                                         Case 2 'wdAlignParagraphRight
                                                             Select Case VerAln
                                                                 Case 0, 2       'wdCellAlignVerticalTop
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.TopRight
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.TopRight
                                                                 Case 1          'wdCellAlignVerticalCenter
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.MiddleRight
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.MiddleRight
                                                                 Case 3          'wdCellAlignVerticalBottom
-                                                                    TblGrd.Cells(RowCnt - 1, CelCnt - 1).Alignment = CellAlignment.BottomRight
+                                                                    TblGrd.Cells(RowCnt - 1, CelIdx - 1).Alignment = CellAlignment.BottomRight
                                                             End Select
                                                     End Select
                                                 End If
@@ -659,14 +677,17 @@ Public Class WordComDriver
                             ' bottom of the image.
                             Ofs = RasRef.GeometricExtents.MinPoint.Y
                             Ofs -= (LinSpc * 0.75)
-                            If (WrpCol AndAlso (Math.Abs(Ofs) + RasRef.Height > WrpHgt)) Then
-                                Dim MvePnt As New Point3d(WrdWid + WrpGap, 0.0 - Ofs, 0.0)
+                            ' The wrap test and move take the image's top, InsPnt; Ofs, already
+                            ' below the image, moves up with it.
+                            If (WrpCol AndAlso (Math.Abs(InsPnt.Y) + RasRef.Height > WrpHgt)) Then
+                                Dim MvePnt As New Point3d(WrdWid + WrpGap, 0.0 - InsPnt.Y, 0.0)
                                 Dim MveVec As New Vector3d(MvePnt.X, MvePnt.Y, MvePnt.Z)
                                 Dim MveMtx As Matrix3d = Matrix3d.Displacement(MveVec)
                                 RasRef.TransformBy(RasRef.Ecs.PostMultiplyBy(MveMtx))
                                 OrdLft += (WrdWid + WrpGap)
-                                Ofs = 0.0               ' Reset below with table offset
+                                Ofs += MvePnt.Y
                             End If
+                            BmpImg.Dispose()
                         End If
                         Clipboard.Clear()
                         LinCnt += 1

@@ -239,6 +239,11 @@ Namespace OfficeStandIn.Word
                 Return New ParagraphFormat(Me)
             End Get
         End Property
+        Public ReadOnly Property Tables As Tables
+            Get
+                Return New Tables(Doc, Me)
+            End Get
+        End Property
 
         ''' <summary>Writes the range as RTF (Format 6, wdFormatRTF) in the form Mono's RichTextBox reads back,
         ''' a table row a paragraph with a "\cell" after each cell (see RtfWriter).</summary>

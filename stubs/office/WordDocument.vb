@@ -264,7 +264,7 @@ Namespace OfficeStandIn.Word
     ''' size, style and colour, table rows, bookmarks. For ExportFragment (export = True) a table row is
     ''' written as one paragraph with the text "\cell" after each cell, because that is all of a table that
     ''' survives Mono's RichTextBox, which SelectionToBlock reads the fragment with: it counts the "\cell"
-    ''' in each line's SelectedRtf and takes the cells themselves from ActiveDocument.Tables(n).</summary>
+    ''' in each line's SelectedRtf and takes the cells themselves from the selected range's Tables(n).</summary>
     Friend Class RtfWriter
         Private ReadOnly Doc As Document, Box As RichTextBox, Text As String, Export As Boolean
         Private ReadOnly Fonts As New List(Of String), Colors As New List(Of Integer), Body As New StringBuilder

@@ -19,24 +19,33 @@ Namespace OfficeStandIn.Word
         Friend VMerge As Integer
     End Class
 
+    ''' <summary>A document's tables, or a range's: those it takes in, wholly or in part (a collapsed range, the
+    ''' table it lies in).</summary>
     Public Class Tables
-        Private ReadOnly Doc As Document
+        Private ReadOnly Doc As Document, Rng As Range
 
-        Friend Sub New(doc As Document)
+        Friend Sub New(doc As Document, Optional rng As Range = Nothing)
             Me.Doc = doc
+            Me.Rng = rng
         End Sub
+
+        Private Function List() As List(Of Table)
+            Return Doc.TableList.OrderBy(Function(t) t.Start).Where(Function(t) Rng Is Nothing OrElse
+                (t.Start < Math.Max(Rng.[End], Rng.Start + 1) AndAlso t.RowLines().Last().End >= Rng.Start)).ToList()
+        End Function
 
         Public ReadOnly Property Count As Integer
             Get
-                Return Doc.TableList.Count
+                Return List().Count
             End Get
         End Property
 
-        ''' <summary>The Index-th table of the document from its start (1-based).</summary>
+        ''' <summary>The Index-th table from the start (1-based).</summary>
         Default Public ReadOnly Property Item(Index As Integer) As Table
             Get
-                If Index < 1 OrElse Index > Doc.TableList.Count Then Throw NoMember()
-                Return Doc.TableList.OrderBy(Function(t) t.Start).ElementAt(Index - 1)
+                Dim all = List()
+                If Index < 1 OrElse Index > all.Count Then Throw NoMember()
+                Return all(Index - 1)
             End Get
         End Property
 
