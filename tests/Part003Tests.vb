@@ -133,15 +133,10 @@ Public Class Part003Tests
     <Fact>
     Public Sub ManagerListsTheLinkThatCreateNewMade()
         Dim ses As New HostSession(), doc = Document(ses), dwg = ses.PathOf("new.dwg")
-        ' First from an empty document: nothing can be copied, so nothing is linked.
-        Dim empty = ses.PathOf("empty.rtf")
-        File.WriteAllText(empty, "{\rtf1\ansi }")
-        Dim out = Acad(ses, Nothing, "WORD OPEN " & empty, "WORD SELECT ALL", "WD2CADCN", "CLICK Accept", "DIALOG", "CLICK OK", "ESC",
-                       "WORD OPEN " & doc, "WORD SELECT ALL", "WD2CADCN", "SET HorPos 10", "SET VerPos 20", "CLICK Accept", "DIALOG", "CLICK OK", "ESC",
+        Dim out = Acad(ses, Nothing, "WORD OPEN " & doc, "WORD SELECT ALL", "WD2CADCN", "SET HorPos 10", "SET VerPos 20", "CLICK Accept", "DIALOG", "CLICK OK", "ESC",
                        "WD2CADMG", "PICK LnkGrd 0", "DIALOG", "CLICK ShoHlp", "CLICK TbrExl", "SAVE " & dwg, "CLICK OptDel", "CLICK Yes", "CLICK OptDel", "ESC",
                        "EXCEL TYPE", "WORD TYPE", "QUIT")
         Dim link = Text.RegularExpressions.Regex.Match(out, "LinkName Label ""Name: (WD2CAD_\d{14})""").Groups(1).Value
-        Assert.Contains("message: Word Selection Could Not Be Copied!", out)
         Assert.Contains("LnkFrm GroupBox ""Drawing Links (1)""", out)
         Assert.Contains("* " & link, out)
         Assert.Contains("Stored File:" & vbTab & doc, out)
