@@ -22,18 +22,18 @@ Friend Class CircleJig
         Return True
     End Function
     Protected Overrides Function Sampler(JigPmt As JigPrompts) As SamplerStatus
-        Dim AQD As New JigPromptDistanceOptions(vbLf & "DS> Radius:")
-        AQD.BasePoint = JigCen
-        AQD.UseBasePoint = True
-        AQD.UserInputControls = CType(96, UserInputControls)
-        Dim DR As PromptDoubleResult = JigPmt.AcquireDistance(AQD)
-        If DR.Status = PromptStatus.OK Then
+        Dim JigDst As New JigPromptDistanceOptions(vbLf & "DS> Radius:")
+        JigDst.BasePoint = JigCen
+        JigDst.UseBasePoint = True
+        JigDst.UserInputControls = UserInputControls.NoZeroResponseAccepted Or UserInputControls.NoNegativeResponseAccepted
+        Dim JigDs As PromptDoubleResult = JigPmt.AcquireDistance(JigDst)
+        If JigDs.Status = PromptStatus.OK Then
             ' An unchanged distance returns NoChange, so Update is skipped and the circle is not
             ' redrawn.
-            If DR.Value = JigRad Then
+            If JigDs.Value = JigRad Then
                 Return SamplerStatus.NoChange
             Else
-                JigRad = DR.Value
+                JigRad = JigDs.Value
                 Return SamplerStatus.OK
             End If
         Else
