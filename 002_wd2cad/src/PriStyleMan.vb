@@ -12,17 +12,17 @@ Public Class PriStyleMan
         ' The dialog is hidden so the user can pick in the drawing. It is shown again whatever the
         ' prompt result.
         Call SupExtEditor.FormHide(SupExtEditor.ActEdt, Me, False)
-        Dim PAS As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Image Indent:")
-        With PAS
+        Dim PromptOptions As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Image Indent:")
+        With PromptOptions
             ' The prompt itself rejects zero and negative distances, so a picked indent is always
             ' positive.
             .AllowZero = False
             .AllowNegative = False
         End With
-        Dim PAR As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PAS)
-        If PAR.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
+        Dim PromptResult As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PromptOptions)
+        If PromptResult.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
             ' Picked values are written with four decimals, for example 12.5 becomes "12.5000".
-            ImgInd.Text = PAR.Value.ToString("0.0000")
+            ImgInd.Text = PromptResult.Value.ToString("0.0000")
         End If
         Call SupExtEditor.FormShow(SupExtEditor.ActEdt, Me, False)
     End Sub
@@ -36,12 +36,12 @@ Public Class PriStyleMan
         ' The transaction wraps the layer table read and is committed even when the user picks
         ' nothing.
         Using Trans As Teigha.DatabaseServices.Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
-            Dim LIS As New List(Of String)
-            LIS.AddRange(SupExtDatabase.LayerList(SupExtDatabase.ActDbs, False).ToArray)
-            If LIS.Count > 0 Then
-                Dim PIK As String = GenSelectMod.SelectItem("Select Layer", LIS, False)
+            Dim LayLst As New List(Of String)
+            LayLst.AddRange(SupExtDatabase.LayerList(SupExtDatabase.ActDbs, False).ToArray)
+            If LayLst.Count > 0 Then
+                Dim SelLay As String = GenSelectMod.SelectItem("Select Layer", LayLst, False)
                 ' An empty pick, such as a cancelled selection, keeps the current layer text.
-                If PIK.Length > 0 Then InsLay.Text = PIK
+                If SelLay.Length > 0 Then InsLay.Text = SelLay
             End If
             Trans.Commit()
         End Using
@@ -63,9 +63,9 @@ Public Class PriStyleMan
         ' The dark theme is applied before the lists are filled, matching the editor's current
         ' theme.
         If SupExtEditor.DarkTheme(SupExtEditor.ActEdt) Then SupExtControls.SetDark(Me)
-        Dim SEE As List(Of String) = AppSupport.FindStylesAll("WSS")
-        For Each ELM As String In SEE
-            StyLst.Items.Add(IO.Path.GetFileNameWithoutExtension(ELM))
+        Dim LstSty As List(Of String) = AppSupport.FindStylesAll("WSS")
+        For Each CurSty As String In LstSty
+            StyLst.Items.Add(IO.Path.GetFileNameWithoutExtension(CurSty))
         Next
         ' Requires at least one WSS style to be found. Setting the index raises
         ' SelectedIndexChanged, which loads that preset into the controls.
@@ -73,14 +73,14 @@ Public Class PriStyleMan
         '
         ' Gather a list of the drawing's style names
         '
-        Dim STX As New List(Of String)
+        Dim LstOvr As New List(Of String)
         Using Trans As Teigha.DatabaseServices.Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
-            STX.AddRange(SupExtDatabase.StyleList(SupExtDatabase.ActDbs, False).ToArray)
-            STX.Sort()
+            LstOvr.AddRange(SupExtDatabase.StyleList(SupExtDatabase.ActDbs, False).ToArray)
+            LstOvr.Sort()
             ' The blank entry is added after sorting so it stays last. It lets the user clear the
             ' style override.
-            STX.Add("")
-            OvrFnt.Items.AddRange(STX.ToArray)
+            LstOvr.Add("")
+            OvrFnt.Items.AddRange(LstOvr.ToArray)
             Trans.Commit()
         End Using
         ' KeyPreview lets the form see Escape even when a child control has focus.
@@ -90,15 +90,15 @@ Public Class PriStyleMan
     Private Sub MainForm_VisibleChanged(ByVal sender As Object,
                                         ByVal e As EventArgs) Handles Me.VisibleChanged
         If Not Visible Then Exit Sub
-        Dim ISI As Boolean = False
-        For Each SCN As Screen In Screen.AllScreens
+        Dim IsIn As Boolean = False
+        For Each CurScr As Screen In Screen.AllScreens
             ' The whole form must fit inside a single screen's working area. A form that straddles
             ' two monitors, or is partly off-screen, is recentred on its parent.
-            If SCN.WorkingArea.Contains(New Rectangle(Left, Top, Width, Height)) Then
-                ISI = True : Exit For
+            If CurScr.WorkingArea.Contains(New Rectangle(Left, Top, Width, Height)) Then
+                IsIn = True : Exit For
             End If
         Next
-        If Not ISI Then Call CenterToParent()
+        If Not IsIn Then Call CenterToParent()
     End Sub
 
 
@@ -108,12 +108,12 @@ Public Class PriStyleMan
     Private Sub OvrSiz_Validating(ByVal sender As Object,
                                   ByVal e As ComponentModel.CancelEventArgs) Handles OvrSiz.Validating
         If OvrSiz.Text.Length > 0 AndAlso OvrSiz.Text.Contains("/") Then
-            Dim BPT() As String = Split(OvrSiz.Text, "/")
+            Dim Segs() As String = Split(OvrSiz.Text, "/")
             ' This turns a fraction into a decimal, for example "3/8" becomes 0.375000. A zero or
             ' empty denominator gives Infinity or NaN, and only the first two parts around "/" are
             ' used.
-            Dim BPR As Double = Val(BPT(0)) / Val(BPT(1))
-            OvrSiz.Text = Format(BPR, "0.000000")
+            Dim NewVal As Double = Val(Segs(0)) / Val(Segs(1))
+            OvrSiz.Text = Format(NewVal, "0.000000")
         End If
     End Sub
 
@@ -123,14 +123,14 @@ Public Class PriStyleMan
     Private Sub PagPik_Click(ByVal sender As Object,
                              ByVal e As EventArgs) Handles PagPik.Click
         Call SupExtEditor.FormHide(SupExtEditor.ActEdt, Me, False)
-        Dim PAS As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Page Width:")
-        With PAS
+        Dim PromptOptions As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Page Width:")
+        With PromptOptions
             .AllowZero = False
             .AllowNegative = False
         End With
-        Dim PAR As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PAS)
-        If PAR.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
-            PagWid.Text = PAR.Value.ToString("0.0000")
+        Dim PromptResult As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PromptOptions)
+        If PromptResult.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
+            PagWid.Text = PromptResult.Value.ToString("0.0000")
         End If
         Call SupExtEditor.FormShow(SupExtEditor.ActEdt, Me, False)
     End Sub
@@ -150,9 +150,9 @@ Public Class PriStyleMan
                               ByVal e As EventArgs) Handles StyKillExt.Click
         ' The default style is protected under any casing of its name.
         If LCase(StyLst.Text) <> "!defaults" Then
-            Dim SNG As String = My.Application.Info.DirectoryPath & "\Data\" & StyLst.Text & ".WSS"
-            If IO.File.Exists(SNG) Then
-                IO.File.Delete(SNG)
+            Dim StyPth As String = My.Application.Info.DirectoryPath & "\Data\" & StyLst.Text & ".WSS"
+            If IO.File.Exists(StyPth) Then
+                IO.File.Delete(StyPth)
                 ' The list entry is removed only after the file is deleted. If the file is absent,
                 ' nothing changes and no message is shown.
                 StyLst.Items.Remove(StyLst.SelectedItem)
@@ -169,35 +169,35 @@ Public Class PriStyleMan
     ' ********************************************************************
     Private Sub StySaveExt_Click(ByVal sender As Object,
                               ByVal e As EventArgs) Handles StySaveExt.Click
-        Dim SNM As String = GenInputMod.InputWindow("Enter the name to use for the external style file.  Do not include an extension, the application will append its own.",
+        Dim StyNam As String = GenInputMod.InputWindow("Enter the name to use for the external style file.  Do not include an extension, the application will append its own.",
                                                     "Save Style", StyLst.Text, SupGenForms.Center(SupExtEditor.WindowsRect(SupExtEditor.ActEdt))).Trim
-        If SNM = "" Then Exit Sub
+        If StyNam = "" Then Exit Sub
 
-        Dim UPR As Boolean = True
+        Dim SavSty As Boolean = True
         ' The same ".WSS" as the style search, the delete and the existence check use: file names
         ' keep their case where the system does not ignore it.
-        Dim FNM As String = My.Application.Info.DirectoryPath & "\Data\" & SNM & ".WSS"
+        Dim StyPth As String = My.Application.Info.DirectoryPath & "\Data\" & StyNam & ".WSS"
 
-        If IO.File.Exists(FNM) Then
+        If IO.File.Exists(StyPth) Then
             ' The save is refused when the file exists and is marked read-only. The attribute test
             ' is nonzero in that case.
-            If GetAttr(FNM) And FileAttribute.ReadOnly Then
+            If GetAttr(StyPth) And FileAttribute.ReadOnly Then
                 Call MsgBox("Selected file exists and is read-only! ", MsgBoxStyle.Exclamation, Text)
-                UPR = False
+                SavSty = False
             End If
         End If
 
-        If UPR Then
-            Dim PRM As Dictionary(Of String, String) = GetControls()
-            If AppSupport.SettingsWrite(FNM, PRM) = True Then
-                If StyLst.Items.Contains(SNM) = False Then
-                    StyLst.Items.Add(SNM)
+        If SavSty Then
+            Dim SetDic As Dictionary(Of String, String) = GetControls()
+            If AppSupport.SettingsWrite(StyPth, SetDic) = True Then
+                If StyLst.Items.Contains(StyNam) = False Then
+                    StyLst.Items.Add(StyNam)
                 End If
                 ' Selecting the saved name raises SelectedIndexChanged. The flag makes that
                 ' handler return early, so the preset just written is not read back over the
                 ' controls and the Save/Delete buttons keep their state.
                 IsInitializing = True
-                StyLst.Text = SNM
+                StyLst.Text = StyNam
                 IsInitializing = False
             End If
         End If
@@ -211,8 +211,8 @@ Public Class PriStyleMan
         If IsInitializing Then Exit Sub
         ' The preset must hold every key that SetControls reads directly. A missing key other than
         ' OvrFnt throws KeyNotFoundException.
-        Dim PNT As Dictionary(Of String, String) = AppSupport.SettingsRead(AppSupport.FindStyleByName(StyLst.Text, "WSS"))
-        Call SetControls(PNT)
+        Dim SetDic As Dictionary(Of String, String) = AppSupport.SettingsRead(AppSupport.FindStyleByName(StyLst.Text, "WSS"))
+        Call SetControls(SetDic)
 
         ' Save and Delete are enabled only when the selected style's file is in the application's
         ' Data folder. A style found anywhere else leaves both disabled.
@@ -255,11 +255,11 @@ Public Class PriStyleMan
     Private Sub WrpGap_Validating(ByVal sender As Object,
                                   ByVal e As ComponentModel.CancelEventArgs) Handles WrpGap.Validating
         If WrpGap.Text.Length > 0 AndAlso WrpGap.Text.Contains("/") Then
-            Dim SYS As New List(Of String)(WrpGap.Text.Split("/"c))
+            Dim Segs As New List(Of String)(WrpGap.Text.Split("/"c))
             ' This turns a fraction into a decimal, for example "3/8" becomes 0.3750. Only the
             ' first two parts around "/" are used.
-            Dim BPR As Double = SupExtStrings.ToDouble(SYS.Item(0)) / SupExtStrings.ToDouble(SYS.Item(1))
-            WrpGap.Text = BPR.ToString("0.0000")
+            Dim NewVal As Double = SupExtStrings.ToDouble(Segs.Item(0)) / SupExtStrings.ToDouble(Segs.Item(1))
+            WrpGap.Text = NewVal.ToString("0.0000")
         End If
     End Sub
 
@@ -269,14 +269,14 @@ Public Class PriStyleMan
     Private Sub WrpGapPik_Click(ByVal sender As Object,
                                 ByVal e As EventArgs) Handles WrpGapPik.Click
         Call SupExtEditor.FormHide(SupExtEditor.ActEdt, Me, False)
-        Dim PAS As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Wrap Gap Distance:")
-        With PAS
+        Dim PromptOptions As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Wrap Gap Distance:")
+        With PromptOptions
             .AllowZero = False
             .AllowNegative = False
         End With
-        Dim PAR As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PAS)
-        If PAR.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
-            WrpGap.Text = PAR.Value.ToString("0.0000")
+        Dim PromptResult As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PromptOptions)
+        If PromptResult.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
+            WrpGap.Text = PromptResult.Value.ToString("0.0000")
         End If
         Call SupExtEditor.FormShow(SupExtEditor.ActEdt, Me, False)
     End Sub
@@ -287,10 +287,10 @@ Public Class PriStyleMan
     Private Sub WrpHgt_Validating(ByVal sender As Object,
                                   ByVal e As ComponentModel.CancelEventArgs) Handles WrpHgt.Validating
         If WrpHgt.Text.Length > 0 AndAlso WrpHgt.Text.Contains("/") Then
-            Dim SYS As New List(Of String)(WrpHgt.Text.Split("/"c))
+            Dim Segs As New List(Of String)(WrpHgt.Text.Split("/"c))
             ' This has the same fraction handling as the gap field: "3/8" becomes 0.3750.
-            Dim BPR As Double = SupExtStrings.ToDouble(SYS.Item(0)) / SupExtStrings.ToDouble(SYS.Item(1))
-            WrpHgt.Text = BPR.ToString("0.0000")
+            Dim NewVal As Double = SupExtStrings.ToDouble(Segs.Item(0)) / SupExtStrings.ToDouble(Segs.Item(1))
+            WrpHgt.Text = NewVal.ToString("0.0000")
         End If
     End Sub
 
@@ -300,14 +300,14 @@ Public Class PriStyleMan
     Private Sub WrpHgtPik_Click(ByVal sender As Object,
                                 ByVal e As EventArgs) Handles WrpHgtPik.Click
         Call SupExtEditor.FormHide(SupExtEditor.ActEdt, Me, False)
-        Dim PAS As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Wrap Column Height:")
-        With PAS
+        Dim PromptOptions As New IntelliCAD.EditorInput.PromptDistanceOptions(vbCrLf & "DS> Wrap Column Height:")
+        With PromptOptions
             .AllowZero = False
             .AllowNegative = False
         End With
-        Dim PAR As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PAS)
-        If PAR.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
-            WrpHgt.Text = PAR.Value.ToString("0.0000")
+        Dim PromptResult As IntelliCAD.EditorInput.PromptDoubleResult = SupExtEditor.ActEdt.GetDistance(PromptOptions)
+        If PromptResult.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
+            WrpHgt.Text = PromptResult.Value.ToString("0.0000")
         End If
         Call SupExtEditor.FormShow(SupExtEditor.ActEdt, Me, False)
     End Sub
