@@ -366,7 +366,6 @@ Public Class PriStyleMan
         ImgInd.Text = SetDic("ImgInd")
         ImgScl.Text = SetDic("ImgScl")
         ColScl.Text = SetDic("ColScl")
-        ColScl.Text = SetDic("ColScl")
         WrdFnt.Text = SetDic("WrdFnt")
         InsLay.Text = SetDic("InsLay")
         ' OvrFnt is the only optional key, so presets without it still load and the combo box
