@@ -19,15 +19,15 @@ Public Class AppCommands
         Dim cuiExt As String = ""
         Dim ActCui As Object = Nothing
         Dim appName As String = My.Application.Info.ProductName
-        Dim AcadMenuGroups As Object
+        Dim MyMenuGroup As Object
 
         ' Check that a local CUI is already loaded, and if so, unload it first
 
-        For Each AcadMenuGroups In Application.AcadApplication.MenuGroups
+        For Each MyMenuGroup In Application.AcadApplication.MenuGroups
             ' Menu groups are matched to the product name ignoring case. A group that is already
             ' loaded is unloaded before the file is loaded again.
-            If AcadMenuGroups.Name.ToUpper = appName.ToUpper Then
-                ActCui = AcadMenuGroups
+            If MyMenuGroup.Name.ToUpper = appName.ToUpper Then
+                ActCui = MyMenuGroup
                 Exit For
             End If
         Next
@@ -42,14 +42,14 @@ Public Class AppCommands
         cuiExt = IIf(Autodesk.AutoCAD.ApplicationServices.Core.Application.Version.Major = 17, ".cui", ".cuix")
 
         ' Now load the CUI file and get our menu listed
-        Dim AcadCustomizationFiles As Object
+        Dim CurMnu As Object
         ActCui = Application.AcadApplication.MenuGroups.Load(cuiPath & appName & cuiExt)
 
         ' and if necessary, insert it in the menu bar
 
-        For Each AcadCustomizationFiles In ActCui.Menus
+        For Each CurMnu In ActCui.Menus
             ' Every menu in the loaded group is inserted into the menu bar at index 99.
-            AcadCustomizationFiles.InsertInMenuBar(99)
+            CurMnu.InsertInMenuBar(99)
         Next
 
     End Sub
@@ -128,14 +128,14 @@ Public Shared Sub WD2CADUS()
 Public Shared Sub WD2CADHLP()
         If VersionSupported() Then
 
-            Dim tStr1 As String = My.Application.Info.DirectoryPath
+            Dim Pth1 As String = My.Application.Info.DirectoryPath
             ' Keeps the path up to and including its last backslash, which is the parent folder.
             ' For example, "X:\a\bin" becomes "X:\a\", and the help file is
             ' "X:\a\Help\<product>.htm". With no backslash the prefix is empty and the path is
             ' relative.
-            Dim tStr2 As String = tStr1.Substring(0, InStrRev(tStr1, "\"))
-            Dim top As String = tStr2 & "Help\" & My.Application.Info.ProductName & ".htm"
-            System.Diagnostics.Process.Start(top)
+            Dim TopDir As String = Pth1.Substring(0, InStrRev(Pth1, "\"))
+            Dim Pth2 As String = TopDir & "Help\" & My.Application.Info.ProductName & ".htm"
+            System.Diagnostics.Process.Start(Pth2)
 
         End If
     End Sub
