@@ -7,13 +7,13 @@ Public NotInheritable Class AppAbout
 
     Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         If ActEdt.DarkTheme Then SetDark(Me)
-        Dim CadNam As String
+        Dim Title As String
         If My.Application.Info.Title.IsValid Then
-            CadNam = My.Application.Info.ProductName
+            Title = My.Application.Info.ProductName
         Else
-            CadNam = IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
+            Title = IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
         End If
-        Me.Text = String.Format("About {0}", CadNam)
+        Me.Text = String.Format("About {0}", Title)
         Me.PrdNam.Text = My.Application.Info.ProductName
         ' Set this before the file date below, which builds the assembly path from this label's
         ' text.
