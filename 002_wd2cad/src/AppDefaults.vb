@@ -19,10 +19,7 @@ Public Class AppDefaults
 
         If (DarkTheme(ActEdt)) Then
 
-            Dim Mne As Control
-            Mne = Me
-
-            Call SetDark(Mne)
+            Call SetDark(Me)
 
         End If
 

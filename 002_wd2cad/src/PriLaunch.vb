@@ -21,7 +21,6 @@ Module PriLaunch
                     ' Get Object Link Info ...
                     Dim UseCod() As Short = Nothing
                     Dim UseVal() As Object = Nothing
-                    Dim UseDct As New Dictionary(Of String, String)
                     If XdataGet(UseObj, "DSTP_WD2CAD", UseCod, UseVal) Then
                         Dim LnkDat As LinkDataType = LinkDataEval(UseVal)
                         Using UseWord As New WordComDriver(-2, True)

@@ -82,7 +82,6 @@ Public Class AppStartup
     End Sub
 
     Sub Terminate() Implements IExtensionApplication.Terminate
-        Dim DummyVariable As Integer = 0
     End Sub
 
     Private Sub CheckUpdate()
