@@ -18,8 +18,8 @@ Public Class AppStartup
             Dim appKey As Microsoft.Win32.RegistryKey = Registry.CurrentUser.CreateSubKey(RegTop)
             appKey.SetValue("DESCRIPTION", AppDes, Microsoft.Win32.RegistryValueKind.String)
             appKey.SetValue("LOADER", AppDll, Microsoft.Win32.RegistryValueKind.String)
-            appKey.SetValue("LOADCTRLS", &O2, Microsoft.Win32.RegistryValueKind.DWord)
-            appKey.SetValue("MANAGED", &O1, Microsoft.Win32.RegistryValueKind.DWord)
+            appKey.SetValue("LOADCTRLS", 2, Microsoft.Win32.RegistryValueKind.DWord)
+            appKey.SetValue("MANAGED", 1, Microsoft.Win32.RegistryValueKind.DWord)
             appKey.Close()
             Dim msgStr As String = vbCr & "*** " & AppNam & " Registered for Autoloading ***" & vbCrLf
             IntelliCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(msgStr)
