@@ -47,19 +47,19 @@ Partial Public Module AppSupport
         ' This folder and the Data folder are not checked for existence, so GetFiles throws if
         ' either is missing.
         WrkDir = Application.GetSystemVariable("DWGPREFIX")
-        Dim dirs() As String = Directory.GetFiles(WrkDir, "*." & FilExt, IO.SearchOption.TopDirectoryOnly)
-        StyFilLst.AddRange(dirs)
+        Dim FilLst() As String = Directory.GetFiles(WrkDir, "*." & FilExt, IO.SearchOption.TopDirectoryOnly)
+        StyFilLst.AddRange(FilLst)
 
         WrkDir = My.Application.Info.DirectoryPath & "\Data"
-        dirs = Directory.GetFiles(WrkDir, "*." & FilExt, IO.SearchOption.TopDirectoryOnly)
-        StyFilLst.AddRange(dirs)
+        FilLst = Directory.GetFiles(WrkDir, "*." & FilExt, IO.SearchOption.TopDirectoryOnly)
+        StyFilLst.AddRange(FilLst)
 
         Dim SupLst() As String = Split(ActEdt.SupportPath, ";")
         For Each WrkDir In SupLst
             ' Also skips blank entries left by leading, trailing or doubled semicolons.
             If Directory.Exists(WrkDir) Then
-                dirs = Directory.GetFiles(WrkDir, "*." & FilExt, IO.SearchOption.TopDirectoryOnly)
-                StyFilLst.AddRange(dirs)
+                FilLst = Directory.GetFiles(WrkDir, "*." & FilExt, IO.SearchOption.TopDirectoryOnly)
+                StyFilLst.AddRange(FilLst)
             End If
         Next
         Return StyFilLst
