@@ -151,7 +151,7 @@ Partial Public Module AppSupport
     Public Function VersionSupported() As Boolean
         Dim CurVer As Single = VersionNum()
         Dim MaxVer As Single = VersionMax()
-        ' Any version above 10.99 shows a message and returns False.
+        ' Any version above VersionMax (10.99; 24.99 in part 003) shows a message and returns False.
         If CurVer <= MaxVer Then
             Return True
         Else
