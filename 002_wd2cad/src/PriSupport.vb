@@ -73,7 +73,7 @@ Public Module PriSupport
                     Dim UseObj As BlockReference = UseEnt.GetObject(OpenMode.ForWrite)
                     Dim UseBlk As BlockTableRecord = UseObj.BlockTableRecord.GetObject(OpenMode.ForWrite)
                     If XdataGet(UseObj, "DSTP_WD2CAD", UseCod, UseVal) Then
-                        Dim TagSet As Boolean = True
+                        Dim ErrChk As Boolean = True
                         Dim LnkDat As LinkDataType = LinkDataEval(UseVal)
                         ' If the style file is missing, StySet keeps whatever the previous block,
                         ' or an earlier run, loaded.
@@ -88,19 +88,19 @@ Public Module PriSupport
                                 SetStatus(ActEdt(), "Waiting for Word Connection ... Connected.")
                                 SupGenSystem.DoEvents()
                                 If TestWd.ShowOpen(LnkDat.FilAct) AndAlso TestWd.ShowRange(LnkDat.LnkNam) Then
-                                    ' TagSet stays True, meaning error, unless the document opens,
+                                    ' ErrChk stays True, meaning error, unless the document opens,
                                     ' the range is found and the block is rebuilt.
-                                    TagSet = Not (TestWd.SelectionToBlock(UseBlk.ObjectId))
+                                    ErrChk = Not (TestWd.SelectionToBlock(UseBlk.ObjectId))
                                 End If
                             Else
                                 SetStatus(ActEdt(), "Waiting for Word Connection ... Failed !!!")
                                 SupGenSystem.DoEvents()
                             End If
                         End Using
-                        If TagSet = False Then LnkDat.OrgDat = IO.File.GetLastWriteTime(LnkDat.FilAct).ToString
+                        If ErrChk = False Then LnkDat.OrgDat = IO.File.GetLastWriteTime(LnkDat.FilAct).ToString
                         LinkDataSet(UseVal, LnkDat)
                         XdataSet(UseObj, UseCod, UseVal)
-                        If TagSet = False Then
+                        If ErrChk = False Then
                             ' Reports the stored link path, not the resolved file name.
                             EchoString(ActEdt(), "DS> Processing (" & LnkDat.LnkNam & ") of (" & UseVal(2) & ") ... Done.", True)
                         Else

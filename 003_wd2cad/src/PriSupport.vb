@@ -96,40 +96,40 @@ End Sub
 ''' </summary>
 Public Sub UpdateCollection()
 
-    Dim BliNam As String
-    Dim XecPrp As New AppSupport.LinkDataType
+    Dim StyPth As String
+    Dim LnkDat As New AppSupport.LinkDataType
 
     If AppPrcLst.Count > 0 Then
-        Using AcTrs As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+        Using UseTrans As Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
             Dim BliObj As BlockReference
-            Dim ButBli As BlockTableRecord
-            Dim ButFnd As Boolean
+            Dim BliRec As BlockTableRecord
+            Dim ErrChk As Boolean
             For Each ObjIdc As ObjectId In AppPrcLst
                 Dim ArrSht(6) As Short
                 Dim ArrVal(6) As Object
                 BliObj = ObjIdc.GetObject(OpenMode.ForWrite)
                 ' The definition is opened for write because the Word selection is written into
                 ' it, which changes every reference to that block.
-                ButBli = BliObj.BlockTableRecord.GetObject(OpenMode.ForWrite)
+                BliRec = BliObj.BlockTableRecord.GetObject(OpenMode.ForWrite)
                 If SupExtEntity.XdataGet(BliObj, "DSTP_WD2CAD", ArrSht, ArrVal) Then
-                    ButFnd = True
-                    XecPrp = LinkDataEval(ArrVal)
-                    BliNam = AppSupport.FindStyleByName(XecPrp.StyNam, "WSS")
-                    If BliNam <> "" Then
-                        StySet = AppSupport.SettingsRead(AppSupport.FindStyleByName(XecPrp.StyNam, "WSS"))
+                    ErrChk = True
+                    LnkDat = LinkDataEval(ArrVal)
+                    StyPth = AppSupport.FindStyleByName(LnkDat.StyNam, "WSS")
+                    If StyPth <> "" Then
+                        StySet = AppSupport.SettingsRead(AppSupport.FindStyleByName(LnkDat.StyNam, "WSS"))
                     Else
-                        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Style File [" & XecPrp.StyNam & "] Not Found, Using Previous Settings.", True)
+                        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Style File [" & LnkDat.StyNam & "] Not Found, Using Previous Settings.", True)
                     End If
-                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Processing (" & XecPrp.LnkNam & ") of (" & XecPrp.FilAct & ") ...", False)
+                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Processing (" & LnkDat.LnkNam & ") of (" & LnkDat.FilAct & ") ...", False)
                     Using WrdClt As New WordComDriver(-1, False)
                         If WrdClt.Connected Then
                             SupExtEditor.SetStatus(SupExtEditor.ActEdt, "Waiting for Word Connection ... Connected.")
                             SupGenSystem.DoEvents()
-                            If WrdClt.ShowOpen(XecPrp.FilAct) Then
-                                If WrdClt.ShowRange(XecPrp.LnkNam) Then
-                                    ' ButFnd stays True, meaning error, unless Word connects, the
+                            If WrdClt.ShowOpen(LnkDat.FilAct) Then
+                                If WrdClt.ShowRange(LnkDat.LnkNam) Then
+                                    ' ErrChk stays True, meaning error, unless Word connects, the
                                     ' file and range open, and the copy succeeds.
-                                    ButFnd = WrdClt.SelectionToBlock(ButBli.ObjectId) = False
+                                    ErrChk = WrdClt.SelectionToBlock(BliRec.ObjectId) = False
                                 End If
                             End If
                         Else
@@ -138,17 +138,17 @@ Public Sub UpdateCollection()
                         End If
                     End Using
                     ' This timestamp is what UpdateDrawing compares against on the next run.
-                    If ButFnd = False Then XecPrp.OrgDat = IO.File.GetLastWriteTime(XecPrp.FilAct).ToString
-                    LinkDataSet(ArrVal, XecPrp)
+                    If ErrChk = False Then LnkDat.OrgDat = IO.File.GetLastWriteTime(LnkDat.FilAct).ToString
+                    LinkDataSet(ArrVal, LnkDat)
                     SupExtEntity.XdataSet(BliObj, ArrSht, ArrVal)
-                    If ButFnd = False Then
-                        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Processing (" & XecPrp.LnkNam & ") of (" & ArrVal(2) & ") ... Done.", True)
+                    If ErrChk = False Then
+                        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Processing (" & LnkDat.LnkNam & ") of (" & ArrVal(2) & ") ... Done.", True)
                     Else
-                        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Processing (" & XecPrp.LnkNam & ") of (" & ArrVal(2) & ") ... Error!", True)
+                        SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Processing (" & LnkDat.LnkNam & ") of (" & ArrVal(2) & ") ... Error!", True)
                     End If
                 End If
             Next
-            AcTrs.Commit()
+            UseTrans.Commit()
         End Using
         SupExtEditor.SetStatus(SupExtEditor.ActEdt, "")
         ' Regenerates so the redefined blocks are redrawn.
@@ -159,55 +159,55 @@ End Sub
 
 Public Sub UpdateDrawing(ByVal PrcAll As Boolean)
 
-    Dim AcPrr As PromptSelectionResult
-    Dim AcTrs As Transaction
+    Dim UseSet As PromptSelectionResult
+    Dim UseTrans As Transaction
     Dim ArrSht(7) As Short
     Dim ArrVal(7) As Object
     Dim BliObj As BlockReference
     Dim DatTyp As New List(Of TypedValue)
     Dim EntFlt As SelectionFilter
-    Dim SetDay As Long
+    Dim DelLim As Long
     Dim SetLst As List(Of ObjectId)
-    Dim XecDat As DateTime
-    Dim XecDay As Long
-    Dim XecPrp As AppSupport.LinkDataType
+    Dim InpDte As DateTime
+    Dim ChkMin As Long
+    Dim LnkDat As AppSupport.LinkDataType
 
     ' Code 1001 filters on the registered application name, so only inserts carrying this app's
     ' xdata are offered.
     DatTyp.Add(New TypedValue(0, "INSERT"))
     DatTyp.Add(New TypedValue(1001, "DSTP_WD2CAD"))
     EntFlt = New SelectionFilter(DatTyp.ToArray)
-    AcPrr = Nothing
+    UseSet = Nothing
     If PrcAll = False Then
-        AcPrr = SupExtEditor.ActEdt.GetSelection(EntFlt)
+        UseSet = SupExtEditor.ActEdt.GetSelection(EntFlt)
     Else
-        AcPrr = SupExtEditor.ActEdt.SelectAll(EntFlt)
+        UseSet = SupExtEditor.ActEdt.SelectAll(EntFlt)
     End If
     ' A cancelled or empty selection leaves the previous queue and the drawing untouched.
-    If AcPrr.Value Is Nothing = False Then
-        If AcPrr.Value.GetObjectIds.Length > 0 Then
+    If UseSet.Value Is Nothing = False Then
+        If UseSet.Value.GetObjectIds.Length > 0 Then
             AppPrcLst.Clear()
-            SetLst = New List(Of ObjectId)(AcPrr.Value.GetObjectIds)
+            SetLst = New List(Of ObjectId)(UseSet.Value.GetObjectIds)
             ' The threshold is in minutes, defaulting to 0: stored 09:00 and file written 09:45
             ' give 45, which is queued unless DelTim is 45 or more.
-            SetDay = SupExtRegistry.RegGetValue("WD2CAD", "Defaults", "DelTim", 0)
+            DelLim = SupExtRegistry.RegGetValue("WD2CAD", "Defaults", "DelTim", 0)
             SupExtEditor.ProgressInit(SupExtEditor.ActEdt, "Evaluating Objects:", SetLst.Count)
-            AcTrs = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+            UseTrans = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
             Try
                 For Each ObjIdc As ObjectId In SetLst
                     BliObj = ObjIdc.GetObject(OpenMode.ForWrite)
                     If SupExtEntity.XdataGet(BliObj, "DSTP_WD2CAD", ArrSht, ArrVal) Then
-                        XecPrp = LinkDataEval(ArrVal)
-                        If IO.File.Exists(XecPrp.FilAct) Then
+                        LnkDat = LinkDataEval(ArrVal)
+                        If IO.File.Exists(LnkDat.FilAct) Then
                             Try         ' dependent on setting (21Jan2010)
-                                XecDat = IO.File.GetLastWriteTime(XecPrp.FilAct)        ' get "date last modified"
+                                InpDte = IO.File.GetLastWriteTime(LnkDat.FilAct)        ' get "date last modified"
                                 ' OrgDat is parsed with the current date settings, so a record
                                 ' written under another day/month order can fail here.
-                                XecDay = DateDiff("n", XecPrp.OrgDat, XecDat)
-                                If XecDay > SetDay Then
+                                ChkMin = DateDiff("n", LnkDat.OrgDat, InpDte)
+                                If ChkMin > DelLim Then
                                     AppPrcLst.Add(ObjIdc)
                                 Else
-                                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Link [" & XecPrp.LnkNam & "] Appears Unchanged, Skipped.", True)
+                                    SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Link [" & LnkDat.LnkNam & "] Appears Unchanged, Skipped.", True)
                                 End If
                             Catch ex As Exception
                                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> *** System Settings Date Format (MM/DD -vs- DD/MM) Error ***", True)
@@ -218,10 +218,10 @@ Public Sub UpdateDrawing(ByVal PrcAll As Boolean)
                     End If
                     SupExtEditor.ProgressBump(SupExtEditor.ActEdt)
                 Next
-                AcTrs.Commit()
+                UseTrans.Commit()
             Finally
-                If AcTrs IsNot Nothing Then
-                    AcTrs.Dispose()
+                If UseTrans IsNot Nothing Then
+                    UseTrans.Dispose()
                 End If
             End Try
             SupExtEditor.ProgressStop(SupExtEditor.ActEdt)
