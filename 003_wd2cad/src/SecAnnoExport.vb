@@ -10,45 +10,45 @@ Public Module SecAnnoExport
 ''' </summary>
 Public Sub AnnoExportSub()
 
-    Dim AcKwd As PromptKeywordOptions
-    Dim AcPsr As PromptResult
-    Dim AcPrr As PromptSelectionResult
-    Dim AcTrs As Transaction
+    Dim PrmOpts As PromptKeywordOptions
+    Dim PrmRslt As PromptResult
+    Dim SlcRsl As PromptSelectionResult
+    Dim LclTrn As Transaction
     Dim DocTab As DataGridView
     Dim EntFlt As SelectionFilter
     Dim DatTyp As List(Of TypedValue)
 
     SupExtEditor.SetCommandHelp(SupExtEditor.ActEdt, "")                            ' NEW (18Oct2011)
     Dim SubKey As String = "WD2CADTAE"
-    AcKwd = New PromptKeywordOptions(vbCrLf & "DS> Method:")
-    AcKwd.Keywords.Add("Linework")
-    AcKwd.Keywords.Add("Freetext")
+    PrmOpts = New PromptKeywordOptions(vbCrLf & "DS> Method:")
+    PrmOpts.Keywords.Add("Linework")
+    PrmOpts.Keywords.Add("Freetext")
     ' The last chosen method is remembered in the registry and offered as the default.
-    AcKwd.Keywords.Default = SupExtRegistry.RegGetValue("WD2CAD", SubKey, "ScnMth", "Freetext")
-    AcKwd.AllowNone = True
-    AcPsr = SupExtEditor.ActEdt.GetKeywords(AcKwd)
-    If AcPsr.Status = PromptStatus.OK Then
+    PrmOpts.Keywords.Default = SupExtRegistry.RegGetValue("WD2CAD", SubKey, "ScnMth", "Freetext")
+    PrmOpts.AllowNone = True
+    PrmRslt = SupExtEditor.ActEdt.GetKeywords(PrmOpts)
+    If PrmRslt.Status = PromptStatus.OK Then
         DocTab = Nothing
         ' Saved before selecting, so the choice is remembered even when the selection is
         ' cancelled.
-        SupExtRegistry.RegPutValue("WD2CAD", SubKey, "ScnMth", AcPsr.StringResult)
-        Select Case AcPsr.StringResult
+        SupExtRegistry.RegPutValue("WD2CAD", SubKey, "ScnMth", PrmRslt.StringResult)
+        Select Case PrmRslt.StringResult
             Case "Freetext"
                 DatTyp = New List(Of TypedValue)
                 ' A comma list in a type filter matches either entity type.
                 DatTyp.Add(New TypedValue(0, "TEXT,MTEXT"))
                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Select a Rectangular Array of Text/Mtext ...", True)
                 EntFlt = New SelectionFilter(DatTyp.ToArray)
-                AcPrr = SupExtEditor.ActEdt.GetSelection(EntFlt)
-                If AcPrr.Status = PromptStatus.OK Then
-                    AcTrs = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+                SlcRsl = SupExtEditor.ActEdt.GetSelection(EntFlt)
+                If SlcRsl.Status = PromptStatus.OK Then
+                    LclTrn = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                     Try
                         ' This transaction is never committed, so any change made inside it is
                         ' discarded when it is disposed.
-                        DocTab = SupExtText.Array2Table(New List(Of ObjectId)(AcPrr.Value.GetObjectIds), False, True)
+                        DocTab = SupExtText.Array2Table(New List(Of ObjectId)(SlcRsl.Value.GetObjectIds), False, True)
                     Finally
-                        If AcTrs IsNot Nothing Then
-                            AcTrs.Dispose()
+                        If LclTrn IsNot Nothing Then
+                            LclTrn.Dispose()
                         End If
                     End Try
                 End If
@@ -57,14 +57,14 @@ Public Sub AnnoExportSub()
                 DatTyp.Add(New TypedValue(0, "LINE"))
                 SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Select Line Objects Surrounding Text/Mtext ...", True)
                 EntFlt = New SelectionFilter(DatTyp.ToArray)
-                AcPrr = SupExtEditor.ActEdt.GetSelection(EntFlt)
-                If AcPrr.Status = PromptStatus.OK Then
-                    AcTrs = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+                SlcRsl = SupExtEditor.ActEdt.GetSelection(EntFlt)
+                If SlcRsl.Status = PromptStatus.OK Then
+                    LclTrn = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
                     Try
-                        DocTab = SupExtText.Array2Table(New List(Of ObjectId)(AcPrr.Value.GetObjectIds), True, True)
+                        DocTab = SupExtText.Array2Table(New List(Of ObjectId)(SlcRsl.Value.GetObjectIds), True, True)
                     Finally
-                        If AcTrs IsNot Nothing Then
-                            AcTrs.Dispose()
+                        If LclTrn IsNot Nothing Then
+                            LclTrn.Dispose()
                         End If
                     End Try
                 End If

@@ -9,23 +9,23 @@ Public Module SecAnnoExport
     ''' to a new Word table.
     ''' </summary>
     Public Sub AnnoExportSub()
-        Dim pKeOp As PromptKeywordOptions
-        Dim pKeRs As Bricscad.EditorInput.PromptResult, ExpMth As String
+        Dim PrmOpts As PromptKeywordOptions
+        Dim PrmRslt As Bricscad.EditorInput.PromptResult, LclCmd As String
         Dim SelFlt1 As SelectionFilter, SelFlt2 As SelectionFilter, SelPrm As PromptSelectionResult
 
         ActEdt.SetCommandHelp("")
-        ExpMth = "WD2CADTAE"
-        pKeOp = New PromptKeywordOptions(vbCrLf & "DS> Method:")
-        pKeOp.Keywords.Add("Linework") : pKeOp.Keywords.Add("Freetext")
+        LclCmd = "WD2CADTAE"
+        PrmOpts = New PromptKeywordOptions(vbCrLf & "DS> Method:")
+        PrmOpts.Keywords.Add("Linework") : PrmOpts.Keywords.Add("Freetext")
         ' The last method used is the default; AllowNone lets Enter accept it.
-        pKeOp.Keywords.Default = regGetValue("WD2CAD", ExpMth, "ScnMth", "Freetext") : pKeOp.AllowNone = True
-        pKeRs = ActEdt.GetKeywords(pKeOp)
-        If (pKeRs.Status = PromptStatus.OK) Then
+        PrmOpts.Keywords.Default = regGetValue("WD2CAD", LclCmd, "ScnMth", "Freetext") : PrmOpts.AllowNone = True
+        PrmRslt = ActEdt.GetKeywords(PrmOpts)
+        If (PrmRslt.Status = PromptStatus.OK) Then
             Dim WrkTab As DataGridView = Nothing
             ' Stored before selection, so the method is remembered even if the selection is
             ' cancelled.
-            Call regPutValue("WD2CAD", ExpMth, "ScnMth", pKeRs.StringResult)
-            Select Case pKeRs.StringResult
+            Call regPutValue("WD2CAD", LclCmd, "ScnMth", PrmRslt.StringResult)
+            Select Case PrmRslt.StringResult
                 Case "Freetext"
                     Dim NxtFlt As New List(Of TypedValue)
                     NxtFlt.Add(New TypedValue(0, "TEXT,MTEXT"))
@@ -57,7 +57,7 @@ Public Module SecAnnoExport
                     Call MSWApp.AddGrid(WrkTab) : MSWApp.WordOpened = False
                 End Using ' Using MSWApp As New WordComDriver()
             End If ' (WrkTab IsNot Nothing)
-        End If ' (pKeRs.Status = PromptStatus.OK)
+        End If ' (PrmRslt.Status = PromptStatus.OK)
     End Sub
 
 End Module
