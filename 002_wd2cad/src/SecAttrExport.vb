@@ -51,7 +51,7 @@ Public Module SecAttrExport
         If SlcRsl.Status = PromptStatus.OK Then
 
             Dim BlkNam As String = ""
-            Dim NamDfr As Boolean = False
+            Dim MltBlk As Boolean = False
             Dim NodLst As New List(Of VecPnt)
 
             Using LclTrn As Transaction = ActDbs.TransactionManager.StartTransaction
@@ -59,10 +59,10 @@ Public Module SecAttrExport
                 For Each InsOid As ObjectId In SlcRsl.Value.GetObjectIds
                     Dim InsRef As BlockReference = InsOid.GetObject(OpenMode.ForRead)
                     ' The first insert fixes the block name, and any insert with a different name
-                    ' sets NamDfr. Mixed selections therefore export nothing, and no message is
+                    ' sets MltBlk. Mixed selections therefore export nothing, and no message is
                     ' shown.
                     BlkNam = IIf(BlkNam = "", InsRef.Name, BlkNam)
-                    NamDfr = IIf(InsRef.Name = BlkNam, NamDfr, True)
+                    MltBlk = IIf(InsRef.Name = BlkNam, MltBlk, True)
                     Dim NodPnt As New VecPnt
                     NodPnt.NodOid = InsRef.ObjectId
                     NodPnt.NodPnt = InsRef.Position
@@ -72,7 +72,7 @@ Public Module SecAttrExport
                 LclTrn.Commit()
             End Using
 
-            If NamDfr = False Then
+            If MltBlk = False Then
 
                 Dim LclTbl As New DataTable
                 LclTbl.TableName = "Attributes"
@@ -94,10 +94,10 @@ Public Module SecAttrExport
                         ' Rows are added one per sorted node, so Cnt is both the node index and
                         ' the row index.
                         Dim NodAtt As Dictionary(Of String, String) = SupExtBlockRef.GetAttributes(SngNod.NodOid.GetObject(OpenMode.ForRead))
-                        For Yor As Integer = 0 To TagLst.Count - 1
+                        For CntTag As Integer = 0 To TagLst.Count - 1
                             ' An insert that lacks an attribute for a tag of the definition leaves
                             ' its cell empty.
-                            If NodAtt.ContainsKey(TagLst(Yor)) Then LclTbl.Rows(Cnt)(Yor) = NodAtt(TagLst(Yor))
+                            If NodAtt.ContainsKey(TagLst(CntTag)) Then LclTbl.Rows(Cnt)(CntTag) = NodAtt(TagLst(CntTag))
                         Next
                     Next
 

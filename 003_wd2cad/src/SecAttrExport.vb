@@ -18,67 +18,67 @@ End Structure
 ''' </summary>
 Public Sub AttrExportSub()
 
-    Dim BjsDat As String
-    Dim BjsFlg As Boolean
+    Dim BlkNam As String
+    Dim MltBlk As Boolean
     Dim DatTyp As List(Of TypedValue)
     Dim EntFlt As SelectionFilter
-    Dim AcPrr As PromptSelectionResult
-    Dim AcTrs As Transaction
+    Dim SlcRsl As PromptSelectionResult
+    Dim LclTrn As Transaction
     Dim SetObj As List(Of VecPnt)
     Dim SetRec As VecPnt
     Dim BliObj As BlockReference
     Dim BliTab As DataTable
     Dim BliRec As BlockTableRecord
-    Dim BliTst As BlockTable
-    Dim BjaLst As List(Of String)
+    Dim BlkTbl As BlockTable
+    Dim TagLst As List(Of String)
     Dim BtgNam As String
     Dim BtgSet As Dictionary(Of String, String)
     Dim DtaBli As BlockReference
     Dim DatNde As VecPnt
-    Dim NodIdx, LstIdx As Integer
+    Dim CntTag, LstIdx As Integer
 
     DatTyp = New List(Of TypedValue)                                    'Type of entities to be selected:
     DatTyp.Add(New TypedValue(0, "INSERT"))                             '  ActiveX type INSERT only
     SupExtEditor.EchoString(SupExtEditor.ActEdt, "DS> Select Blocks w?Attributes ...", True)
     EntFlt = New SelectionFilter(DatTyp.ToArray)                        'Transfer to selection filter
-    AcPrr = SupExtEditor.ActEdt.GetSelection(EntFlt)                    'Request selection set
-    If AcPrr.Status = PromptStatus.OK Then                              'If GetSelection ok:
-        BjsDat = ""                                                     'Block name:=null
-        BjsFlg = False                                                  'Payload flag:=null
+    SlcRsl = SupExtEditor.ActEdt.GetSelection(EntFlt)                   'Request selection set
+    If SlcRsl.Status = PromptStatus.OK Then                             'If GetSelection ok:
+        BlkNam = ""                                                     'Block name:=null
+        MltBlk = False                                                  'Payload flag:=null
         SetObj = New List(Of VecPnt)                                    'Prepare object list
-        AcTrs = SupExtDatabase.ActDbs.TransactionManager.StartTransaction 'Prepare transaction:
+        LclTrn = SupExtDatabase.ActDbs.TransactionManager.StartTransaction 'Prepare transaction:
         Try
-            For Each ObjIdc As ObjectId In AcPrr.Value.GetObjectIds     '  For each object in selection set:
+            For Each ObjIdc As ObjectId In SlcRsl.Value.GetObjectIds    '  For each object in selection set:
                 BliObj = ObjIdc.GetObject(OpenMode.ForRead)             '   Prepare blockref object for reading
                 ' The first reference's name becomes the reference name; any later name that
                 ' differs sets the mixed flag.
-                BjsDat = IIf(BjsDat = "", BliObj.Name, BjsDat)          '   Set blockname, if none
-                BjsFlg = IIf(BliObj.Name = BjsDat, BjsFlg, True)        '   Set flag if mixed block names
+                BlkNam = IIf(BlkNam = "", BliObj.Name, BlkNam)          '   Set blockname, if none
+                MltBlk = IIf(BliObj.Name = BlkNam, MltBlk, True)        '   Set flag if mixed block names
                 SetRec = New VecPnt                                     '   Prepare new vector
                 SetRec.NodOid = BliObj.ObjectId                         '    Store blockref object id
                 SetRec.NodPnt = BliObj.Position                         '    Store blockref position
                 SetObj.Add(SetRec)                                      '    Store record
             Next
-            AcTrs.Commit()                                              '  Commit transaction
+            LclTrn.Commit()                                             '  Commit transaction
         Finally
-            If AcTrs IsNot Nothing Then                                 '  Release transaction object
-                AcTrs.Dispose()
+            If LclTrn IsNot Nothing Then                                '  Release transaction object
+                LclTrn.Dispose()
             End If
         End Try
-        If BjsFlg = False Then                                          ' All blocks same type:
+        If MltBlk = False Then                                          ' All blocks same type:
             BliTab = New DataTable()
             BliTab.TableName = "Attributes"
             ' Rows come out top to bottom, then left to right, so the table follows the layout of
             ' the drawing.
             SetObj.Sort(AddressOf CompNode)                             ' sort nodes row by row
-            AcTrs = SupExtDatabase.ActDbs.TransactionManager.StartTransaction 'Prepare transaction:
+            LclTrn = SupExtDatabase.ActDbs.TransactionManager.StartTransaction 'Prepare transaction:
             Try
-                BliTst = SupExtDatabase.ActDbs.BlockTableId.GetObject(OpenMode.ForRead) ' read only
-                BliRec = BliTst.Item(BjsDat).GetObject(OpenMode.ForRead) ' read only
+                BlkTbl = SupExtDatabase.ActDbs.BlockTableId.GetObject(OpenMode.ForRead) ' read only
+                BliRec = BlkTbl.Item(BlkNam).GetObject(OpenMode.ForRead) ' read only
                 ' Columns come from the definition, not from each reference, so every row has the
                 ' same columns in the same order.
-                BjaLst = SupExtBlockRec.TagList(BliRec)                 ' get list of attribute tags
-                For Each BtgNam In BjaLst                               ' for each tag:
+                TagLst = SupExtBlockRec.TagList(BliRec)                 ' get list of attribute tags
+                For Each BtgNam In TagLst                               ' for each tag:
                     BliTab.Columns.Add(BtgNam, GetType(String))
                 Next
                 For LstIdx = 0 To SetObj.Count - 1                      ' for each node in list:
@@ -88,15 +88,15 @@ Public Sub AttrExportSub()
                     DatNde = SetObj.Item(LstIdx)                        ' get node record
                     DtaBli = DatNde.NodOid.GetObject(OpenMode.ForRead)  ' read only
                     BtgSet = SupExtBlockRef.GetAttributes(DtaBli)       ' get attributes dictionary for block ref
-                    For NodIdx = 0 To BjaLst.Count - 1                  ' for each tag in block:
+                    For CntTag = 0 To TagLst.Count - 1                  ' for each tag in block:
                         ' A reference that lacks one of the definition's tags leaves its cell empty.
-                        If BtgSet.ContainsKey(BjaLst.Item(NodIdx)) Then BliTab.Rows(LstIdx).Item(NodIdx) = BtgSet.Item(BjaLst.Item(NodIdx)) ' get value
+                        If BtgSet.ContainsKey(TagLst.Item(CntTag)) Then BliTab.Rows(LstIdx).Item(CntTag) = BtgSet.Item(TagLst.Item(CntTag)) ' get value
                     Next
                 Next
-                AcTrs.Commit()                                          '  Commit transaction
+                LclTrn.Commit()                                         '  Commit transaction
             Finally
-                If AcTrs IsNot Nothing Then                             '  Release transaction object
-                    AcTrs.Dispose()
+                If LclTrn IsNot Nothing Then                            '  Release transaction object
+                    LclTrn.Dispose()
                 End If
             End Try
             Using WrdClt As New WordComDriver(-1, True)                 'Create word in activate state:

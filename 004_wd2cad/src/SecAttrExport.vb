@@ -13,7 +13,7 @@ Public Module SecAttrExport
     ''' </summary>
     Public Sub AttrExportSub()
         Dim InsLst As List(Of VecPnt), CmpNam As String, MltBlk As Boolean
-        Dim BlkIns As BlockReference, BlkDef As BlockTable, BlkRec As BlockTableRecord
+        Dim BlkIns As BlockReference, BlkTbl As BlockTable, BlkRec As BlockTableRecord
         Dim FldLst As List(Of String), DatTab As DataTable
         Dim FilFlt As New List(Of TypedValue), SelFlt As SelectionFilter, SelPrm As PromptSelectionResult
         FilFlt.Add(New TypedValue(0, "INSERT"))
@@ -36,15 +36,15 @@ Public Module SecAttrExport
                 ' Sorted before rows are built so row order follows position.
                 DatTab = New DataTable : DatTab.TableName = "Attributes" : InsLst.Sort(AddressOf CompNode)
                 Using CadTrn = ActDbs.TransactionManager.StartTransaction()
-                    BlkDef = ActDbs.BlockTableId.GetObject(OpenMode.ForRead)
-                    BlkRec = BlkDef.Item(CmpNam).GetObject(OpenMode.ForRead)
+                    BlkTbl = ActDbs.BlockTableId.GetObject(OpenMode.ForRead)
+                    BlkRec = BlkTbl.Item(CmpNam).GetObject(OpenMode.ForRead)
                     ' Columns come from the definition's tags; an instance lacking one of them
                     ' gets an empty cell.
                     FldLst = BlkRec.TagList() : For Each NxtFld As String In FldLst : DatTab.Columns.Add(NxtFld, GetType(String)) : Next
                     For CntVar As Integer = 0 To (InsLst.Count - 1)
-                        Dim CurOpt As VecPnt, CurIns As BlockReference, AttLst As Dictionary(Of String, String)
+                        Dim SngNod As VecPnt, CurIns As BlockReference, AttLst As Dictionary(Of String, String)
                         ' The table starts empty, so the new row's index equals CntVar.
-                        DatTab.Rows.Add() : CurOpt = InsLst(CntVar) : CurIns = CurOpt.NodOid.GetObject(OpenMode.ForRead)
+                        DatTab.Rows.Add() : SngNod = InsLst(CntVar) : CurIns = SngNod.NodOid.GetObject(OpenMode.ForRead)
                         AttLst = CurIns.GetAttributes()
                         For CntTag As Integer = 0 To (FldLst.Count - 1) : DatTab.Rows(CntVar).Item(CntTag) = If(AttLst.ContainsKey(FldLst(CntTag)), AttLst(FldLst(CntTag)), "") : Next
                     Next
