@@ -29,8 +29,8 @@ Public Module SecLayerReport
             ' table, so Add cannot meet a duplicate key.
             Dim SrtDct As New SortedDictionary(Of String, ObjectId)
             For Each RecObj As ObjectId In LyTrTb
-                Dim RecByr As LayerTableRecord = CType(RecObj.GetObject(OpenMode.ForRead), LayerTableRecord)
-                SrtDct.Add(RecByr.Name, RecByr.ObjectId)
+                Dim LyrTbl As LayerTableRecord = CType(RecObj.GetObject(OpenMode.ForRead), LayerTableRecord)
+                SrtDct.Add(LyrTbl.Name, LyrTbl.ObjectId)
             Next
 
             For Each AddDct As KeyValuePair(Of String, ObjectId) In SrtDct

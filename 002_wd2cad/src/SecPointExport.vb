@@ -34,9 +34,9 @@ Friend Module SecPointExport
                     ' adds no rows.
                     Dim IndVrt As Integer = 1
                     Dim SrcEnt As Entity = SrcOid.GetObject(OpenMode.ForRead)
-                    Dim SrcPto As List(Of Point3d) = SupExtEntity.Points(SrcEnt, 0)
+                    Dim PntLst As List(Of Point3d) = SupExtEntity.Points(SrcEnt, 0)
 
-                    For Each SrcPnt As Point3d In SrcPto
+                    For Each SrcPnt As Point3d In PntLst
                         Dim LclRow As DataRow = LclTbl.Rows.Add()
                         LclRow(0) = IndVrt
                         LclRow(1) = SrcPnt.X

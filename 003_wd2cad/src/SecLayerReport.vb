@@ -48,7 +48,7 @@ Public Module SecLayerReport
             ' in its own order.
             For Each KvpObjectId In LayerDictionary
                 Dim LayerTblRec = CType(KvpObjectId.Value.GetObject(OpenMode.ForRead), LayerTableRecord)
-                Dim ltt = CType(LayerTblRec.LinetypeObjectId.GetObject(OpenMode.ForRead), LinetypeTableRecord)
+                Dim LinetypeTblRec = CType(LayerTblRec.LinetypeObjectId.GetObject(OpenMode.ForRead), LinetypeTableRecord)
 
                 DataRow = Layers_Table.Rows.Add()
                 DataRow(0) = LayerTblRec.IsUsed
@@ -57,7 +57,7 @@ Public Module SecLayerReport
                 DataRow(3) = LayerTblRec.IsFrozen
                 DataRow(4) = LayerTblRec.IsLocked
                 DataRow(5) = LayerTblRec.Color.ToString
-                DataRow(6) = ltt.Name
+                DataRow(6) = LinetypeTblRec.Name
                 DataRow(7) = WeightToString(CInt(LayerTblRec.LineWeight), -1, True)
                 ' Only alpha-based transparency is converted; otherwise the cell stays DBNull. For
                 ' example, alpha 128 gives 100 - 50.2 = 49.8, which is stored as 50 in the Int32
