@@ -10,14 +10,14 @@ Public Class SecWmfExport
         Dim SsGet As IntelliCAD.EditorInput.PromptSelectionResult = SupExtEditor.ActEdt.GetSelection(EdtFlt)
         If SsGet.Status = IntelliCAD.EditorInput.PromptStatus.OK Then
             ' The fixed name means each export overwrites the same temp file.
-            Dim Temp As String = IO.Path.GetTempPath & "\tempfile.wmf"
+            Dim WmfFil As String = IO.Path.GetTempPath & "\tempfile.wmf"
             'Export the WMF and insert into the document
-            Using Dbs As Teigha.DatabaseServices.Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
-                If GenMetafile.ExportWMF(New List(Of Teigha.DatabaseServices.ObjectId)(SsGet.Value.GetObjectIds), Temp, True) Then
+            Using LclTrn As Teigha.DatabaseServices.Transaction = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+                If GenMetafile.ExportWMF(New List(Of Teigha.DatabaseServices.ObjectId)(SsGet.Value.GetObjectIds), WmfFil, True) Then
                     Using WrdCom As WordComDriver = New WordComDriver(0, True)
                         If WrdCom.Connected Then
                             ' A scale box that holds no number gives a scale of 0.
-                            WrdCom.AddMetafile(Temp, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), CType(RotAng.Value, Double))
+                            WrdCom.AddMetafile(WmfFil, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), CType(RotAng.Value, Double))
                         Else
                             SupExtEditor.EchoString(SupExtEditor.ActEdt, WrdCom.LastError, True)
                             MsgBox("Word Does Not Appear Ready", MsgBoxStyle.Exclamation, "WD2CAD Error")
@@ -25,10 +25,10 @@ Public Class SecWmfExport
                     End Using
                 End If
                 ' Commit runs whether or not the export succeeded.
-                Dbs.Commit()
+                LclTrn.Commit()
             End Using
             ' File.Delete does not throw if the export never created the file.
-            System.IO.File.Delete(Temp)
+            System.IO.File.Delete(WmfFil)
         End If
         ' The dialog closes even when the selection is cancelled.
         Close()

@@ -19,13 +19,13 @@ Public Class SecWmfExport
         Dim selres As PromptSelectionResult = SupExtEditor.ActEdt().GetSelection(sfilter)
         If selres.Status = PromptStatus.OK Then
             ' The name is fixed, so each export overwrites the previous temporary file.
-            Dim sectmp As String = Path.GetTempPath + "\tempfile.wmf"
-            Using tblock As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction()
-                Dim lseids As New List(Of ObjectId)(selres.Value.GetObjectIds)
-                If GenMetafile.ExportWMF(lseids, sectmp, True) Then
+            Dim WmfFil As String = Path.GetTempPath + "\tempfile.wmf"
+            Using LclTrn As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction()
+                Dim selids As New List(Of ObjectId)(selres.Value.GetObjectIds)
+                If GenMetafile.ExportWMF(selids, WmfFil, True) Then
                     Using leWord As New WordComDriver(0, True)
                         If leWord.Connected() Then
-                            leWord.AddMetafile(sectmp, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), RotAng.Value)
+                            leWord.AddMetafile(WmfFil, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), RotAng.Value)
                         Else
                             Call SupExtEditor.EchoString(SupExtEditor.ActEdt(), leWord.LastError, True)
                             MsgBox("Word Does Not Appear Ready", MsgBoxStyle.Exclamation, "WD2CAD Error")
@@ -33,11 +33,11 @@ Public Class SecWmfExport
                     End Using
                 End If
                 ' Committed on every path, even when the export fails or Word is not connected.
-                tblock.Commit()
+                LclTrn.Commit()
             End Using
             ' File.Delete does not throw when the file is missing, so a failed export is harmless
             ' here.
-            File.Delete(sectmp)
+            File.Delete(WmfFil)
         End If
 
         ' Closes on every outcome, including a cancelled selection.
