@@ -17,7 +17,7 @@ Public Class SecWmfExport
                     Using WrdCom As WordComDriver = New WordComDriver(0, True)
                         If WrdCom.Connected Then
                             ' A scale box that holds no number gives a scale of 0.
-                            WrdCom.AddMetafile(WmfFil, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), CType(RotAng.Value, Double))
+                            WrdCom.AddMetafile(WmfFil, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), RotAng.Value)
                         Else
                             SupExtEditor.EchoString(SupExtEditor.ActEdt, WrdCom.LastError, True)
                             MsgBox("Word Does Not Appear Ready", MsgBoxStyle.Exclamation, "WD2CAD Error")

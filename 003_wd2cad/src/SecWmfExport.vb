@@ -21,8 +21,7 @@ Public Class SecWmfExport
             ' The name is fixed, so each export overwrites the previous temporary file.
             Dim WmfFil As String = Path.GetTempPath + "\tempfile.wmf"
             Using LclTrn As Transaction = SupExtDatabase.ActDbs().TransactionManager.StartTransaction()
-                Dim selids As New List(Of ObjectId)(selres.Value.GetObjectIds)
-                If GenMetafile.ExportWMF(selids, WmfFil, True) Then
+                If GenMetafile.ExportWMF(New List(Of ObjectId)(selres.Value.GetObjectIds), WmfFil, True) Then
                     Using leWord As New WordComDriver(0, True)
                         If leWord.Connected() Then
                             leWord.AddMetafile(WmfFil, VerScl.Text.ToDouble(), HorScl.Text.ToDouble(), RotAng.Value)

@@ -426,8 +426,8 @@ Public Class WordComDriver
                                     Try
                                         ' The first two rows get the "_DATA" cell style. A failure
                                         ' here is ignored.
-                                        CType(.Cells(0, -1), CellRange).Style = "_DATA"
-                                        CType(.Cells(1, -1), CellRange).Style = "_DATA"
+                                        .Cells(0, -1).Style = "_DATA"
+                                        .Cells(1, -1).Style = "_DATA"
                                     Catch ExcPrp As Exception
 
                                     End Try
