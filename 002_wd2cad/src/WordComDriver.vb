@@ -198,16 +198,16 @@ Public Class WordComDriver
             ' come from the settings at the time it is created.
             Dim TabDic As DBDictionary = ActDbs.TableStyleDictionaryId.GetObject(OpenMode.ForWrite)
             If TabDic.Contains("Word2CAD") = False Then
-                Dim BlkTab As New TableStyle
-                With BlkTab
+                Dim TabSty As New TableStyle
+                With TabSty
                     .IsTitleSuppressed = True
                     .IsHeaderSuppressed = True
                     .SetTextHeight(PagOvr, 1)
                     .HorizontalCellMargin = PagOvr * 0.5
                     .VerticalCellMargin = PagOvr * 0.5
                 End With
-                TabDic.SetAt("Word2CAD", BlkTab)
-                ActTrn.AddNewlyCreatedDBObject(BlkTab, True)
+                TabDic.SetAt("Word2CAD", TabSty)
+                ActTrn.AddNewlyCreatedDBObject(TabSty, True)
             End If
             CurSty = TabDic("Word2CAD")
 
@@ -303,10 +303,10 @@ Public Class WordComDriver
             If System.Diagnostics.Debugger.IsAttached = False Then File.Delete(RtfTmp)
 
             If RtfLst.Count > 0 Then
-                Dim BlkRef As BlockTableRecord = BlkOid.GetObject(OpenMode.ForWrite)
+                Dim BlkRec As BlockTableRecord = BlkOid.GetObject(OpenMode.ForWrite)
                 ' The block is emptied first, so importing again replaces its contents instead of
                 ' adding to them.
-                EmptyContents(BlkRef, Nothing)
+                EmptyContents(BlkRec, Nothing)
 
                 Dim RowIdx As Integer = 0, TabIdx As Integer = 0
                 ' The selected range is kept here because reading merged cells below moves the
@@ -389,10 +389,10 @@ Public Class WordComDriver
                                 Catch eX As System.Exception
                                 End Try
 
-                                For ChkCol = 0 To RowCnt - 1
+                                For ChkRow = 0 To RowCnt - 1
                                     ' Rows with a single cell are merged across all columns.
-                                    If TabCon(ChkCol) = 1 Then
-                                        Dim TxtCel As CellRange = CellRange.Create(TabWrk, ChkCol, 0, ChkCol, ColCnt - 1)
+                                    If TabCon(ChkRow) = 1 Then
+                                        Dim TxtCel As CellRange = CellRange.Create(TabWrk, ChkRow, 0, ChkRow, ColCnt - 1)
                                         TabWrk.MergeCells(TxtCel)
                                     End If
                                 Next
@@ -525,7 +525,7 @@ Public Class WordComDriver
                                 Next
 
                                 TabWrk.GenerateLayout()
-                                BlkRef.AppendEntity(TabWrk)
+                                BlkRec.AppendEntity(TabWrk)
                                 ActTrn.AddNewlyCreatedDBObject(TabWrk, True)
 
                                 ' If this item would pass the wrap height, it moves one column to
@@ -570,7 +570,7 @@ Public Class WordComDriver
                             Dim PicPnt As Point3d = New Point3d(PosHor + ImgInd, PosVer, 0)
                             TmpPic.Save(PicSav, FormatByExt("PNG"))
                             Dim PicDef As RasterImageDef = ImageLoad(ActDbs, PicSav)
-                            Dim PicVie As RasterImage = AddImage(BlkRef, PicDef, PicPnt, ImgScl)
+                            Dim PicVie As RasterImage = AddImage(BlkRec, PicDef, PicPnt, ImgScl)
                             PositionUpperLeft(PicVie)
                             ' After placing the image by its upper-left corner, the next item
                             ' continues below the image's actual lower edge.
@@ -707,7 +707,7 @@ Public Class WordComDriver
                                     MTxt.Contents = MTxtStr
                                 End If
 
-                                BlkRef.AppendEntity(MTxt)
+                                BlkRec.AppendEntity(MTxt)
                                 ActTrn.AddNewlyCreatedDBObject(MTxt, True)
 
                                 If WrpAbl AndAlso Math.Abs(PosVer) + MTxt.ActualHeight > WrpHgt Then

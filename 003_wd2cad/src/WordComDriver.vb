@@ -204,7 +204,7 @@ Public Class WordComDriver
             ' not change it.
             Dim ColFac As Single = WrdSze / WrdFnt
             Dim TblLft As Single = 0.0
-            Dim CelLin As ObjectId = ObjectId.Null
+            Dim CurSty As ObjectId = ObjectId.Null
             Dim OrdLft As Double
             Dim Ofs As Double
             '-----------------------------------------------------------------------------------------------
@@ -235,7 +235,7 @@ Public Class WordComDriver
                 TblStyDct.SetAt("Word2CAD", ClrStySet)
                 ActTrn.AddNewlyCreatedDBObject(ClrStySet, True)
             End If
-            CelLin = TblStyDct("Word2CAD")
+            CurSty = TblStyDct("Word2CAD")
             Dim DsrFnt As ObjectId = ActDbs.Textstyle
             Dim StyDct As Dictionary(Of String, ObjectId) = StyleDictionary(ActDbs, False)
             '-----------------------------------------------------------------------------------------------
@@ -312,24 +312,24 @@ Public Class WordComDriver
                         ' iterate through each line in control to acquire the SelectedRtf property
                         ' (whose length is offset by null-terminated string \par).
                         '
-                        Dim SrcCnv As Integer = 0
+                        Dim CurStp As Integer = 0
                         Dim LinTxt As String
                         Dim LinLen As Integer
-                        ' SrcCnv is the character offset of each line. The control separates lines
+                        ' CurStp is the character offset of each line. The control separates lines
                         ' with one character, hence +1: lines "ab", "" and "cde" start at 0, 3 and
                         ' 4. Empty lines become a "\par" marker.
                         For LinCnt As Integer = 0 To (RtfCtl.Lines.Length - 1)
                             LinTxt = RtfCtl.Lines(LinCnt)
                             LinLen = LinTxt.Length
                             If LinLen > 0 Then
-                                RtfCtl.Select(SrcCnv, LinLen)
+                                RtfCtl.Select(CurStp, LinLen)
                                 ' The "Normal;" style name is removed from each fragment's RTF
                                 ' before it is passed to MText.
                                 RawLst.Add(RtfCtl.SelectedRtf.Replace("Normal;", ""))
                             Else
                                 RawLst.Add("\par")
                             End If
-                            SrcCnv += (LinLen + 1)
+                            CurStp += (LinLen + 1)
                         Next
                     End If
                 Finally
@@ -416,7 +416,7 @@ Public Class WordComDriver
                                     ' Colour index 0 is ByBlock, so the table follows the colour
                                     ' of the block reference.
                                     .ColorIndex = 0
-                                    .TableStyle = CelLin
+                                    .TableStyle = CurSty
                                     .SetSize(TblRws, TblCls)
                                     '
                                     ' We must specify two for the style between:
@@ -478,32 +478,32 @@ Public Class WordComDriver
                                             Dim CelIdx As Integer = CelCnt
                                             Try
                                                 Dim CelRng As Object = WrdTbl.Cell(RowOfs + RowCnt, CelCnt)
-                                                Dim StrNum As String = CelRng.Range.Text
+                                                Dim CelTxt As String = CelRng.Range.Text
                                                 ' Word cell text ends with a paragraph mark plus an
                                                 ' end-of-cell character, so the last two characters
                                                 ' are dropped. The paragraph marks that remain
                                                 ' become MText \P breaks.
-                                                StrNum = StrNum.Substring(0, StrNum.Length - 2)
-                                                StrNum = StrNum.Replace(vbCr, "\P")
+                                                CelTxt = CelTxt.Substring(0, CelTxt.Length - 2)
+                                                CelTxt = CelTxt.Replace(vbCr, "\P")
                                                 '
                                                 ' Replace the paragraph breaks
                                                 ' with a newline per AutoCAD .SCR format \P 
                                                 '
-                                                If IsValid(StrNum) Then
+                                                If IsValid(CelTxt) Then
                                                     ' UniForm is False when rows differ in column count.
                                                     ' Only then is each cell selected so its start and
                                                     ' end row can be read through Information.
                                                     If WrdTbl.UniForm = False Then
                                                         CelRng.Select()
                                                         DoEvents()
-                                                        Dim StrNumLFn As Integer = _WrdApp.Selection.Information(13) - RowOfs    'wdStartOfRangeRowNumber
-                                                        Dim StrNumLLn As Integer = Math.Min(_WrdApp.Selection.Information(14) - RowOfs, TblRws)    'wdEndOfRangeRowNumber
+                                                        Dim BegRow As Integer = _WrdApp.Selection.Information(13) - RowOfs    'wdStartOfRangeRowNumber
+                                                        Dim EndRow As Integer = Math.Min(_WrdApp.Selection.Information(14) - RowOfs, TblRws)    'wdEndOfRangeRowNumber
                                                         ' ColCnt is one past the last column covered by the
                                                         ' previous merge in this row, so a later cell cannot
                                                         ' start inside an earlier span; its text goes there.
-                                                        Dim StrNumLSt As Integer = Math.Max(CelCnt, ColCnt)
-                                                        Dim StrNumLEn As Integer = Math.Max(CelCnt, ColCnt)
-                                                        CelIdx = StrNumLSt
+                                                        Dim WrkCnt As Integer = Math.Max(CelCnt, ColCnt)
+                                                        Dim MerLst As Integer = Math.Max(CelCnt, ColCnt)
+                                                        CelIdx = WrkCnt
                                                         '-------------------------------------------------------------------
                                                         ' Add a test for unmerged cells that are wider than normal
                                                         ' as inferred by the average column width
@@ -519,27 +519,27 @@ Public Class WordComDriver
                                                         ' there; an overshoot ends it there and moves the
                                                         ' start one column right.
                                                         If CelWid > ColWid(CelCnt - 1) Then
-                                                            For SrhCnt As Integer = StrNumLSt To TblCls
+                                                            For SrhCnt As Integer = WrkCnt To TblCls
                                                                 CelWid -= ColWid(SrhCnt - 1)
                                                                 If FuzzEqual(CelWid, 0.0, 0.01) Then
-                                                                    StrNumLEn = SrhCnt
-                                                                    CelIdx = StrNumLSt
+                                                                    MerLst = SrhCnt
+                                                                    CelIdx = WrkCnt
                                                                     Exit For
                                                                 ElseIf CelWid < 0.0 Then
-                                                                    StrNumLEn = SrhCnt
-                                                                    StrNumLSt += 1
-                                                                    CelIdx = StrNumLSt
+                                                                    MerLst = SrhCnt
+                                                                    WrkCnt += 1
+                                                                    CelIdx = WrkCnt
                                                                     Exit For
                                                                 End If
                                                             Next
                                                         End If
                                                         ' A merge happens only when the cell covers more
                                                         ' than one row or more than one column.
-                                                        If (StrNumLLn > StrNumLFn) OrElse (StrNumLEn > StrNumLSt) Then
-                                                            If (StrNumLLn <> StrNumLFn) OrElse (StrNumLEn <> StrNumLSt) Then
+                                                        If (EndRow > BegRow) OrElse (MerLst > WrkCnt) Then
+                                                            If (EndRow <> BegRow) OrElse (MerLst <> WrkCnt) Then
                                                                 ' AutoCAD cell indices are 0-based and Word's are
                                                                 ' 1-based, hence the -1 on every bound.
-                                                                Dim CelRan As CellRange = CellRange.Create(TblGrd, StrNumLFn - 1, StrNumLSt - 1, StrNumLLn - 1, StrNumLEn - 1)
+                                                                Dim CelRan As CellRange = CellRange.Create(TblGrd, BegRow - 1, WrkCnt - 1, EndRow - 1, MerLst - 1)
                                                                 TblGrd.MergeCells(CelRan)
                                                             End If
                                                         End If
@@ -548,7 +548,7 @@ Public Class WordComDriver
                                                         ' This allows a single return value from Function indicator but also 
                                                         ' retains change feedback to calling procedure
                                                         '-------------------------------------------------------------------------
-                                                        ColCnt = StrNumLEn + 1
+                                                        ColCnt = MerLst + 1
                                                         ' Selecting cells moved the user's Word selection.
                                                         ' This flag makes Dispose collapse it again.
                                                         _SelMod = True
@@ -561,9 +561,9 @@ Public Class WordComDriver
                                                             "\f" & CelFnt.Name &
                                                             "|b" & IIf(CelFnt.Bold, 1, 0) &
                                                             "|i" & IIf(CelFnt.Italic, 1, 0) & ";"
-                                                        TblGrd.Cells(RowCnt - 1, CelIdx - 1).TextString = FntDsc & StrNum
+                                                        TblGrd.Cells(RowCnt - 1, CelIdx - 1).TextString = FntDsc & CelTxt
                                                     Else
-                                                        TblGrd.Cells(RowCnt - 1, CelIdx - 1).TextString = StrNum
+                                                        TblGrd.Cells(RowCnt - 1, CelIdx - 1).TextString = CelTxt
                                                     End If
                                                     Dim WrdAln As Integer = WrdTbl.Cell(RowOfs + RowCnt, CelCnt).Range.ParagraphFormat.Alignment
                                                     Dim VerAln As Integer = WrdTbl.Cell(RowOfs + RowCnt, CelCnt).VerticalAlignment
@@ -667,10 +667,10 @@ Public Class WordComDriver
                             Dim FilNam As String = DateTimeKey(Nothing)
                             ' The PNG is written next to the drawing under a name built from
                             ' DateTimeKey.
-                            Dim FilExt As String = String.Concat(SrcDir, FilNam, ".png")
+                            Dim PicSav As String = String.Concat(SrcDir, FilNam, ".png")
                             Dim InsPnt As New Point3d(OrdLft + ImgInd, Ofs, 0.0)
-                            BmpImg.Save(FilExt, FormatByExt("PNG"))
-                            Dim RasDef As RasterImageDef = ImageLoad(ActDbs, FilExt)
+                            BmpImg.Save(PicSav, FormatByExt("PNG"))
+                            Dim RasDef As RasterImageDef = ImageLoad(ActDbs, PicSav)
                             Dim RasRef As RasterImage = AddImage(BlkRec, RasDef, InsPnt, ImgScl)
                             PositionUpperLeft(RasRef)
                             ' After the upper-left placement, the next object starts below the
@@ -716,8 +716,8 @@ Public Class WordComDriver
                                         End If
                                         ' ",sm1.0" is inserted before the first ";" of the
                                         ' contents.
-                                        Dim LsrPos As Integer = .Contents.IndexOf(";")
-                                        .Contents = String.Concat(.Contents.Substring(0, LsrPos), ",sm1.0", .Contents.Substring(LsrPos))
+                                        Dim EndTyp As Integer = .Contents.IndexOf(";")
+                                        .Contents = String.Concat(.Contents.Substring(0, EndTyp), ",sm1.0", .Contents.Substring(EndTyp))
                                         ' \H height codes are removed so that TextHeight applies
                                         ' to the whole paragraph.
                                         .Contents = Remove(.Contents, "\H", ";", False)
@@ -951,7 +951,7 @@ Public Class WordComDriver
         ShowOpen = True
         Try
             Dim WrdDoc As Object = _WrdApp.Documents
-            Dim WrdBok As Boolean
+            Dim DocOpn As Boolean
             Dim CntDoc As Long
             For CntDoc = 1 To CLng(WrdDoc.Count)
                 Dim WrkNam As String = WrdDoc(CntDoc).FullName
@@ -959,11 +959,11 @@ Public Class WordComDriver
                 ' activated, not reopened.
                 If WrkNam.ToUpper = FilNam.ToUpper Then
                     _WrdApp.Documents(CntDoc).Activate()
-                    WrdBok = True
+                    DocOpn = True
                     Exit For
                 End If
             Next
-            If WrdBok = False Then
+            If DocOpn = False Then
                 ' A file in use by another process is opened read-only. The result is False only
                 ' when an exception occurs.
                 If FileInUse(FilNam) = False Then
