@@ -283,8 +283,8 @@ Public Class PriManager
 
                     Dim curRef As BlockReference = objIdh.GetObject(OpenMode.ForRead)
                     ' Rows.Add returns the new row's index, which is used to attach the ObjectId.
-                    Dim ariGrd As Int32 = Me.LnkGrd.Rows.Add({curRef.Name})
-                    Me.LnkGrd.Rows(ariGrd).Tag = objIdh
+                    Dim valIdx As Int32 = Me.LnkGrd.Rows.Add({curRef.Name})
+                    Me.LnkGrd.Rows(valIdx).Tag = objIdh
 
                 Next
 

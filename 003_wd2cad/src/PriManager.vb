@@ -53,9 +53,9 @@ Private Sub LinkGridFill()
         Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
             For Each blkID As ObjectId In SelLst
-                Dim BlkDef As BlockReference = blkID.GetObject(OpenMode.ForRead)
+                Dim CurRef As BlockReference = blkID.GetObject(OpenMode.ForRead)
 
-                Dim ValIdx As Integer = LnkGrd.Rows.Add(BlkDef.Name)
+                Dim ValIdx As Integer = LnkGrd.Rows.Add(CurRef.Name)
                 ' The ObjectId is kept in the row's Tag, so each row still points at its block
                 ' after sorting.
                 LnkGrd.Rows(ValIdx).Tag = blkID
@@ -94,14 +94,14 @@ Private Sub LnkGrd_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellE
 
         Dim SelID As ObjectId = LnkGrd.Rows(e.RowIndex).Tag
 
-        Dim SelAry(7) As Short
+        Dim DtyArr(7) As Short
         Dim ValAry(7) As Object
 
         Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-            Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForRead)
+            Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForRead)
 
-            If XdataGet(BlkDef, "DSTP_WD2CAD", SelAry, ValAry) = True Then
+            If XdataGet(CurRef, "DSTP_WD2CAD", DtyArr, ValAry) = True Then
 
                 Dim LnkDat As LinkDataType = LinkDataEval(ValAry)
 
@@ -143,17 +143,17 @@ Private Sub LnkGrd_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellE
                     DatGrd.Rows.Add("Current:", "File Not Found!")
                 End If
 
-                DatGrd.Rows.Add("InsLayer:", BlkDef.Layer)
-                DatGrd.Rows.Add("InsColor:", BlkDef.Color.ToString)
-                DatGrd.Rows.Add("InsPntX:", BlkDef.Position.X.ToString("0.00"))
-                DatGrd.Rows.Add("InsPntY:", BlkDef.Position.Y.ToString("0.00"))
-                DatGrd.Rows.Add("InsPntZ:", BlkDef.Position.Z.ToString("0.00"))
-                DatGrd.Rows.Add("InsScaleX:", BlkDef.ScaleFactors.X.ToString("0.00"))
-                DatGrd.Rows.Add("InsScaleY:", BlkDef.ScaleFactors.Y.ToString("0.00"))
-                DatGrd.Rows.Add("InsScaleZ:", BlkDef.ScaleFactors.Z.ToString("0.00"))
+                DatGrd.Rows.Add("InsLayer:", CurRef.Layer)
+                DatGrd.Rows.Add("InsColor:", CurRef.Color.ToString)
+                DatGrd.Rows.Add("InsPntX:", CurRef.Position.X.ToString("0.00"))
+                DatGrd.Rows.Add("InsPntY:", CurRef.Position.Y.ToString("0.00"))
+                DatGrd.Rows.Add("InsPntZ:", CurRef.Position.Z.ToString("0.00"))
+                DatGrd.Rows.Add("InsScaleX:", CurRef.ScaleFactors.X.ToString("0.00"))
+                DatGrd.Rows.Add("InsScaleY:", CurRef.ScaleFactors.Y.ToString("0.00"))
+                DatGrd.Rows.Add("InsScaleZ:", CurRef.ScaleFactors.Z.ToString("0.00"))
                 ' Block rotation is stored in radians and is shown here in degrees.
-                DatGrd.Rows.Add("InsRotation:", ToDegrees(BlkDef.Rotation).ToString("0.00"))
-                DatGrd.Rows.Add("Handle:", BlkDef.Handle.Value.ToString)
+                DatGrd.Rows.Add("InsRotation:", ToDegrees(CurRef.Rotation).ToString("0.00"))
+                DatGrd.Rows.Add("Handle:", CurRef.Handle.Value.ToString)
 
                 OptDel.Enabled = True
                 OptRun.Enabled = True
@@ -227,8 +227,8 @@ Private Sub OptDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handle
 
         Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-            Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForWrite)
-            BlkDef.Erase()
+            Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForWrite)
+            CurRef.Erase()
 
             ACADTrn.Commit()
         End Using
@@ -256,16 +256,16 @@ Private Sub OptLaunch_Click(ByVal sender As Object, ByVal e As EventArgs) Handle
 
     Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-        Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForRead)
+        Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForRead)
         ' Only blocks whose name starts with "WD2CAD", in any letter case, open a source document.
-        If BlkDef.Name.ToUpper.StartsWith("WD2CAD") = True Then
+        If CurRef.Name.ToUpper.StartsWith("WD2CAD") = True Then
 
-            Dim SelAry() As Short = Nothing
+            Dim DtyArr() As Short = Nothing
             Dim ValAry() As Object = Nothing
 
             Dim WdsCcl As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
-            If XdataGet(BlkDef, "DSTP_WD2CAD", SelAry, ValAry) = True Then
+            If XdataGet(CurRef, "DSTP_WD2CAD", DtyArr, ValAry) = True Then
                 Dim LnkDat As LinkDataType = LinkDataEval(ValAry)
                 Using WrdDrv As New WordComDriver(-1, True)
                     WrdDrv.ShowOpen(LnkDat.FilAct)
@@ -286,9 +286,9 @@ Private Sub OptZoom_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 
 
     Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-        Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForRead)
+        Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForRead)
 
-        ZoomWindow(ActEdt, BlkDef.GeometricExtents.MinPoint(), BlkDef.GeometricExtents.MaxPoint(), 0.05)
+        ZoomWindow(ActEdt, CurRef.GeometricExtents.MinPoint(), CurRef.GeometricExtents.MaxPoint(), 0.05)
 
         ACADTrn.Commit()
     End Using
