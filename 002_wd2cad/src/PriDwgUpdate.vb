@@ -14,11 +14,11 @@ Public Class PriDwgUpdate
             ofd.Multiselect = True
             If ofd.ShowDialog() = DialogResult.OK Then 'show the dialog
                 Dim sArr() As String = ofd.FileNames
-                For Each chkArr As String In sArr
+                For Each ChkFil As String In sArr
                     ' Duplicates are caught only by exact string match, so the same path in
                     ' different letter case is listed twice.
-                    If Not SrcLst.Items.Contains(chkArr) Then
-                        SrcLst.Items.Add(chkArr)
+                    If Not SrcLst.Items.Contains(ChkFil) Then
+                        SrcLst.Items.Add(ChkFil)
                     End If
                 Next
             End If
@@ -42,9 +42,9 @@ Public Class PriDwgUpdate
                     MsgBox("Error Reading Folder!", MsgBoxStyle.Exclamation, Nothing)
                     Exit Sub
                 End Try
-                For Each chkArr As String In sArr
-                    If Not SrcLst.Items.Contains(chkArr) Then
-                        SrcLst.Items.Add(chkArr)
+                For Each ChkFil As String In sArr
+                    If Not SrcLst.Items.Contains(ChkFil) Then
+                        SrcLst.Items.Add(ChkFil)
                     End If
                 Next
             End If
@@ -110,27 +110,27 @@ Public Class PriDwgUpdate
             ' they were added. A copy is walked, as Clear and the Add buttons still run during the
             ' DoEvents calls below.
             Dim DrgArr() As String = SrcLst.Items.Cast(Of String).ToArray()
-            For Each DrgLst As String In DrgArr
-                Dim cInvMrk As Boolean = False
+            For Each FndDrw As String In DrgArr
+                Dim ItmAdd As Boolean = False
                 ' Clicking Stop while this loop runs clears PrcAct through the DoEvents call
                 ' below, so the loop ends before the next drawing rather than mid-drawing.
                 If Not PrcAct Then Exit For
                 'update the label
-                PrcFrm.Text = "Processing [" + Path.GetFileName(DrgLst) + "]"
+                PrcFrm.Text = "Processing [" + Path.GetFileName(FndDrw) + "]"
                 'check if acad/dwg and fileversion is not higher
                 Try
-                    If DwgVersInt(DrgLst) <= DwgVersMax() Then
+                    If DwgVersInt(FndDrw) <= DwgVersMax() Then
                         'read the dwg file to a database
                         Using tmpDb As New Database(False, True)
                             Using tmpTrs As Transaction = tmpDb.TransactionManager.StartTransaction
                                 ' ReadWrite sharing lets a drawing that is already open elsewhere
                                 ' still be read.
-                                tmpDb.ReadDwgFile(DrgLst, IO.FileShare.ReadWrite, False, Nothing)
-                                Using tmpBtr As BlockTable = tmpDb.BlockTableId.GetObject(OpenMode.ForRead)
-                                    For Each btrID As ObjectId In tmpBtr
+                                tmpDb.ReadDwgFile(FndDrw, IO.FileShare.ReadWrite, False, Nothing)
+                                Using tmpBlkTbl As BlockTable = tmpDb.BlockTableId.GetObject(OpenMode.ForRead)
+                                    For Each btrID As ObjectId In tmpBlkTbl
                                         ' One stale marker is enough to list the drawing, so no more
                                         ' records are scanned.
-                                        If cInvMrk Then Exit For
+                                        If ItmAdd Then Exit For
                                         Dim tmpBtrRcd As BlockTableRecord = tmpTrs.GetObject(btrID, OpenMode.ForRead)
                                         ' Only layout records (model and paper space) are searched.
                                         ' Markers nested inside other block definitions are not seen.
@@ -151,34 +151,34 @@ Public Class PriDwgUpdate
                                                                     Dim rbValue As TypedValue = CType(rbEnumerator.Current, TypedValue)
                                                                     rbItems.Add(rbValue.Value.ToString)
                                                                 End While
-                                                                Dim mrkDSfolder As String = ""
-                                                                Dim mrkRegDate As Date
+                                                                Dim SrcFil As String = ""
+                                                                Dim SavDat As Date
                                                                 ' Item 0 must be the marker tag and item 1 its
                                                                 ' format. Format 1.0 keeps the date at index 3 and
                                                                 ' 2.0 at index 4. Any other tag or format leaves
-                                                                ' mrkDSfolder empty, so the File.Exists test below
+                                                                ' SrcFil empty, so the File.Exists test below
                                                                 ' skips the marker.
                                                                 If rbItems(0) = "DSTP_WD2CAD" Then
                                                                     Select Case rbItems(1)
                                                                         Case "1.0"
-                                                                            mrkDSfolder = rbItems(2)
+                                                                            SrcFil = rbItems(2)
                                                                             ' The stored text is turned into a Date with the
                                                                             ' current culture's date rules.
-                                                                            mrkRegDate = rbItems(3)
+                                                                            SavDat = rbItems(3)
                                                                         Case "2.0"
-                                                                            mrkDSfolder = rbItems(2)
-                                                                            mrkRegDate = rbItems(4)
+                                                                            SrcFil = rbItems(2)
+                                                                            SavDat = rbItems(4)
                                                                     End Select
                                                                 End If
                                                                 ' A relative path is seen from the drawing that holds it.
-                                                                If IsRelativeName(mrkDSfolder) Then mrkDSfolder = GetRelativeRev(DrgLst, mrkDSfolder)
+                                                                If IsRelativeName(SrcFil) Then SrcFil = GetRelativeRev(FndDrw, SrcFil)
                                                                 ' A marker whose data file no longer exists never
                                                                 ' flags the drawing.
-                                                                If IO.File.Exists(mrkDSfolder) Then
-                                                                    Dim actFileDate As Date = FileDateTime(mrkDSfolder)
+                                                                If IO.File.Exists(SrcFil) Then
+                                                                    Dim actFileDate As Date = FileDateTime(SrcFil)
                                                                     'check if datasource is newer
-                                                                    If DateDiff("n", mrkRegDate, actFileDate) > 0 Then
-                                                                        cInvMrk = True
+                                                                    If DateDiff("n", SavDat, actFileDate) > 0 Then
+                                                                        ItmAdd = True
                                                                         ' Jumping here leaves the entity loop, and the check
                                                                         ' at the top of the record loop then stops scanning
                                                                         ' the rest of the drawing.
@@ -199,19 +199,19 @@ EndProcInvMrk:
                     Else
                         ' An incompatible drawing is reported, not listed, and still counts toward
                         ' progress.
-                        EchoString(ActEdt, "[" & Path.GetFileName(DrgLst) & "] Incompatible Drawing!", True)
+                        EchoString(ActEdt, "[" & Path.GetFileName(FndDrw) & "] Incompatible Drawing!", True)
                     End If
                 Catch ex As Exception
                     ' A drawing that cannot be read (missing, locked or corrupt) is reported, not
                     ' listed, and still counts toward progress.
-                    EchoString(ActEdt, "[" & Path.GetFileName(DrgLst) & "] Error Reading Drawing!", True)
+                    EchoString(ActEdt, "[" & Path.GetFileName(FndDrw) & "] Error Reading Drawing!", True)
                 End Try
 
                 'check if invalid marker switch is true
-                If cInvMrk Then
+                If ItmAdd Then
                     ' Flagged drawings start ticked, so Process Selected covers all of them unless
                     ' the user unticks some.
-                    ResLst.Items.Add(DrgLst)
+                    ResLst.Items.Add(FndDrw)
                     ResLst.SetItemChecked(ResLst.Items.Count - 1, True)
                 End If
                 cnt += 1
@@ -282,10 +282,10 @@ EndProcInvMrk:
         If ResLst.Items.Count > 0 Then
             Dim copyString As String = ""
             'add results to string
-            For Each DrgLst As String In ResLst.Items
+            For Each LstTxt As String In ResLst.Items
                 ' A line break goes only between entries, with none after the last.
                 copyString = copyString & IIf(copyString.Length > 0, vbCrLf, "")
-                copyString = copyString & DrgLst
+                copyString = copyString & LstTxt
             Next
             'copy strng to clipboard
             Clipboard.SetText(copyString)
@@ -305,26 +305,26 @@ EndProcInvMrk:
             acAp.Visible = False
             ' Every row is walked, not just the ticked ones, so progress reflects the whole list.
             For i As Integer = 0 To ResLst.Items.Count - 1
-                Dim cnt As Int16
+                Dim PrcPct As Int16
                 If ResLst.GetItemChecked(i) Then
-                    Dim DrgLst As String = ResLst.Items.Item(i)
+                    Dim FilNam As String = ResLst.Items.Item(i)
 
                     'update the label
-                    PrcFrm.Text = "Processing [" + DrgLst + "]"
+                    PrcFrm.Text = "Processing [" + FilNam + "]"
 
                     'opening the file
                     Try
-                        acAp.Documents.Open(DrgLst).Close(True)
+                        acAp.Documents.Open(FilNam).Close(True)
                     Catch ex As Exception
                         ' A drawing that cannot be opened or saved is reported, and the rest are still
                         ' processed before the hidden application quits.
-                        EchoString(ActEdt, "[" & Path.GetFileName(DrgLst) & "] Error Updating Drawing!", True)
+                        EchoString(ActEdt, "[" & Path.GetFileName(FilNam) & "] Error Updating Drawing!", True)
                     End Try
                 End If
                 'Calculate progress and update progress bar and checks
-                cnt = CShort((i + 1) / ResLst.Items.Count * 100)
-                ProBar.Value = cnt
-                ProLbl.Text = cnt.ToString & "%"
+                PrcPct = CShort((i + 1) / ResLst.Items.Count * 100)
+                ProBar.Value = PrcPct
+                ProLbl.Text = PrcPct.ToString & "%"
             Next
             acAp.Quit()
             acAp = Nothing

@@ -269,7 +269,7 @@ Public Class PriDwgUpdate
                                     ReaDb.BlockTableId.GetObject(Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
                                 ' Declarations
-                                Dim BtrTbl As Autodesk.AutoCAD.DatabaseServices.ObjectId
+                                Dim BtrID As Autodesk.AutoCAD.DatabaseServices.ObjectId
                                 ' One outdated link is enough. Exit For leaves the entity loop, and
                                 ' the ItmAdd test at the top of the layout loop then leaves that loop
                                 ' too.
@@ -277,16 +277,16 @@ Public Class PriDwgUpdate
                                 Dim EntObj As Autodesk.AutoCAD.DatabaseServices.ObjectId
                                 Dim DrwEnt As Autodesk.AutoCAD.DatabaseServices.Entity
                                 Dim BlkRef As Autodesk.AutoCAD.DatabaseServices.BlockReference
-                                Dim BlkTbl As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord
+                                Dim BlkRec As Autodesk.AutoCAD.DatabaseServices.BlockTableRecord
 
                                 ' Open the each layout BlockTableRecord
-                                For Each BtrTbl In DwgBlkTbl
+                                For Each BtrID In DwgBlkTbl
 
                                     ' Check Break Switch
                                     If ItmAdd Then Exit For
 
                                     ' Open
-                                    BtrRcd = ExtTrn.GetObject(BtrTbl, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
+                                    BtrRcd = ExtTrn.GetObject(BtrID, Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
 
                                     ' Check BlockTableRecord is a Layout
                                     If Not BtrRcd.IsLayout Then Continue For
@@ -304,11 +304,11 @@ Public Class PriDwgUpdate
                                             BlkRef = DrwEnt
 
                                             ' Check for WD2CAD Detail Link Block
-                                            BlkTbl = ExtTrn.GetObject(BlkRef.BlockTableRecord, _
+                                            BlkRec = ExtTrn.GetObject(BlkRef.BlockTableRecord, _
                                                     Autodesk.AutoCAD.DatabaseServices.OpenMode.ForRead)
                                             ' Only block definitions whose names begin with WD2CAD_
                                             ' are checked. The match is case-sensitive.
-                                            If Not BlkTbl.Name.StartsWith("WD2CAD_") Then Continue For
+                                            If Not BlkRec.Name.StartsWith("WD2CAD_") Then Continue For
 
                                             ' Get XData
                                             Using DrwDat As Autodesk.AutoCAD.DatabaseServices.ResultBuffer = DrwEnt.XData
@@ -467,10 +467,10 @@ Public Class PriDwgUpdate
             ' The window keeps its position only if some screen's working area holds the whole
             ' window. A window straddling two monitors is recentered.
             Dim WndFlg As Boolean = False
-            Dim ItrSrn As Screen
-            For Each ItrSrn In Screen.AllScreens
+            Dim Scr As Screen
+            For Each Scr In Screen.AllScreens
                 ' Check Each Screen
-                If ItrSrn.WorkingArea.Contains(New Rectangle(Me.Left, _
+                If Scr.WorkingArea.Contains(New Rectangle(Me.Left, _
                         Me.Top, Me.Width, Me.Height)) Then WndFlg = True : Exit For
             Next
             ' Center to Parent
