@@ -6,21 +6,21 @@ Public Class PriProperties
     Dim FilLnk As New AppSupport.LinkDataType
 
     Private Sub Accept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Accept.Click
-        Dim File As String = PrcFil.Text
+        Dim FilNam As String = PrcFil.Text
 
         ' A relative entry is resolved against the active drawing's full path only for the
         ' existence check and timestamp; the text as typed, relative or not, is what gets stored.
         If SupGenSystem.IsRelativeName(PrcFil.Text) Then
-            File = SupGenSystem.GetRelativeRev(SupExtEditor.FullName(SupExtEditor.ActEdt), PrcFil.Text)
+            FilNam = SupGenSystem.GetRelativeRev(SupExtEditor.FullName(SupExtEditor.ActEdt), PrcFil.Text)
         End If
 
-        If System.IO.File.Exists(File) Then
+        If System.IO.File.Exists(FilNam) Then
             ' This one factor becomes X, Y and Z scale, so the block always scales uniformly.
             Dim DocFac = SupExtStrings.ToDouble(SclFac.Text)
 
             StySet = AppSupport.SettingsRead(AppSupport.FindStyleByName(StyLst.Text, "WSS"))
 
-            Using Tac = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+            Using ActTrn = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
 
                 ' Transfer from List to Object Reference
                 Dim DocObj As BlockReference = AppPrcLst(0).GetObject(OpenMode.ForWrite)
@@ -39,7 +39,7 @@ Public Class PriProperties
                 ColInt(3) = 1000 : ColStr(3) = PrcAra.Text
                 ' The timestamp comes from the resolved path, so it still works when a relative
                 ' path is stored.
-                ColInt(4) = 1000 : ColStr(4) = System.IO.File.GetLastWriteTime(File).ToString
+                ColInt(4) = 1000 : ColStr(4) = System.IO.File.GetLastWriteTime(FilNam).ToString
                 ColInt(5) = 1000 : ColStr(5) = StyLst.Text
                 ColInt(6) = 1000 : ColStr(6) = SclFac.Text
                 SupExtEntity.XdataSet(DocObj, ColInt, ColStr)
@@ -48,7 +48,7 @@ Public Class PriProperties
                 AppPrcLst.Clear()
                 AppPrcLst.Add(DocObj.ObjectId)
 
-                Tac.Commit()
+                ActTrn.Commit()
 
             End Using
 
@@ -83,7 +83,7 @@ Public Class PriProperties
                 StyLst.Items.Add(System.IO.Path.GetFileNameWithoutExtension(StyFil))
             Next
 
-            Using Tac = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
+            Using ActTrn = SupExtDatabase.ActDbs.TransactionManager.StartTransaction
 
                 ' Transfer from List to Object Reference
                 Dim DocObj As BlockReference = AppPrcLst(0).GetObject(OpenMode.ForRead)
@@ -119,7 +119,7 @@ Public Class PriProperties
 
                 End If
 
-                Tac.Commit()
+                ActTrn.Commit()
 
             End Using
 
@@ -133,18 +133,18 @@ Public Class PriProperties
 
     Private Sub MainForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Visible Then
-            Dim Isv As Boolean = False
+            Dim ScnFnd As Boolean = False
 
             For Each Scr As Screen In Screen.AllScreens
                 ' A window only partly inside every screen's working area also counts as
                 ' off-screen and is recentred.
                 If Scr.WorkingArea.Contains(New Rectangle(Left, Top, Width, Height)) Then
-                    Isv = True
+                    ScnFnd = True
                     Exit For
                 End If
             Next
 
-            If Not Isv Then CenterToParent()
+            If Not ScnFnd Then CenterToParent()
         End If
     End Sub
 

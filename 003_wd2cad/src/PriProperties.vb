@@ -81,8 +81,8 @@ Public Class PriProperties
 
         If AppPrcLst.Count = 1 Then
             ' Upper bound 7 gives eight slots, enough for the seven stored items.
-            Dim VarKey(7) As Short
-            Dim VarTyp(7) As Object
+            Dim ColInt(7) As Short
+            Dim ColStr(7) As Object
 
             For Each StyFil As String In AppSupport.FindStylesAll("WSS")
                 StyLst.Items.Add(Path.GetFileNameWithoutExtension(StyFil))
@@ -90,8 +90,8 @@ Public Class PriProperties
 
             Using ActTrn = ActDbs().TransactionManager.StartTransaction()
                 Dim PrcBlk = DirectCast(AppPrcLst.Item(0).GetObject(OpenMode.ForRead), BlockReference)
-                If XdataGet(PrcBlk, "DSTP_WD2CAD", VarKey, VarTyp) Then
-                    FilLnk = LinkDataEval(VarTyp)
+                If XdataGet(PrcBlk, "DSTP_WD2CAD", ColInt, ColStr) Then
+                    FilLnk = LinkDataEval(ColStr)
                     PrcFil.Text = FilLnk.FilAct
                     ' Only the five characters "file:" are removed, so the backslashes stay:
                     ' "file:\\srv\a.docx" becomes "\\srv\a.docx".
