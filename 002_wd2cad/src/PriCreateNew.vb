@@ -14,7 +14,7 @@ Partial Public Class PriCreateNew
 		Dim ErrMsg As String = ""
 		Dim DocNam As String = ""
 		Dim BlkIns As ObjectId = ObjectId.Null
-		Using Docs As Transaction = ActDbs.TransactionManager.StartTransaction()
+		Using Tns As Transaction = ActDbs.TransactionManager.StartTransaction()
 			StySet = SettingsRead(FindStyleByName(StyLst.Text, "WSS"))
 			Dim PntScl As Double = SclFac.Text.ToDouble()
 			' The same name is used for the block and the Word bookmark, which ties the drawing
@@ -97,15 +97,15 @@ Partial Public Class PriCreateNew
 			End If
 			' Commit runs on both the success and the error path, so the definition made by
 			' BlockAdd is kept either way.
-			Docs.Commit()
+			Tns.Commit()
 		End Using
 		' BlkIns stays Null unless an insert was made, and the zoom opens its own transaction
 		' after the first one has committed.
 		If ZomAre.Checked AndAlso BlkIns.IsValid Then
-			Using Docs As Transaction = ActDbs.TransactionManager.StartTransaction()
+			Using Tns As Transaction = ActDbs.TransactionManager.StartTransaction()
 				Dim BlkRef As BlockReference = BlkIns.GetObject(OpenMode.ForRead)
 				ZoomWindow(ActEdt, BlkRef.GeometricExtents.MinPoint, BlkRef.GeometricExtents.MaxPoint, 0.05F)
-				Docs.Commit()
+				Tns.Commit()
 			End Using
 		End If
 		If ClsDia.Checked Then

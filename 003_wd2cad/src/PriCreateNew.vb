@@ -19,8 +19,8 @@ Public Class PriCreateNew
         Dim ConBlk As ObjectId = ObjectId.Null
         Dim TmpPth As String
         Dim ErrMsg As String = ""
-        Dim TnsRec As Transaction
-        Dim BlkRec As BlockReference
+        Dim ZomTns As Transaction
+        Dim BlkRef As BlockReference
 
         ' One transaction covers the whole step: a new block definition is created, Word's
         ' selection is copied into it, and the reference is inserted. Commit runs whether or not
@@ -61,12 +61,12 @@ Public Class PriCreateNew
             '-- Valid Selection
             If IsInvalid(ErrMsg) Then
                 '-- Block Table Record
-                Dim BlkTbl As BlockTableRecord = InsBlk.GetObject(OpenMode.ForRead)
+                Dim BlkRec As BlockTableRecord = InsBlk.GetObject(OpenMode.ForRead)
                 '-- Insertion Point
                 Dim InsPnt As New Point3d(ToDouble(HorPos.Text), ToDouble(VerPos.Text), 0.0#)
                 '-- Insertion Object
-                BlkRec = AddInsert(ActSpc, BlkTbl, InsPnt, InsScl, 0, Nothing)
-                With BlkRec
+                BlkRef = AddInsert(ActSpc, BlkRec, InsPnt, InsScl, 0, Nothing)
+                With BlkRef
                     ' SetDatabaseDefaults must come before the color line, or it would replace the
                     ' current color just assigned.
                     .SetDatabaseDefaults()
@@ -113,10 +113,10 @@ Public Class PriCreateNew
                     XdatTypVal(6) = 1000
                     ' The scale is written with six decimals, so 1.5 is stored as "1.500000".
                     XdatStrVal(6) = Format(InsScl, "0.000000")
-                    XdataSet(BlkRec, XdatTypVal, XdatStrVal)
+                    XdataSet(BlkRef, XdatTypVal, XdatStrVal)
                 End With
-                ConBlk = BlkRec.ObjectId
-                If BlkRec.ObjectId.IsValid Then
+                ConBlk = BlkRef.ObjectId
+                If BlkRef.ObjectId.IsValid Then
                     ' The alert is shown unless the NewLnk setting is False. Under IntelliCAD it
                     ' is shown modally through the host application.
                     If RegGetValue("WD2CAD", "Create", "NewLnk", True) = True Then
@@ -139,15 +139,15 @@ Public Class PriCreateNew
         '-- Zoom Window
         If ZomAre.Checked Then
             If ConBlk.IsValid Then
-                TnsRec = ActDbs.TransactionManager.StartTransaction
+                ZomTns = ActDbs.TransactionManager.StartTransaction
                 Try
-                    BlkRec = ConBlk.GetObject(OpenMode.ForRead)
+                    BlkRef = ConBlk.GetObject(OpenMode.ForRead)
                     ZoomWindow(ActEdt,
-                               BlkRec.GeometricExtents.MinPoint,
-                               BlkRec.GeometricExtents.MaxPoint, 0.05)
-                    TnsRec.Commit()
+                               BlkRef.GeometricExtents.MinPoint,
+                               BlkRef.GeometricExtents.MaxPoint, 0.05)
+                    ZomTns.Commit()
                 Finally
-                    If Not TnsRec Is Nothing Then TnsRec.Dispose()
+                    If Not ZomTns Is Nothing Then ZomTns.Dispose()
                 End Try
             End If
         End If
@@ -168,10 +168,10 @@ Public Class PriCreateNew
         'Purpose:   Picks Insertion Point
         'Created:   06/28/09
         FormHide(ActEdt, Me, False)
-        Dim InsPik As New PromptPointOptions(
+        Dim InsOpt As New PromptPointOptions(
             vbCrLf + "DS> Pick Insertion Point (Upper Left Corner):")
         Dim InsPnt As PromptPointResult
-        InsPnt = ActEdt.GetPoint(InsPik)
+        InsPnt = ActEdt.GetPoint(InsOpt)
         If InsPnt.Status = PromptStatus.OK Then
             ' Picked coordinates are written with four decimals, for example 12.5 becomes
             ' "12.5000".
@@ -252,8 +252,8 @@ Public Class PriCreateNew
             ' With TogApp set, each Word window with a title is brought forward, then focus
             ' returns to the CAD window.
             If Process.GetProcessesByName("WINWORD").Length > 0 Then
-                For Each Process As Process In System.Diagnostics.Process.GetProcessesByName("WINWORD")
-                    If IsValid(Process.MainWindowTitle) Then AppActivate(Process.MainWindowTitle)
+                For Each WrdPrc As Process In System.Diagnostics.Process.GetProcessesByName("WINWORD")
+                    If IsValid(WrdPrc.MainWindowTitle) Then AppActivate(WrdPrc.MainWindowTitle)
                 Next
                 AppActivate(Caption(ActEdt))
             End If
