@@ -198,7 +198,6 @@ Public Class PriManager
                 Dim wrdPth As String
                 Dim dtyArr() As Short = Nothing
                 Dim valArr() As Object = Nothing
-                Dim lnkDat As New Dictionary(Of String, String)
 
                 If SupExtEntity.XdataGet(curRef, "DSTP_WD2CAD", dtyArr, valArr) Then
 

@@ -78,8 +78,7 @@ Public Class PriProperties
             Dim ColStr(7) As Object
 
             ' Populate Style Combo
-            Dim StyLi = AppSupport.FindStylesAll("WSS")
-            For Each StyFil As String In StyLi
+            For Each StyFil As String In AppSupport.FindStylesAll("WSS")
                 StyLst.Items.Add(System.IO.Path.GetFileNameWithoutExtension(StyFil))
             Next
 

@@ -207,15 +207,13 @@ Public Class PriCreateNew
         '           01/03/14 - Added Current File Style Support
 
         Dim CurSet As String
-        Dim CadSpt As List(Of String)
 
         If DarkTheme(ActEdt) Then
             SetDark(Me)
         End If
         Text = "Word2CAD " + My.Application.Info.Version.Major.ToString +
                 "." + My.Application.Info.Version.Minor.ToString + " Create New"
-        CadSpt = FindStylesAll("WSS")
-        For Each Itm As String In CadSpt
+        For Each Itm As String In FindStylesAll("WSS")
             ' The list holds style file names without extension. FindStyleByName turns the
             ' selected name back into a file.
             StyLst.Items.Add(System.IO.Path.GetFileNameWithoutExtension(Itm))

@@ -263,8 +263,6 @@ Private Sub OptLaunch_Click(ByVal sender As Object, ByVal e As EventArgs) Handle
             Dim DtyArr() As Short = Nothing
             Dim ValAry() As Object = Nothing
 
-            Dim WdsCcl As Dictionary(Of String, String) = New Dictionary(Of String, String)
-
             If XdataGet(CurRef, "DSTP_WD2CAD", DtyArr, ValAry) = True Then
                 Dim LnkDat As LinkDataType = LinkDataEval(ValAry)
                 Using WrdDrv As New WordComDriver(-1, True)

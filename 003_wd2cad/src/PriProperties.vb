@@ -30,8 +30,7 @@ Public Class PriProperties
 
             StySet = AppSupport.SettingsRead(AppSupport.FindStyleByName(StyLst.Text, "WSS"))
             Using ActTrn = ActDbs().TransactionManager.StartTransaction()
-                Dim PrcOid = AppPrcLst(0)
-                Dim PrcBlk = DirectCast(PrcOid.GetObject(OpenMode.ForWrite), BlockReference)
+                Dim PrcBlk = DirectCast(AppPrcLst(0).GetObject(OpenMode.ForWrite), BlockReference)
                 ' One factor is applied to all three axes. The unparsed text is what goes into
                 ' the block's data.
                 PrcBlk.ScaleFactors = New Scale3d(SclVal, SclVal, SclVal)
