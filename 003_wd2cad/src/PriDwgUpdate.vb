@@ -415,7 +415,7 @@ Public Class PriDwgUpdate
             Dim PrcPct As Short = CInt(PrsCnt / DrwArr.Length * 100)
 
             ' Update Progress Indicator
-            ProBar.Value = CInt(PrcPct)
+            ProBar.Value = PrcPct
             ' CInt rounds the percentage, giving a value from 0 to 100 that fits the bar's default
             ' range. With 3 drawings the steps are 33, 67 and 100.
             ProLbl.Text = PrcPct.ToString & "%"
@@ -605,7 +605,7 @@ Public Class PriDwgUpdate
             Dim PrcPct As Short = CInt((PrsItm + 1) / ResLst.Items.Count * 100)
 
             ' Update Progress Indicator
-            ProBar.Value = CInt(PrcPct)
+            ProBar.Value = PrcPct
             ' Progress counts every list entry, checked or not. For example, item 2 of 4 shows
             ' 50%.
             ProLbl.Text = PrcPct.ToString & "%"

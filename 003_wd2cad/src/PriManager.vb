@@ -180,7 +180,7 @@ Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.Event
 
     'Check Interface Theme
     If DarkTheme(ActEdt) = True Then
-        SetDark(CType(Me, System.Windows.Forms.Control))
+        SetDark(Me)
     End If
 
     'Set layout
