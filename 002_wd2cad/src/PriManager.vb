@@ -201,11 +201,11 @@ Public Class PriManager
 
                 If SupExtEntity.XdataGet(curRef, "DSTP_WD2CAD", dtyArr, valArr) Then
 
-                    Dim objAct As AppSupport.LinkDataType = PriSupport.LinkDataEval(valArr)
+                    Dim lnkDat As AppSupport.LinkDataType = PriSupport.LinkDataEval(valArr)
 
                     Using wrdDrv As New WordComDriver(-1, True)
 
-                        wrdPth = objAct.FilAct
+                        wrdPth = lnkDat.FilAct
 
                         wrdDrv.ShowOpen(wrdPth)
 

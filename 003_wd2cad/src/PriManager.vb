@@ -216,9 +216,9 @@ End Sub
 
 Private Sub OptDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OptDel.Click
 
-    Dim MsgStr As MsgBoxResult = MsgBox("Are you sure you want to delete this?", MsgBoxStyle.YesNo, Me.Text)
+    Dim MsgRes As MsgBoxResult = MsgBox("Are you sure you want to delete this?", MsgBoxStyle.YesNo, Me.Text)
 
-    If MsgStr = MsgBoxResult.Yes Then
+    If MsgRes = MsgBoxResult.Yes Then
 
         ' The row index is read before the erase, and the row is removed only after the commit, so
         ' the list matches the drawing.
