@@ -76,13 +76,13 @@ Public Class PriCreateNew
                     End If
                     Dim StrPth As String = TmpPth
                     Dim FilTme As String = TmpPth
-                    Dim RelPth As String
+                    Dim TmpRel As String
                     ' A relative path needs a titled drawing. If GetRelativePath returns nothing,
                     ' the absolute Word path is stored and UseRel is turned off.
                     If UseRel AndAlso Titled(ActEdt) Then
-                        RelPth = GetRelativePath(FullName(ActEdt), TmpPth)
-                        If RelPth.Length > 0 Then
-                            StrPth = RelPth
+                        TmpRel = GetRelativePath(FullName(ActEdt), TmpPth)
+                        If TmpRel.Length > 0 Then
+                            StrPth = TmpRel
                         Else
                             UseRel = False
                         End If
