@@ -29,7 +29,6 @@ Public Class PriCreateNew
             StySet = SettingsRead(FindStyleByName(StyLst.Text, "WSS"))
             TmpPth = ""
             Dim InsBlk As ObjectId
-            Dim UseAct As Boolean = False
             Dim InsScl As Double = ToDouble(SclFac.Text)
             ' This one name is used for three things: the block name, the Word bookmark name and
             ' the xdata entry. That is what links the inserted block back to its text in the
