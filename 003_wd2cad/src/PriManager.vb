@@ -37,8 +37,8 @@ Private Sub LinkGridFill()
     Dim tValAry(1) As TypedValue
     ' Group code 0 limits the selection to block references, and group code 1001 keeps only those
     ' carrying extended data registered under this application name.
-    tValAry.SetValue(New TypedValue(0, "INSERT"), 0)
-    tValAry.SetValue(New TypedValue(1001, "DSTP_WD2CAD"), 1)
+    tValAry.SetValue(New TypedValue(DxfCode.Start, "INSERT"), 0)
+    tValAry.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSTP_WD2CAD"), 1)
 
     Dim SelFil As New SelectionFilter(tValAry)
 
