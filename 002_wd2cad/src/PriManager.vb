@@ -198,15 +198,14 @@ Public Class PriManager
                 Dim wrdPth As String
                 Dim dtyArr() As Short = Nothing
                 Dim valArr() As Object = Nothing
-                Dim lnkDat As New Dictionary(Of String, String)
 
                 If SupExtEntity.XdataGet(curRef, "DSTP_WD2CAD", dtyArr, valArr) Then
 
-                    Dim objAct As AppSupport.LinkDataType = PriSupport.LinkDataEval(valArr)
+                    Dim lnkDat As AppSupport.LinkDataType = PriSupport.LinkDataEval(valArr)
 
                     Using wrdDrv As New WordComDriver(-1, True)
 
-                        wrdPth = objAct.FilAct
+                        wrdPth = lnkDat.FilAct
 
                         wrdDrv.ShowOpen(wrdPth)
 
@@ -283,8 +282,8 @@ Public Class PriManager
 
                     Dim curRef As BlockReference = objIdh.GetObject(OpenMode.ForRead)
                     ' Rows.Add returns the new row's index, which is used to attach the ObjectId.
-                    Dim ariGrd As Int32 = Me.LnkGrd.Rows.Add({curRef.Name})
-                    Me.LnkGrd.Rows(ariGrd).Tag = objIdh
+                    Dim valIdx As Int32 = Me.LnkGrd.Rows.Add({curRef.Name})
+                    Me.LnkGrd.Rows(valIdx).Tag = objIdh
 
                 Next
 

@@ -37,8 +37,8 @@ Private Sub LinkGridFill()
     Dim tValAry(1) As TypedValue
     ' Group code 0 limits the selection to block references, and group code 1001 keeps only those
     ' carrying extended data registered under this application name.
-    tValAry.SetValue(New TypedValue(0, "INSERT"), 0)
-    tValAry.SetValue(New TypedValue(1001, "DSTP_WD2CAD"), 1)
+    tValAry.SetValue(New TypedValue(DxfCode.Start, "INSERT"), 0)
+    tValAry.SetValue(New TypedValue(DxfCode.ExtendedDataRegAppName, "DSTP_WD2CAD"), 1)
 
     Dim SelFil As New SelectionFilter(tValAry)
 
@@ -53,9 +53,9 @@ Private Sub LinkGridFill()
         Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
             For Each blkID As ObjectId In SelLst
-                Dim BlkDef As BlockReference = blkID.GetObject(OpenMode.ForRead)
+                Dim CurRef As BlockReference = blkID.GetObject(OpenMode.ForRead)
 
-                Dim ValIdx As Integer = LnkGrd.Rows.Add(BlkDef.Name)
+                Dim ValIdx As Integer = LnkGrd.Rows.Add(CurRef.Name)
                 ' The ObjectId is kept in the row's Tag, so each row still points at its block
                 ' after sorting.
                 LnkGrd.Rows(ValIdx).Tag = blkID
@@ -94,14 +94,14 @@ Private Sub LnkGrd_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellE
 
         Dim SelID As ObjectId = LnkGrd.Rows(e.RowIndex).Tag
 
-        Dim SelAry(7) As Short
+        Dim DtyArr(7) As Short
         Dim ValAry(7) As Object
 
         Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-            Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForRead)
+            Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForRead)
 
-            If XdataGet(BlkDef, "DSTP_WD2CAD", SelAry, ValAry) = True Then
+            If XdataGet(CurRef, "DSTP_WD2CAD", DtyArr, ValAry) = True Then
 
                 Dim LnkDat As LinkDataType = LinkDataEval(ValAry)
 
@@ -143,17 +143,17 @@ Private Sub LnkGrd_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellE
                     DatGrd.Rows.Add("Current:", "File Not Found!")
                 End If
 
-                DatGrd.Rows.Add("InsLayer:", BlkDef.Layer)
-                DatGrd.Rows.Add("InsColor:", BlkDef.Color.ToString)
-                DatGrd.Rows.Add("InsPntX:", BlkDef.Position.X.ToString("0.00"))
-                DatGrd.Rows.Add("InsPntY:", BlkDef.Position.Y.ToString("0.00"))
-                DatGrd.Rows.Add("InsPntZ:", BlkDef.Position.Z.ToString("0.00"))
-                DatGrd.Rows.Add("InsScaleX:", BlkDef.ScaleFactors.X.ToString("0.00"))
-                DatGrd.Rows.Add("InsScaleY:", BlkDef.ScaleFactors.Y.ToString("0.00"))
-                DatGrd.Rows.Add("InsScaleZ:", BlkDef.ScaleFactors.Z.ToString("0.00"))
+                DatGrd.Rows.Add("InsLayer:", CurRef.Layer)
+                DatGrd.Rows.Add("InsColor:", CurRef.Color.ToString)
+                DatGrd.Rows.Add("InsPntX:", CurRef.Position.X.ToString("0.00"))
+                DatGrd.Rows.Add("InsPntY:", CurRef.Position.Y.ToString("0.00"))
+                DatGrd.Rows.Add("InsPntZ:", CurRef.Position.Z.ToString("0.00"))
+                DatGrd.Rows.Add("InsScaleX:", CurRef.ScaleFactors.X.ToString("0.00"))
+                DatGrd.Rows.Add("InsScaleY:", CurRef.ScaleFactors.Y.ToString("0.00"))
+                DatGrd.Rows.Add("InsScaleZ:", CurRef.ScaleFactors.Z.ToString("0.00"))
                 ' Block rotation is stored in radians and is shown here in degrees.
-                DatGrd.Rows.Add("InsRotation:", ToDegrees(BlkDef.Rotation).ToString("0.00"))
-                DatGrd.Rows.Add("Handle:", BlkDef.Handle.Value.ToString)
+                DatGrd.Rows.Add("InsRotation:", ToDegrees(CurRef.Rotation).ToString("0.00"))
+                DatGrd.Rows.Add("Handle:", CurRef.Handle.Value.ToString)
 
                 OptDel.Enabled = True
                 OptRun.Enabled = True
@@ -180,7 +180,7 @@ Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.Event
 
     'Check Interface Theme
     If DarkTheme(ActEdt) = True Then
-        SetDark(CType(Me, System.Windows.Forms.Control))
+        SetDark(Me)
     End If
 
     'Set layout
@@ -216,9 +216,9 @@ End Sub
 
 Private Sub OptDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OptDel.Click
 
-    Dim MsgStr As MsgBoxResult = MsgBox("Are you sure you want to delete this?", MsgBoxStyle.YesNo, Me.Text)
+    Dim MsgRes As MsgBoxResult = MsgBox("Are you sure you want to delete this?", MsgBoxStyle.YesNo, Me.Text)
 
-    If MsgStr = MsgBoxResult.Yes Then
+    If MsgRes = MsgBoxResult.Yes Then
 
         ' The row index is read before the erase, and the row is removed only after the commit, so
         ' the list matches the drawing.
@@ -227,8 +227,8 @@ Private Sub OptDelete_Click(ByVal sender As Object, ByVal e As EventArgs) Handle
 
         Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-            Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForWrite)
-            BlkDef.Erase()
+            Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForWrite)
+            CurRef.Erase()
 
             ACADTrn.Commit()
         End Using
@@ -256,16 +256,14 @@ Private Sub OptLaunch_Click(ByVal sender As Object, ByVal e As EventArgs) Handle
 
     Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-        Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForRead)
+        Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForRead)
         ' Only blocks whose name starts with "WD2CAD", in any letter case, open a source document.
-        If BlkDef.Name.ToUpper.StartsWith("WD2CAD") = True Then
+        If CurRef.Name.ToUpper.StartsWith("WD2CAD") = True Then
 
-            Dim SelAry() As Short = Nothing
+            Dim DtyArr() As Short = Nothing
             Dim ValAry() As Object = Nothing
 
-            Dim WdsCcl As Dictionary(Of String, String) = New Dictionary(Of String, String)
-
-            If XdataGet(BlkDef, "DSTP_WD2CAD", SelAry, ValAry) = True Then
+            If XdataGet(CurRef, "DSTP_WD2CAD", DtyArr, ValAry) = True Then
                 Dim LnkDat As LinkDataType = LinkDataEval(ValAry)
                 Using WrdDrv As New WordComDriver(-1, True)
                     WrdDrv.ShowOpen(LnkDat.FilAct)
@@ -286,9 +284,9 @@ Private Sub OptZoom_Click(ByVal sender As Object, ByVal e As EventArgs) Handles 
 
     Using ACADTrn As Transaction = ActDbs.TransactionManager.StartTransaction
 
-        Dim BlkDef As BlockReference = SelID.GetObject(OpenMode.ForRead)
+        Dim CurRef As BlockReference = SelID.GetObject(OpenMode.ForRead)
 
-        ZoomWindow(ActEdt, BlkDef.GeometricExtents.MinPoint(), BlkDef.GeometricExtents.MaxPoint(), 0.05)
+        ZoomWindow(ActEdt, CurRef.GeometricExtents.MinPoint(), CurRef.GeometricExtents.MaxPoint(), 0.05)
 
         ACADTrn.Commit()
     End Using
